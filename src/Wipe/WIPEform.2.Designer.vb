@@ -1,0 +1,74 @@
+Namespace Wipe
+Partial Class WIPEform
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Panel1_SPLASH_SCREEN As System.Windows.Forms.Panel
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Panel2_ADVANCED_MODE As System.Windows.Forms.Panel
+    Friend WithEvents WListHolder As System.Windows.Forms.Panel
+    Friend WithEvents WList As System.Windows.Forms.Panel
+    Friend WithEvents Button2 As System.Windows.Forms.Button
+    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents grandTotalBytes As System.Windows.Forms.Label
+    Friend WithEvents Panel3 As System.Windows.Forms.Panel
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Panel4_DETAILS As System.Windows.Forms.Panel
+    Friend WithEvents AListHolder As System.Windows.Forms.Panel
+    Friend WithEvents AList As System.Windows.Forms.Panel
+    Friend WithEvents Button3 As System.Windows.Forms.Button
+    Friend WithEvents Button4 As System.Windows.Forms.Button
+    Friend WithEvents Button5 As System.Windows.Forms.Button
+    Friend WithEvents Panel5_SETTINGS As System.Windows.Forms.Panel
+    Friend WithEvents Button6 As System.Windows.Forms.Button
+    Friend WithEvents Panel6_SIMPLE_MODE As System.Windows.Forms.Panel
+    Friend WithEvents grandTotalBytes2 As System.Windows.Forms.Label
+    Friend WithEvents CheckBox2 As System.Windows.Forms.CheckBox
+    Friend WithEvents Button7 As System.Windows.Forms.Button
+    Friend WithEvents Button8 As System.Windows.Forms.Button
+    Friend WithEvents Button9 As System.Windows.Forms.Button
+    Friend WithEvents CheckBox3 As System.Windows.Forms.CheckBox
+    Friend WithEvents ProgressBar1 As System.Windows.Forms.ProgressBar
+    Friend WithEvents ProgressBar2 As System.Windows.Forms.ProgressBar
+    Friend WithEvents TabControl1 As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage1_General As System.Windows.Forms.TabPage
+    Friend WithEvents CheckBox5 As System.Windows.Forms.CheckBox
+    Friend WithEvents quoteOfTheDay1 As System.Windows.Forms.Label
+    Friend WithEvents CheckBox6 As System.Windows.Forms.CheckBox
+    Friend WithEvents TabPage2_Style As System.Windows.Forms.TabPage
+    Friend WithEvents CheckBox7 As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckBox4 As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckBox1 As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckBox8 As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckBox9 As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckBox10 As System.Windows.Forms.CheckBox
+    Friend WithEvents Button10 As System.Windows.Forms.Button
+    Friend WithEvents CheckBox11 As System.Windows.Forms.CheckBox
+    Friend WithEvents Button11 As System.Windows.Forms.Button
+    Friend WithEvents CheckBox12 As System.Windows.Forms.CheckBox
+    Friend WithEvents Panel7_PRE_DELETE As System.Windows.Forms.Panel
+    Friend WithEvents funStartsLabel As System.Windows.Forms.Label
+    Friend WithEvents Panel8_DELETING As System.Windows.Forms.Panel
+    Friend WithEvents CheckBox13 As System.Windows.Forms.CheckBox
+    Friend WithEvents grandTotalBytes3 As System.Windows.Forms.Label
+    Friend WithEvents Button12_INTERRUPT_CLEANING As System.Windows.Forms.Button
+    Friend WithEvents quoteOfTheDay2 As System.Windows.Forms.Label
+    Friend WithEvents ProgressBar_ALWAYS_ON As System.Windows.Forms.ProgressBar
+    Friend WithEvents Panel9_DONE As System.Windows.Forms.Panel
+    Friend WithEvents quoteOfTheDay3 As System.Windows.Forms.Label
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents Button13 As System.Windows.Forms.Button
+    Friend WithEvents Button14 As System.Windows.Forms.Button
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents LinkLabel1 As System.Windows.Forms.LinkLabel
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents CheckBox14 As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckBox15 As System.Windows.Forms.CheckBox
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents TabPage3_Stats As TabPage
+    Friend WithEvents LinkLabel2 As LinkLabel
+End Class
+End Namespace
