@@ -163,10 +163,10 @@ Partial Module WIPE
             ' SPECIAL is the only handler that gets no exclude list.
             If dbPrefs("ACTION").StartsWith("CUTTEXT|") = True Then doCUTTEXT(itsTime, localUID, dbPrefs("ACTION"), excludeWordsList)
             If dbPrefs("ACTION").StartsWith("JSON|") = True Then doJSON(itsTime, localUID, dbPrefs("ACTION"), excludeWordsList)
-            If dbPrefs("ACTION").StartsWith("SQL|") = True Then doSQL(itsTime, localUID, dbPrefs("ACTION"), excludeWordsList)
+            If dbPrefs("ACTION").StartsWith("SQL|") = True Then WIPEform.doSQL(itsTime, localUID, dbPrefs("ACTION"), excludeWordsList)
             If dbPrefs("ACTION").StartsWith("SPECIAL|") = True Then doSPECIAL(itsTime, localUID, dbPrefs("ACTION"))
             If dbPrefs("ACTION").StartsWith("REG|") = True Then doREGISTRY(itsTime, localUID, dbPrefs("ACTION"), excludeWordsList)
-            If dbPrefs("ACTION").StartsWith("FS|") = True Then doFILESYSTEM(itsTime, localUID, dbPrefs("ACTION"), excludeWordsList)
+            If dbPrefs("ACTION").StartsWith("FS|") = True Then WIPEform.doFILESYSTEM(itsTime, localUID, dbPrefs("ACTION"), excludeWordsList)
 
             ' Only the delete pass counts toward statistics, and only its logs are kept. The
             ' rescan would otherwise overwrite them.
@@ -401,7 +401,7 @@ Partial Module WIPE
         Dim killAllFLAG As Boolean = False
         If bbb(2) = "" Then killAllFLAG = True
 
-        doREGISTRY_RegScanner(doDelete, uid, regscannerSTARTOBJECT, regexcludeWords, fflags, exludeWordsList, divePRG, True, allowROOTdelete, killAllFLAG)
+        WIPEform.doREGISTRY_RegScanner(doDelete, uid, regscannerSTARTOBJECT, regexcludeWords, fflags, exludeWordsList, divePRG, True, allowROOTdelete, killAllFLAG)
 
     End Sub
 

@@ -284,7 +284,7 @@ Partial Module WIPE
 
     '************************************************** SPECIAL PROTECTIONS
     '       bin
-    Private Sub doSPECIAL(ByVal doDelete As Boolean, ByVal uid As String, ByVal action As String)
+    Public Sub doSPECIAL(ByVal doDelete As Boolean, ByVal uid As String, ByVal action As String)
 
         Dim dataTemp As String() = createArray_fixMissingItems(action, "|", 4)
         Dim mode As String = dataTemp(1)
@@ -332,7 +332,7 @@ Partial Module WIPE
 
     '************************************************** AUTO EXCLUDE
 
-    Private Sub autoExclude_ADD_FILE_OR_FOLDER(ByVal path2problemFileOrFolder As String, ByVal uid As String)
+    Public Sub autoExclude_ADD_FILE_OR_FOLDER(ByVal path2problemFileOrFolder As String, ByVal uid As String)
         If PS_AUTOEXCLUDE = False Then Exit Sub
         ' A value of 0 means the user has never been asked. Answering Yes stores the start time so
         ' the prompt does not repeat.

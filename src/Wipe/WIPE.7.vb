@@ -105,19 +105,19 @@ Partial Module WIPE
         Dim KEY As String
     End Structure
 
-    Private Structure SHQUERYRBINFO64
+    Public Structure SHQUERYRBINFO64
         Dim cbSize As Long
         Dim i64Size As ULARGE_INTEGER
         Dim i64NumItems As ULARGE_INTEGER
     End Structure
 
-    Private Structure SHQUERYRBINFO32
+    Public Structure SHQUERYRBINFO32
         Dim cbSize As Integer
         Dim i64Size As ULARGE_INTEGER
         Dim i64NumItems As ULARGE_INTEGER
     End Structure
 
-    Private Structure ULARGE_INTEGER
+    Public Structure ULARGE_INTEGER
         Public LowPart As Integer
         Public HighPart As Integer
     End Structure

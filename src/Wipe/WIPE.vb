@@ -1,7 +1,7 @@
 Imports System.IO
 
 Namespace Wipe
-Partial Module WIPE
+Partial Public Module WIPE
 
     Private Const SHERB_NOCONFIRMATION As Long = 1
     Private Const SHERB_NOPROGRESSUI As Long = 2
@@ -95,15 +95,15 @@ Partial Module WIPE
     ' APP HEART (found in all code parts)
     Public theHeart As New Timer
     Public theHeart_QUEUE() As String = {}
-    Private theHeart_Processing As String = ""
-    Private ENV_DOMAIN_PATH_USER As String = ""
+    Public theHeart_Processing As String = ""
+    Public ENV_DOMAIN_PATH_USER As String = ""
 
-    Private UPD_CHK_STATUS_STOPWATCH As Stopwatch = System.Diagnostics.Stopwatch.StartNew
-    Private UPD_CHK_STATUS_STOPWATCH2 As Stopwatch = System.Diagnostics.Stopwatch.StartNew
-    Private statusOfProgressBars As Boolean = False
-    Private previousQueueSelectedID As Integer = -1
+    Public UPD_CHK_STATUS_STOPWATCH As Stopwatch = System.Diagnostics.Stopwatch.StartNew
+    Public UPD_CHK_STATUS_STOPWATCH2 As Stopwatch = System.Diagnostics.Stopwatch.StartNew
+    Public statusOfProgressBars As Boolean = False
+    Public previousQueueSelectedID As Integer = -1
 
-    Private processingImageEnabledForAPP As String = ""
+    Public processingImageEnabledForAPP As String = ""
 
     Public GRAND_DELETE_BYTES As Long = 0
     Public GRAND_DELETE_PROCESS As Boolean = False

@@ -243,7 +243,7 @@ Partial Public Class WIPEform
     ''' emptiness check, a key whose values and subkeys were all removed is also removed in the same
     ''' pass.
     ''' </summary>
-    Private Sub doREGISTRY_RegScanner(ByVal doDelete As Boolean, ByVal uid As String, ByVal ro As REGobject, ByVal includeTheseKeys As String(),
+    Friend Sub doREGISTRY_RegScanner(ByVal doDelete As Boolean, ByVal uid As String, ByVal ro As REGobject, ByVal includeTheseKeys As String(),
                                       ByVal flags As String, ByVal exludeWordsList As String(),
                                       ByVal dive2subdirs As Boolean,
                                       ByVal isIt1stLevel As Boolean, ByVal deleteTopFolder As Boolean, ByVal selected_ALL_ITEMS As Boolean)

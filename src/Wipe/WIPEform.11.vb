@@ -13,7 +13,7 @@ Namespace Wipe
 Partial Public Class WIPEform
     Inherits Form
 
-    Private Sub doFILESYSTEM(ByVal doDelete As Boolean, ByVal uid As String, ByVal action As String, ByVal exludeWordsList() As String)
+    Friend Sub doFILESYSTEM(ByVal doDelete As Boolean, ByVal uid As String, ByVal action As String, ByVal exludeWordsList() As String)
         Dim flagDELTOP As Boolean = False
         Dim flagDIVE2SUBDIRS As Boolean = False
         Dim listOfExtensions() As String = {}
@@ -69,7 +69,7 @@ Partial Public Class WIPEform
                 End If
             End If
             For Each ext As String In listOfExtensions
-                Dim FSobjX As WIPEform.FSobject = New WIPEform.FSobject
+                Dim FSobjX As FSobject = New FSobject
                 FSobjX.isFolder = True
                 FSobjX.path = pathX
                 Dim selected_ALL_ITEMs As Boolean = False
@@ -124,7 +124,7 @@ Partial Public Class WIPEform
                     End If
                 Next
                 If Not flagOKx Then Continue For
-                Dim FSobjX As WIPEform.FSobject = New WIPEform.FSobject
+                Dim FSobjX As FSobject = New FSobject
                 FSobjX.isFolder = True
                 FSobjX.path = it
                 doFILESYSTEM_Scanner(doDelete, uid, FSobjX, fileTemplate, flags, exludeWordsList, dive2subdirs, False, deleteTopFolder, selected_ALL_ITEMS)
@@ -193,7 +193,7 @@ Partial Public Class WIPEform
             Next
             If Not flagOK Then Continue For
             'File is OK to check
-            Dim FSobj As WIPEform.FSobject = New WIPEform.FSobject
+            Dim FSobj As FSobject = New FSobject
             FSobj.isFolder = False : FSobj.path = ro.path
             Dim fileSIZE As Long = 0
             Try
@@ -245,7 +245,7 @@ Partial Public Class WIPEform
 
     End Sub
 
-    Private Sub doSQL(ByVal doDelete As Boolean, ByVal uid As String, ByVal action As String, ByVal exludeWordsList() As String)
+    Friend Sub doSQL(ByVal doDelete As Boolean, ByVal uid As String, ByVal action As String, ByVal exludeWordsList() As String)
         Dim infoPARTS() As String = createArray_fixMissingItems(action, "|", 4)
         Dim path As String = infoPARTS(1)
 

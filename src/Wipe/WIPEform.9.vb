@@ -20,7 +20,7 @@ Partial Public Class WIPEform
 
         If UF.CheckFile(perAppOnly.Path_AppData & "\StatsBytes.txt") Then
             Dim fileReader As String() = File.ReadAllLines(perAppOnly.Path_AppData & "\StatsBytes.txt")
-            For Each data In fileReader
+            For Each data As String In fileReader
                 Dim parts As String() = data.Split("|")
                 If parts.Length > 1 Then dbCheckboxSTATSbytes.Add(parts(0), parts(1))
             Next
@@ -28,7 +28,7 @@ Partial Public Class WIPEform
 
         If UF.CheckFile(perAppOnly.Path_AppData & "\StatsDates.txt") Then
             Dim fileReader As String() = File.ReadAllLines(perAppOnly.Path_AppData & "\StatsDates.txt")
-            For Each data In fileReader
+            For Each data As String In fileReader
                 Dim parts As String() = data.Split("|")
                 If parts.Length > 1 Then dbCheckboxSTATSdates.Add(parts(0), parts(1))
             Next
@@ -310,7 +310,7 @@ Partial Public Class WIPEform
                 For Each p As DictionaryEntry In dbCheckboxSTATSbytes
                     ' Stats keys are "appTitle-MD5", so this prefix sums every action ever
                     ' recorded for the app.
-                    If p.Key.ToString.StartsWith(Me.appTitle_InAList + "-") Then bytesForThisApp += p.Value
+                    If p.Key.ToString.StartsWith(appTitle_InAList + "-") Then bytesForThisApp += p.Value
                 Next
                 ' firstSeen lives in the dates table, so it is saved along with the date stats.
                 If Not dbCheckboxSTATSdates.ContainsKey(appTitle_InAList & "-firstSeen") Then dbCheckboxSTATSdates.Add(appTitle_InAList & "-firstSeen", UF.GetUnixTimeNOW())

@@ -1,0 +1,93 @@
+Imports System.Reflection
+
+''' <summary>
+''' Shared by the tests: the test command points HOME, XDG_* and TMPDIR at a temporary folder,
+''' so the program's folders below are the test's own. Each test starts from empty data.
+''' </summary>
+Public Module TestSupport
+
+    Public ReadOnly Property ProgramForm As WIPEform
+        Get
+            Return Global.My.MyProject.Forms.WIPEform
+        End Get
+    End Property
+
+    ''' <summary>Empty data folders and tables, plugins from a folder of the test's own.</summary>
+    Public Function FreshStart(ParamArray pluginDefinitions() As String) As String
+        For Each folder In {UF.Path_AppData, UF.Path_AppDataTemp}
+            If Directory.Exists(folder) Then Directory.Delete(folder, True)
+        Next
+        For Each folder In {UF.Path_AppData & "\Settings", WIPE.path2autoExcludeDB, WIPE.path2cachedImages}
+            Directory.CreateDirectory(folder)
+        Next
+        WIPE.pluginsFolder = Path.Combine(UF.Path_AppDataTemp, "Plugins")
+        Directory.CreateDirectory(WIPE.pluginsFolder)
+        For Each definition In pluginDefinitions
+            WritePlugin(definition)
+        Next
+        WIPE.dbFiles_CONTENT.Clear()
+        WIPE.dbCheckboxSTATSbytes.Clear()
+        WIPE.dbCheckboxSTATSdates.Clear()
+        WIPE.theHeart_QUEUE = {}
+        WIPE.theHeart_Processing = ""
+        WIPE.stopFLAG = False
+        WIPE.appTitle_InAList = ""
+        Clipboard.Clear()
+        Return WIPE.pluginsFolder
+    End Function
+
+    ''' <summary>Writes a plugin file as the program ships them: encrypted by WIPE_Cryptoz.</summary>
+    Public Sub WritePlugin(definition As String)
+        Dim plain As String = Path.Combine(UF.Path_AppDataTemp, "plain.txt")
+        File.WriteAllText(plain, definition.Replace(vbCrLf, vbLf))
+        Dim fileName As String = definition.Split({vbLf, vbCr}, StringSplitOptions.None)(0).Replace(" ", "") & ".crypto"
+        Assert.Equal("", WIPE.WIPE_Cryptoz(perAppOnly.SoftwareTitle, plain, Path.Combine(WIPE.pluginsFolder, fileName), 1))
+    End Sub
+
+    ''' <summary>Detects and loads the plugins as the program's start does, without the window.</summary>
+    Public Sub LoadApplications()
+        WIPE.WIPE_detectSupportedApps(Nothing)
+        WIPE.WIPE_loadALLdata(New Label)
+    End Sub
+
+    ''' <summary>Starts the program's window as its start does: Load, then Shown with the first scan.</summary>
+    Public Function StartProgram() As WIPEform
+        Dim form As WIPEform = ProgramForm
+        form.Show()
+        Application.DoEvents()
+        WaitForQueue()
+        Return form
+    End Function
+
+    Public Sub CloseProgram()
+        WIPE.WIPE_cancelAllQueue()
+        ProgramForm.Close()
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Pumps the window's messages, so its timers run, until nothing is queued or processing.</summary>
+    Public Sub WaitForQueue(Optional extraCondition As Func(Of Boolean) = Nothing)
+        Dim watch = Stopwatch.StartNew()
+        Do
+            Application.DoEvents()
+            Threading.Thread.Sleep(5)
+            Dim busy = WIPE.theHeart_Processing.Length > 0 OrElse Array.Exists(WIPE.theHeart_QUEUE, Function(q) q.Length > 0)
+            If Not busy AndAlso (extraCondition Is Nothing OrElse extraCondition()) Then Exit Do
+        Loop While watch.ElapsedMilliseconds < 30000
+    End Sub
+
+    ''' <summary>Runs one of the window's own (private) routines or handlers.</summary>
+    Public Function CallForm(name As String, ParamArray args() As Object) As Object
+        Return GetType(WIPEform).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(ProgramForm, args)
+    End Function
+
+    Public Function FormControl(Of T As Control)(name As String) As T
+        Return CType(GetType(WIPEform).GetField("_" & name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(ProgramForm), T)
+    End Function
+
+    Public Function HomeFolder(relative As String) As String
+        Dim folder As String = Path.Combine(Environment.GetEnvironmentVariable("HOME"), relative)
+        Directory.CreateDirectory(folder)
+        Return folder
+    End Function
+End Module
