@@ -1,5 +1,7 @@
 Imports System.Reflection
 
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Shared by the tests: the test command points HOME, XDG_* and TMPDIR at a temporary folder,
 ''' so the program's folders below are the test's own. Each test starts from empty data.
@@ -81,8 +83,28 @@ Public Module TestSupport
         Return GetType(WIPEform).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(ProgramForm, args)
     End Function
 
-    Public Function FormControl(Of T As Control)(name As String) As T
-        Return CType(GetType(WIPEform).GetField("_" & name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(ProgramForm), T)
+    ''' <summary>A user's click: raises the control's Click or LinkClicked event as Windows Forms does.</summary>
+    Public Sub Click(target As Control)
+        If TypeOf target Is LinkLabel Then
+            GetType(LinkLabel).GetMethod("OnLinkClicked", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {New LinkLabelLinkClickedEventArgs(Nothing)})
+        Else
+            GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {EventArgs.Empty})
+        End If
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>What the stand-ins on PATH and the relaunches recorded so far; reading it empties it.</summary>
+    Public Function TakeStubLog() As String
+        Dim log As String = Environment.GetEnvironmentVariable("WIPE_STUB_LOG")
+        Dim watch = Stopwatch.StartNew()
+        Do Until File.Exists(log) OrElse watch.ElapsedMilliseconds > 3000
+            Threading.Thread.Sleep(20)
+        Loop
+        If Not File.Exists(log) Then Return ""
+        Threading.Thread.Sleep(50)
+        Dim text As String = File.ReadAllText(log)
+        File.Delete(log)
+        Return text
     End Function
 
     Public Function HomeFolder(relative As String) As String

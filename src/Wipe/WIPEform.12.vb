@@ -135,8 +135,7 @@ Partial Public Class WIPEform
             If logFail.Value.ToString.Length > 0 Then rowsWithIssues += 1
         Next
         Label12.Text = giveCoolNumber(False, GRAND_DELETE_BYTES)
-        LinkLabel1.Text = getTranslationApp("192") & ": " & rowsWithIssues
-        LinkLabel1.Visible = rowsWithIssues > 0
+        LinkLabel1.Text = rowsWithIssues.ToString
         update_forAllTheTimeLabels()
         If Not PS_DONTSHOWQUOTEOFTHEDAY Then quoteOfTheDay3.Text = get_Quote_OfTheDay()
         defragReminderLink.Visible = PS_REMINDDEFRAGMENT

@@ -659,7 +659,7 @@ Partial Public Class WIPEform
         ContentAddObject2_ALIST_DB(p1)
 
     End Sub
-    Private Sub LinkLabel11_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
+    Private Sub LinkLabel11_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabel11.LinkClicked
         UF.openURL(UF.getURL_forJump2WebViaBrowser("article-31"))
     End Sub
 

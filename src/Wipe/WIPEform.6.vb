@@ -411,7 +411,7 @@ Partial Public Class WIPEform
 
 
     'clearing checkboxes !
-    Private Sub LinkLabel14_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs)
+    Private Sub LinkLabel14_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles LinkLabel14.LinkClicked
 
         Dim ans As MsgBoxResult
 
