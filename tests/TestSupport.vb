@@ -61,21 +61,26 @@ Public Module TestSupport
         Return form
     End Function
 
+    ''' <summary>Stops the window's queue timer and closes it, as its Exit button does.</summary>
     Public Sub CloseProgram()
         WIPE.WIPE_cancelAllQueue()
+        If WIPE.theHeart IsNot Nothing Then CallForm("WIPE_TheHeart_STOP")
         ProgramForm.Close()
         Application.DoEvents()
     End Sub
 
-    ''' <summary>Pumps the window's messages, so its timers run, until nothing is queued or processing.</summary>
-    Public Sub WaitForQueue(Optional extraCondition As Func(Of Boolean) = Nothing)
+    ''' <summary>Pumps the window's messages, so its timers run, until the condition holds (30 seconds at most).</summary>
+    Public Sub WaitUntil(condition As Func(Of Boolean))
         Dim watch = Stopwatch.StartNew()
-        Do
+        Do Until condition() OrElse watch.ElapsedMilliseconds > 30000
             Application.DoEvents()
             Threading.Thread.Sleep(5)
-            Dim busy = WIPE.theHeart_Processing.Length > 0 OrElse Array.Exists(WIPE.theHeart_QUEUE, Function(q) q.Length > 0)
-            If Not busy AndAlso (extraCondition Is Nothing OrElse extraCondition()) Then Exit Do
-        Loop While watch.ElapsedMilliseconds < 30000
+        Loop
+    End Sub
+
+    ''' <summary>Waits until nothing is queued or processing, and the extra condition holds.</summary>
+    Public Sub WaitForQueue(Optional extraCondition As Func(Of Boolean) = Nothing)
+        WaitUntil(Function() WIPE.theHeart_Processing.Length = 0 AndAlso Not Array.Exists(WIPE.theHeart_QUEUE, Function(q) q.Length > 0) AndAlso (extraCondition Is Nothing OrElse extraCondition()))
     End Sub
 
     ''' <summary>Runs one of the window's own (private) routines or handlers.</summary>
