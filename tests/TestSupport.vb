@@ -98,6 +98,26 @@ Public Module TestSupport
         Application.DoEvents()
     End Sub
 
+    ''' <summary>Answers the program's message boxes as a user would, with the button given, while it lives.</summary>
+    Public Class MessageAnswerer
+        Implements IDisposable
+        Public Answered As Integer
+        Private ReadOnly answering As New Timer With {.Interval = 250, .Enabled = True}
+
+        Public Sub New(answer As DialogResult)
+            AddHandler answering.Tick, Sub()
+                                           For Each dialog In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal AndAlso f.Visible).ToArray()
+                                               dialog.DialogResult = answer
+                                               Answered += 1
+                                           Next
+                                       End Sub
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            answering.Dispose()
+        End Sub
+    End Class
+
     ''' <summary>What the stand-ins on PATH and the relaunches recorded so far; reading it empties it.</summary>
     Public Function TakeStubLog() As String
         Dim log As String = Environment.GetEnvironmentVariable("WIPE_STUB_LOG")
