@@ -190,6 +190,29 @@ Public Class CleaningTests
     End Sub
 
     <Fact>
+    Public Sub RunningApplicationIsClosedFirstOrItsRowWaits()
+        Dim sleeper As String = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "wipesleeper")
+        File.Copy("/bin/sleep", sleeper, True)
+        Dim running = Process.Start(sleeper, "300")
+        Try
+            Using answerNo As New MessageAnswerer(DialogResult.No)
+                Dim form = StartWithSample("CLOSE=wipesleeper", "FS|%HOME%\nothing-here|*.log|")
+                Assert.Equal(1, answerNo.Answered)
+                Assert.Equal(WIPE.CHKStatuses.Z_AppIsRunning, WIPE.dbCheckboxSTATUS("Sample-1"))
+                Assert.False(running.HasExited)
+                WIPE.PS_AUTOCLOSERUNNINGAPPS = True
+                Click(form.Button22)
+                WaitForQueue()
+                Assert.Equal(1, answerNo.Answered)
+            End Using
+            Assert.Equal(WIPE.CHKStatuses.A_DoneReady, WIPE.dbCheckboxSTATUS("Sample-1"))
+            Assert.True(running.HasExited)
+        Finally
+            If Not running.HasExited Then running.Kill()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ProfessionalRowIsNotCleanedWithoutTheLicence()
         Dim kept = WriteFile("pro-app/a.log", 5)
         Dim form = StartWithSample("Professional only", "FS|%HOME%\pro-app|*.log|")

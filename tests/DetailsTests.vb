@@ -11,7 +11,7 @@ Public Class DetailsTests
     ''' <summary>"Sample" has three rows, each on a log file of its own: 5, 3 and 2 bytes.</summary>
     Public Sub New()
         rowFiles = {5, 3, 2}.Select(Function(size, i) WriteLog("row" & (i + 1), size)).ToArray()
-        FreshStart("Sample" & vbLf & "DETECT=%HOME%" & vbLf & "FS|%HOME%\row1|*.log|" & vbLf & "FS|%HOME%\row2|*.log|" & vbLf & "FS|%HOME%\row3|*.log|",
+        FreshStart("Sample" & vbLf & "DETECT=%HOME%" & vbLf & "FS|%HOME%\row1|*.log|" & vbLf & "FS|%HOME%\row2|*.log|" & vbLf & "FS|%HOME%\row3|*.log|" & vbLf & "ASK=Really?" & vbLf & "Not selected by default" & vbLf & "FS|%HOME%\row4|*.log|",
                    "Other" & vbLf & "DETECT=%HOME%" & vbLf & "FS|%HOME%\other|*.log|")
         UF.prefsSave("Settings", "AlwaysStartInAdvancedMode", "Y")
     End Sub
@@ -37,7 +37,7 @@ Public Class DetailsTests
     Public Sub TileOpensTheDetailsWithOneRowPerCommandAndTheRowCounterShowsItsTracks()
         Dim form = OpenDetails()
         Assert.Equal("Sample", WIPE.appTitle_InAList)
-        Assert.Equal({1, 2, 3}, Enumerable.Range(1, 5).Where(Function(i) Row(form, i, "chk") IsNot Nothing))
+        Assert.Equal({1, 2, 3, 4}, Enumerable.Range(1, 5).Where(Function(i) Row(form, i, "chk") IsNot Nothing))
         Assert.Null(form.AList.Controls("Other-1,alist,chk"))
         Click(Row(form, 1, "garcounter"))
         Assert.True(form.Panel10_TRACKS.Visible)
@@ -63,6 +63,12 @@ Public Class DetailsTests
         Assert.Equal(WIPE.CHKStatuses.A_Waiting, WIPE.dbCheckboxSTATUS("Sample-2"))
         WaitForQueue()
         Assert.Equal(10L, CLng(WIPE.dbFilesBYTES("Sample")))
+        Using answerNo As New MessageAnswerer(DialogResult.No)
+            CType(Row(form, 4, "chk"), CheckBox).Checked = True
+            Assert.Equal(1, answerNo.Answered)
+        End Using
+        Assert.False(CType(Row(form, 4, "chk"), CheckBox).Checked)
+        Assert.False(WIPE.isCheckboxChecked("Sample-4"))
         Click(form.Button5)
         Assert.All({"Sample-1", "Sample-2", "Sample-3"}, Sub(uid) Assert.Equal("0", UF.prefsGet_String("Checkboxes", uid, "")))
         Assert.Equal(0L, CLng(WIPE.dbFilesBYTES("Sample")))

@@ -43,6 +43,20 @@ Public Class StartupTests
     End Sub
 
     <Fact>
+    Public Sub NewApplicationsAreReportedOnce()
+        FreshStart("Home" & vbLf & "DETECT=%HOME%" & vbLf & "FS|%HOME%|*.log|")
+        WIPE.WIPE_detectSupportedApps(Nothing)
+        WritePlugin("Later" & vbLf & "DETECT=%HOME%" & vbLf & "FS|%HOME%|*.txt|")
+        Using newApplicationMessage As New MessageAnswerer(DialogResult.OK)
+            WIPE.WIPE_detectSupportedApps(Nothing)
+            Assert.Equal(1, newApplicationMessage.Answered)
+            WIPE.WIPE_detectSupportedApps(Nothing)
+            Assert.Equal(1, newApplicationMessage.Answered)
+        End Using
+        Assert.Equal("<Home><Later>", UF.prefsGet_String("Settings", "FoundAppTitles", ""))
+    End Sub
+
+    <Fact>
     Public Sub HiddenApplicationIsNotLoaded()
         FreshStart("Home" & vbLf & "DETECT=%HOME%" & vbLf & "FS|%HOME%|*.log|",
                    "Hidden" & vbLf & "DETECT=%HOME%" & vbLf & "FS|%HOME%|*.txt|")

@@ -497,7 +497,7 @@ Partial Public Class WIPEform
             Exit Sub
         End If
 
-        Process.Start(path2autoExcludeDB)
+        openURL(path2autoExcludeDB)
 
     End Sub
 
