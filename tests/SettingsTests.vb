@@ -42,6 +42,7 @@ Public Class SettingsTests
         Assert.False(WIPE.PS_SHOWTOTALINSHORTFORMAT)
         Assert.Equal(21, WIPE.PS_DAYSTILLGRAY)
         Assert.Null(form.WList.Controls("bottomQOD"))
+        Assert.Equal("", form.quoteOfTheDay1.Text)
     End Sub
 
     <Fact>

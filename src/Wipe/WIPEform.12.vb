@@ -32,11 +32,9 @@ Partial Public Class WIPEform
         WIPE_loadALLdata(Label2)
         WList_Load()
         update_forAllTheTimeLabels()
-        If Not PS_DONTSHOWQUOTEOFTHEDAY Then
-            quoteOfTheDay1.Text = get_Quote_OfTheDay()
-            quoteOfTheDay2.Text = get_Quote_OfTheDay()
-            quoteOfTheDay3.Text = get_Quote_OfTheDay()
-        End If
+        For Each quoteLabel As Label In {quoteOfTheDay1, quoteOfTheDay2, quoteOfTheDay3}
+            quoteLabel.Text = If(PS_DONTSHOWQUOTEOFTHEDAY, "", get_Quote_OfTheDay())
+        Next
         WIPE_TheHeart_START()
         WIPE_all2queue(False)
         panelSHideAll()
@@ -86,19 +84,22 @@ Partial Public Class WIPEform
         Return theHeart_Processing.Length > 0 OrElse Array.Exists(theHeart_QUEUE, Function(q) q.Length > 0)
     End Function
 
+    ''' <summary>Stops the row in progress, cancels the queued ones and waits until nothing is processing.</summary>
+    Private Sub stopAndCancelQueue()
+        stopFLAG = True
+        WIPE_cancelAllQueue()
+        Do While theHeart_Processing.Length > 0
+            Application.DoEvents()
+        Loop
+        stopFLAG = False
+    End Sub
+
     ''' <summary>Waits for a running scan to end (20 seconds at most), then queues every checked row with delete.</summary>
     Private Sub checkIfQueueEmpty_Tick(sender As Object, e As EventArgs)
         If isQueueBusy() And passedWaiting.ElapsedMilliseconds < 20000 Then Exit Sub
         checkIfQueueEmpty.Enabled = False
         passedWaiting.Stop()
-        If isQueueBusy() Then
-            stopFLAG = True
-            WIPE_cancelAllQueue()
-            Do While theHeart_Processing.Length > 0
-                Application.DoEvents()
-            Loop
-            stopFLAG = False
-        End If
+        If isQueueBusy() Then stopAndCancelQueue()
         If PS_SYSTEMRESTORE Then
             Try
                 Dim restorePoint As New System.Management.ManagementClass("\\.\root\default", "SystemRestore", New System.Management.ObjectGetOptions())
@@ -137,7 +138,7 @@ Partial Public Class WIPEform
         Label12.Text = giveCoolNumber(False, GRAND_DELETE_BYTES)
         LinkLabel1.Text = rowsWithIssues.ToString
         update_forAllTheTimeLabels()
-        If Not PS_DONTSHOWQUOTEOFTHEDAY Then quoteOfTheDay3.Text = get_Quote_OfTheDay()
+        quoteOfTheDay3.Text = If(PS_DONTSHOWQUOTEOFTHEDAY, "", get_Quote_OfTheDay())
         defragReminderLink.Visible = PS_REMINDDEFRAGMENT
         Label24.Visible = CheckBox21.Checked Or CheckBox22.Checked
         panelSHideAll()
@@ -286,12 +287,7 @@ Partial Public Class WIPEform
 
     Private Sub Button22_Click(sender As Object, e As EventArgs) Handles Button22.Click
         Button22.Enabled = False
-        stopFLAG = True
-        WIPE_cancelAllQueue()
-        Do While theHeart_Processing.Length > 0
-            Application.DoEvents()
-        Loop
-        stopFLAG = False
+        stopAndCancelQueue()
         WIPE_all2queue(True)
         Button22.Enabled = True
     End Sub
