@@ -108,6 +108,29 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
+    Public Sub RowsUnusedForLongAreOfferedForDeselectionAndSelectedBackOnRequest()
+        Dim longAgo As Long = UF.GetUnixTimeNOW() - 100 * 86400L
+        File.WriteAllText(UF.Path_AppData & "\StatsDates.txt", "Alpha-" & UF.GetMD5string("FS|%HOME%\alpha|*.log|") & "|" & longAgo & vbLf)
+        Dim pressDeselect As New Timer With {.Interval = 250, .Enabled = True}
+        AddHandler pressDeselect.Tick, Sub()
+                                           For Each dialog In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Name = "app-title").ToArray()
+                                               CType(dialog.Controls("area-button2"), Button).PerformClick()
+                                           Next
+                                       End Sub
+        Dim form = OpenSettings()
+        pressDeselect.Dispose()
+        Assert.Equal("0", UF.prefsGet_String("Checkboxes", "Alpha-1", ""))
+        Assert.True(UF.prefsGet_Long("AutoDeselectedOn", "Alpha-1", 0) > 0)
+        Using selectedBackMessage As New MessageAnswerer(DialogResult.OK)
+            Click(form.LinkLabel10)
+            Assert.Equal(1, selectedBackMessage.Answered)
+        End Using
+        Assert.Equal("relaunch " & vbLf, TakeStubLog())
+        Assert.Equal("1", UF.prefsGet_String("Checkboxes", "Alpha-1", ""))
+        Assert.Equal(0L, UF.prefsGet_Long("AutoDeselectedOn", "Alpha-1", 0))
+    End Sub
+
+    <Fact>
     Public Sub HiddenApplicationIsShownAgainWhenUnhidden()
         UF.prefsSave("Settings", "HiddenAppsByUser", "|Alpha|")
         Dim form = OpenSettings()

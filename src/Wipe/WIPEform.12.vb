@@ -25,7 +25,6 @@ Partial Public Class WIPEform
     End Sub
 
     Private Sub WIPEform_Shown(sender As Object, e As EventArgs) Handles Me.Shown
-        startupTrackerSW.Start()
         Application.DoEvents()
         GI_statsLOAD()
         WIPE_detectSupportedApps(Label2)
