@@ -20,13 +20,6 @@ Public Class CleaningTests
         Assert.True(form.Panel9_DONE.Visible)
     End Sub
 
-    Private Function WriteFile(relative As String, size As Integer) As String
-        Dim fullPath As String = Path.Combine(Environment.GetEnvironmentVariable("HOME"), relative)
-        Directory.CreateDirectory(Path.GetDirectoryName(fullPath))
-        File.WriteAllBytes(fullPath, Enumerable.Repeat(CByte(65), size).ToArray())
-        Return fullPath
-    End Function
-
     <Fact>
     Public Sub FilesAreCountedThenDeletedByMaskDiveAndExclusionsAndTheDonePanelShowsTheFigures()
         Dim kept = {WriteFile("fs-app/notes.txt", 1), WriteFile("fs-app/sub/skipme.log", 2), WriteFile("fs-app/auto.log", 4)}

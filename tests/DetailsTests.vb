@@ -10,17 +10,11 @@ Public Class DetailsTests
 
     ''' <summary>"Sample" has three rows, each on a log file of its own: 5, 3 and 2 bytes.</summary>
     Public Sub New()
-        rowFiles = {5, 3, 2}.Select(Function(size, i) WriteLog("row" & (i + 1), size)).ToArray()
+        rowFiles = {5, 3, 2}.Select(Function(size, i) WriteFile("row" & (i + 1) & "/a.log", size)).ToArray()
         FreshStart("Sample" & vbLf & "DETECT=%HOME%" & vbLf & "FS|%HOME%\row1|*.log|" & vbLf & "FS|%HOME%\row2|*.log|" & vbLf & "FS|%HOME%\row3|*.log|" & vbLf & "ASK=Really?" & vbLf & "Not selected by default" & vbLf & "FS|%HOME%\row4|*.log|",
                    "Other" & vbLf & "DETECT=%HOME%" & vbLf & "FS|%HOME%\other|*.log|")
         UF.prefsSave("Settings", "AlwaysStartInAdvancedMode", "Y")
     End Sub
-
-    Private Function WriteLog(folder As String, size As Integer) As String
-        Dim file As String = Path.Combine(HomeFolder(folder), "a.log")
-        IO.File.WriteAllBytes(file, New Byte(size - 1) {})
-        Return file
-    End Function
 
     Private Function Row(form As WIPEform, number As Integer, role As String) As Control
         Return form.AList.Controls("Sample-" & number & ",alist," & role)
@@ -86,7 +80,7 @@ Public Class DetailsTests
     <Fact>
     Public Sub TileTrashDeletesTheApplicationsCheckedRowsOnly()
         UF.prefsSave("Checkboxes", "Sample-3", "0")
-        Dim otherFile = WriteLog("other", 4)
+        Dim otherFile = WriteFile("other/a.log", 4)
         Dim form = StartProgram()
         Click(form.WList.Controls("Sample,trash"))
         WaitForQueue()

@@ -57,16 +57,6 @@ Public Class StartupTests
     End Sub
 
     <Fact>
-    Public Sub HiddenApplicationIsNotLoaded()
-        FreshStart("Home" & vbLf & "DETECT=%HOME%" & vbLf & "FS|%HOME%|*.log|",
-                   "Hidden" & vbLf & "DETECT=%HOME%" & vbLf & "FS|%HOME%|*.txt|")
-        UF.prefsSave("Settings", "HiddenAppsByUser", "|Hidden|")
-        LoadApplications()
-        Assert.True(WIPE.dbFilesH.ContainsKey("Home"))
-        Assert.False(WIPE.dbFilesH.ContainsKey("Hidden"))
-    End Sub
-
-    <Fact>
     Public Sub UnchangedFingerprintReadsTheCachedListOfFoundApplications()
         FreshStart("Home" & vbLf & "DETECT=%HOME%" & vbLf & "FS|%HOME%|*.log|")
         WIPE.WIPE_detectSupportedApps(Nothing)

@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
@@ -130,6 +128,13 @@ Public Module TestSupport
         Dim text As String = File.ReadAllText(log)
         File.Delete(log)
         Return text
+    End Function
+
+    Public Function WriteFile(relative As String, size As Integer) As String
+        Dim fullPath As String = Path.Combine(Environment.GetEnvironmentVariable("HOME"), relative)
+        Directory.CreateDirectory(Path.GetDirectoryName(fullPath))
+        File.WriteAllBytes(fullPath, Enumerable.Repeat(CByte(65), size).ToArray())
+        Return fullPath
     End Function
 
     Public Function HomeFolder(relative As String) As String

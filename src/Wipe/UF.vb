@@ -1,7 +1,3 @@
-Imports System.IO
-Imports System.Security.Cryptography
-Imports System.Security.Principal
-
 Namespace Wipe
 ''' <summary>
 ''' The program's shared helpers: its folders, the settings (one Section.ini a section, key=value
@@ -14,7 +10,7 @@ Public Module UF
 
     Public ReadOnly Property Path_ProgramFiles_AppOnly As String
         Get
-            Return Path.GetDirectoryName(GetType(UF).Assembly.Location)
+            Return IO.Path.GetDirectoryName(GetType(UF).Assembly.Location)
         End Get
     End Property
 
@@ -26,7 +22,7 @@ Public Module UF
 
     Public ReadOnly Property Path_AppDataTemp As String
         Get
-            Return Path.GetTempPath().TrimEnd("\"c, "/"c) & "\" & perAppOnly.SoftwareTitle
+            Return IO.Path.GetTempPath().TrimEnd("\"c, "/"c) & "\" & perAppOnly.SoftwareTitle
         End Get
     End Property
 
@@ -37,16 +33,16 @@ Public Module UF
     ''' <summary>Stores key=value in the section's file; an empty value removes the key.</summary>
     Public Sub prefsSave(section As String, key As String, Optional value As String = "")
         Dim lines As New List(Of String)
-        If CheckFile(prefsFile(section)) Then lines.AddRange(File.ReadAllLines(prefsFile(section)))
+        If CheckFile(prefsFile(section)) Then lines.AddRange(IO.File.ReadAllLines(prefsFile(section)))
         lines.RemoveAll(Function(l) l.StartsWith(key & "="))
         If value.Length > 0 Then lines.Add(key & "=" & value)
-        Directory.CreateDirectory(Path_AppData & "\Settings")
-        File.WriteAllLines(prefsFile(section), lines)
+        IO.Directory.CreateDirectory(Path_AppData & "\Settings")
+        IO.File.WriteAllLines(prefsFile(section), lines)
     End Sub
 
     Public Function prefsGet_String(section As String, key As String, defaultValue As String) As String
         If Not CheckFile(prefsFile(section)) Then Return defaultValue
-        For Each line In File.ReadAllLines(prefsFile(section))
+        For Each line In IO.File.ReadAllLines(prefsFile(section))
             If line.StartsWith(key & "=") AndAlso line.Length > key.Length + 1 Then Return line.Substring(key.Length + 1)
         Next
         Return defaultValue
@@ -68,7 +64,7 @@ Public Module UF
     Public Function getTranslationApp(id As String) As String
         Dim languageFile As String = Path_ProgramFiles_AppOnly & "\Languages\English.txt"
         If CheckFile(languageFile) Then
-            For Each line In File.ReadAllLines(languageFile)
+            For Each line In IO.File.ReadAllLines(languageFile)
                 If line.StartsWith(id & "=") Then Return line.Substring(id.Length + 1)
             Next
         End If
@@ -76,15 +72,15 @@ Public Module UF
     End Function
 
     Public Function CheckFile(path2 As String) As Boolean
-        Return File.Exists(path2)
+        Return IO.File.Exists(path2)
     End Function
 
     Public Function CheckFolder(path2 As String) As Boolean
-        Return Directory.Exists(path2)
+        Return IO.Directory.Exists(path2)
     End Function
 
     Public Sub KillFileIfExists(path2 As String)
-        If CheckFile(path2) Then File.Delete(path2)
+        If CheckFile(path2) Then IO.File.Delete(path2)
     End Sub
 
     Public Function GetUnixTimeNOW() As Long
@@ -92,13 +88,13 @@ Public Module UF
     End Function
 
     Public Function GetMD5string(text As String) As String
-        Using md5 As MD5 = MD5.Create()
+        Using md5 As Security.Cryptography.MD5 = Security.Cryptography.MD5.Create()
             Return BitConverter.ToString(md5.ComputeHash(System.Text.Encoding.UTF8.GetBytes(text))).Replace("-", "").ToLower
         End Using
     End Function
 
     Public Function IsRunningAsAdministrator() As Boolean
-        Return New WindowsPrincipal(WindowsIdentity.GetCurrent()).IsInRole(WindowsBuiltInRole.Administrator)
+        Return New Security.Principal.WindowsPrincipal(Security.Principal.WindowsIdentity.GetCurrent()).IsInRole(Security.Principal.WindowsBuiltInRole.Administrator)
     End Function
 
     Public Function GetProgramFileVersion(path2 As String) As String
@@ -117,7 +113,7 @@ Public Module UF
 
     ''' <summary>Reads an image into memory, so the file stays free to be replaced or deleted.</summary>
     Public Function GetImageFromFile_WithoutLocking(path2 As String) As Image
-        Using stream As New MemoryStream(File.ReadAllBytes(path2))
+        Using stream As New IO.MemoryStream(IO.File.ReadAllBytes(path2))
             Return New Bitmap(Image.FromStream(stream))
         End Using
     End Function

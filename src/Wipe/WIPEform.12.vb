@@ -116,10 +116,7 @@ Partial Public Class WIPEform
         panelSHideAll()
         panelSShow(Panel8_DELETING, Me, True, False)
         For Each appLine As String In dbFilesA
-            Dim appTitle As String = appLine.Split("|")(1)
-            For i = 1 To CInt(appLine.Split("|")(3))
-                If isCheckboxChecked(appTitle & "-" & i) Then WIPE_addCheckbox2Queue(True, appTitle, i, False)
-            Next
+            queueCheckedRowsOfApp(appLine.Split("|")(1), True)
         Next
         checkDeletionCompletedTimer.Interval = 200
         checkDeletionCompletedTimer.Enabled = True
@@ -165,9 +162,9 @@ Partial Public Class WIPEform
         Try
             Dim length As Long = New IO.FileInfo(path2).Length
             Dim randomBytes As New Random()
+            Dim buffer(CInt(Math.Min(length, 65536)) - 1) As Byte
             Using stream As New IO.FileStream(path2, IO.FileMode.Open, IO.FileAccess.Write)
                 For pass = 1 To Math.Max(PS_PASSES, 1)
-                    Dim buffer(CInt(Math.Min(length, 65536)) - 1) As Byte
                     stream.Position = 0
                     Do While stream.Position < length
                         Dim count As Integer = CInt(Math.Min(buffer.Length, length - stream.Position))
@@ -220,9 +217,14 @@ Partial Public Class WIPEform
         panelSShow(Panel2_ADVANCED_MODE, Me, True, False)
     End Sub
 
-    Private Sub Button9_Click(sender As Object, e As EventArgs) Handles Button9.Click, Button3.Click
+    Private Sub Button9_Click(sender As Object, e As EventArgs) Handles Button9.Click
         panelSHideAll()
-        If sender Is Button3 Then panelSShow(Panel2_ADVANCED_MODE, Me, True, False) Else panelSShow(Panel6_SIMPLE_MODE, Me, True, False)
+        panelSShow(Panel6_SIMPLE_MODE, Me, True, False)
+    End Sub
+
+    ''' <summary>Back from the details, which open from the tiles of the advanced panel.</summary>
+    Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
+        Button7_Click(sender, e)
     End Sub
 
     Private Sub Button8_Click(sender As Object, e As EventArgs) Handles Button8.Click
