@@ -75,6 +75,23 @@ Public Class StartupTests
     End Sub
 
     <Fact>
+    Public Sub TileImagesAreCachedInTheirFolderOnlyAndTheResetLinkEmptiesIt()
+        FreshStart("Home" & vbLf & "DETECT=%HOME%" & vbLf & "FS|%HOME%\nothing-here|*.log|")
+        Dim form = StartProgram()
+        Dim cached = Directory.GetFiles(WIPE.path2cachedImages)
+        Assert.Contains(cached, Function(f) f.EndsWith("x70x70-Home.crypto.png"))
+        Assert.All(cached, Sub(f) Drawing.Image.FromStream(New MemoryStream(File.ReadAllBytes(f))).Dispose())
+        ' GDI+ given a backslash path writes one file named "tmp\Wipe\CachedImages\..." beside the temporary folder.
+        Assert.Empty(Directory.GetFiles(Path.GetDirectoryName(Path.GetTempPath().TrimEnd("/"c)), "*CachedImages*"))
+        TakeStubLog()
+        Using resetDone As New MessageAnswerer(DialogResult.OK)
+            Click(form.LinkLabel5)
+        End Using
+        Assert.Empty(Directory.GetFiles(WIPE.path2cachedImages))
+        Assert.Equal("relaunch " & vbLf, TakeStubLog())
+    End Sub
+
+    <Fact>
     Public Sub HelpLinksOpenTheirArticleInTheBrowser()
         FreshStart("Home" & vbLf & "DETECT=%HOME%" & vbLf & "FS|%HOME%\nothing-here|*.log|")
         Dim form = StartProgram()

@@ -637,7 +637,9 @@ Partial Module WIPE
             If PS_GRAYSCALEICONS Then sho_img = convert2grayscale(sho_img)
             ' The cache folder must already exist, because Save does not create it; any error here
             ' goes to the caller.
-            sho_img.Save(path2cachedImages + "\" + sho_cacheImg)
+            Using cachedFile As New FileStream(path2cachedImages + "\" + sho_cacheImg, FileMode.Create)
+                sho_img.Save(cachedFile, Imaging.ImageFormat.Png)
+            End Using
 
 
             Return sho_img 'return resized image (size that requested) with convert 2 gray if needed

@@ -27,6 +27,7 @@ Partial Public Class WIPEform
     Private Sub WIPEform_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         Application.DoEvents()
         GI_statsLOAD()
+        update_forAllTheTimeLabels()
         WIPE_detectSupportedApps(Label2)
         WIPE_loadALLdata(Label2)
         WList_Load()

@@ -326,7 +326,9 @@ Partial Public Class WIPEform
                 result = reSizeImage(result, sizeX, sizeY)
                 If PS_GRAYSCALEICONS Then result = convert2grayscale(result)
                 ' Saved after resizing and graying, so a cache hit needs no further processing.
-                result.Save(path2cachedImages & "\" & hashForCachedIMG)
+                Using cachedFile As New FileStream(path2cachedImages & "\" & hashForCachedIMG, FileMode.Create)
+                    result.Save(cachedFile, Imaging.ImageFormat.Png)
+                End Using
 
                 Return result
             End If
