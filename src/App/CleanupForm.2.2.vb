@@ -77,8 +77,8 @@ Partial Public Class CleanupForm
 
     Private Sub OnClearTempClicked(ca As Object, cb As LinkLabelLinkClickedEventArgs)
         Try
-            ' There is no existence check here, so a missing folder raises and is logged, yet the
-            ' message and restart still follow. Only top-level matches are deleted, and the first
+            ' There is no existence check here, so a missing folder raises and is logged, and the
+            ' message and restart are skipped. Only top-level matches are deleted, and the first
             ' failed delete skips the rest.
             Dim cc As DirectoryInfo = New DirectoryInfo(_footerText)
             For Each cd As FileInfo In cc.GetFiles(StringTable.GetString741(), SearchOption.TopDirectoryOnly)
@@ -86,6 +86,7 @@ Partial Public Class CleanupForm
             Next
         Catch ce As Exception
             Helpers.LogError(StringTable.GetString742(), ce.Message)
+            Return
         End Try
         MsgBox(StringTable.GetString743(), MsgBoxStyle.Information, AppInfo.Title)
         Try
@@ -110,6 +111,7 @@ Partial Public Class CleanupForm
             Helpers.WriteSetting(StringTable.GetString73(), StringTable.GetString551(), StringTable.GetBlankText())
         Catch ce As Exception
             Helpers.LogError(StringTable.GetString744(), ce.Message)
+            Return
         End Try
         MsgBox(StringTable.GetString743(), MsgBoxStyle.Information, AppInfo.Title)
         Try
@@ -460,7 +462,9 @@ Partial Public Class CleanupForm
                 Application.DoEvents()
                 Try
                     ' A failure here is only logged, and the restore attempt still follows.
-                    My.Computer.Registry.LocalMachine.OpenSubKey(StringTable.GetString775(), True).SetValue(StringTable.GetString776(), 0, RegistryValueKind.DWord)
+                    Using cr As RegistryKey = My.Computer.Registry.LocalMachine.OpenSubKey(StringTable.GetString775(), True)
+                        cr.SetValue(StringTable.GetString776(), 0, RegistryValueKind.DWord)
+                    End Using
                 Catch cc As Exception
                     Helpers.LogError(StringTable.GetString777(), cc.Message)
                 End Try
@@ -587,7 +591,7 @@ Partial Public Class CleanupForm
             cf.CreateNoWindow = False
             cf.WindowStyle = ProcessWindowStyle.Hidden
             Try
-                Dim cg As Process = Process.Start(cf)
+                Dim cg As Process = New Process() With {.StartInfo = cf}
                 cg.Start()
             Catch ch As Exception
                 Helpers.LogError(StringTable.GetString789(), ch.Message)

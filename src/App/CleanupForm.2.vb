@@ -34,13 +34,13 @@ Partial Public Class CleanupForm
 
     Private Declare Unicode Function SetWindowTheme Lib "uxtheme.dll" (ByVal hWnd As IntPtr, ByVal subAppName As String, ByVal subIdList As String) As Integer
 
-    Public Declare Auto Function SHQueryRecycleBinA Lib "shell32" (ByRef rootPath As String, ByRef info As RecycleBinInfo) As Long
+    Public Declare Ansi Function SHQueryRecycleBinA Lib "shell32" (ByVal rootPath As String, ByRef info As RecycleBinInfo) As Integer
 
-    Public Declare Auto Function SHQueryRecycleBinA Lib "shell32" (ByRef rootPath As String, ByRef status As RecycleBinStatus) As Long
+    Public Declare Ansi Function SHQueryRecycleBinA Lib "shell32" (ByVal rootPath As String, ByRef status As RecycleBinStatus) As Integer
 
-    Public Declare Auto Function SHEmptyRecycleBinA Lib "shell32" (ByVal hWnd As Integer, ByRef rootPath As String, ByVal flags As Integer) As Long
+    Public Declare Ansi Function SHEmptyRecycleBinA Lib "shell32" (ByVal hWnd As IntPtr, ByVal rootPath As String, ByVal flags As Integer) As Integer
 
-    Private Declare Function FlushFileBuffers Lib "kernel32" (ByVal fileHandle As Long) As Long
+    Private Declare Function FlushFileBuffers Lib "kernel32" (ByVal fileHandle As IntPtr) As Integer
 
     Private Sub BuildItemControls(ByVal groupName As String)
 

@@ -492,6 +492,7 @@ Partial Public Class CleanupForm
             For Each skeyname In subkey.GetSubKeyNames
                 C_userregistry &= skeyname
             Next
+            subkey.Close()
 
         Catch subkexcep1 As Exception
             Helpers.LogError(StringTable.GetString810(), subkexcep1.Message)
@@ -508,6 +509,7 @@ Partial Public Class CleanupForm
             For Each skeyname2 In subkey2.GetSubKeyNames
                 C_machineregistry &= skeyname2
             Next
+            subkey2.Close()
 
         Catch subkexcep2 As Exception
             Helpers.LogError(StringTable.GetString812(), subkexcep2.Message)
@@ -636,6 +638,7 @@ Partial Public Class CleanupForm
             End If
 
 
+            If elementarray.Length = 0 Then Continue For
             ' The first line of each definition is its group name and the key for every table.
             Dim Itemname As String = elementarray(0)
             'group name

@@ -112,6 +112,7 @@ Partial Public Class CleanupForm : Inherits System.Windows.Forms.Form
             Next
         Catch ex As Exception
             AppHelpers.LogError(StringTable.CachedString743, ex.Message)
+            Exit Sub
         End Try
 
         MsgBox(StringTable.CachedString744, MsgBoxStyle.Information, AppInfo.Title)
@@ -140,6 +141,7 @@ Partial Public Class CleanupForm : Inherits System.Windows.Forms.Form
             AppHelpers.WriteSetting(StringTable.Literal73, StringTable.CachedString552, StringTable.Literal0)
         Catch ex As Exception
             AppHelpers.LogError(StringTable.CachedString745, ex.Message)
+            Exit Sub
         End Try
 
         MsgBox(StringTable.CachedString744, MsgBoxStyle.Information, AppInfo.Title)
@@ -528,8 +530,9 @@ SuchZeile:
                 Try
                     ' OpenSubKey returns Nothing for a missing key, so SetValue then throws. The
                     ' Catch logs it and the next step still runs.
-                    Dim kPath As RegistryKey = Global.App.B.AppFileSystemHost.Registry.LocalMachine.OpenSubKey(StringTable.CachedText776, True)
-                    kPath.SetValue(StringTable.CachedText777, 0, RegistryValueKind.DWord)
+                    Using kPath As RegistryKey = Global.App.B.AppFileSystemHost.Registry.LocalMachine.OpenSubKey(StringTable.CachedText776, True)
+                        kPath.SetValue(StringTable.CachedText777, 0, RegistryValueKind.DWord)
+                    End Using
                 Catch ex As Exception
                     AppHelpers.LogError(StringTable.CachedText778, ex.Message)
                 End Try

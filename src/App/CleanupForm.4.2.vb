@@ -15,12 +15,12 @@ Partial Public Class CleanupForm
     Private Shared Function SetWindowTheme(p0 As IntPtr, p1 As String, p2 As String) As Integer
     End Function
 
-    Public Declare Auto Function SHQueryRecycleBinA Lib "shell32" (ByVal p0 As String, ByRef p1 As RecycleBinInfo) As Long
-    Public Declare Auto Function SHQueryRecycleBinA Lib "shell32" (ByVal p0 As String, ByRef p1 As RecycleBinStatus) As Long
+    Public Declare Ansi Function SHQueryRecycleBinA Lib "shell32" (ByVal p0 As String, ByRef p1 As RecycleBinInfo) As Integer
+    Public Declare Ansi Function SHQueryRecycleBinA Lib "shell32" (ByVal p0 As String, ByRef p1 As RecycleBinStatus) As Integer
 
-    Public Declare Auto Function SHEmptyRecycleBinA Lib "shell32" (ByVal p0 As Integer, ByVal p1 As String, ByVal p2 As Integer) As Long
+    Public Declare Ansi Function SHEmptyRecycleBinA Lib "shell32" (ByVal p0 As IntPtr, ByVal p1 As String, ByVal p2 As Integer) As Integer
 
-    Private Declare Function FlushFileBuffers Lib "kernel32" (ByVal p0 As Long) As Long
+    Private Declare Function FlushFileBuffers Lib "kernel32" (ByVal p0 As IntPtr) As Integer
 
     ''' <summary>
     ''' Each checked item's Tag is saved as excluded, along with the current date. The form closes
@@ -467,7 +467,7 @@ Partial Public Class CleanupForm
             If cd.Contains(StringTable.GetString926()) Or cd.Contains(StringTable.UnexpandedMarkerAlt()) Then
 
             Else
-                cc = cd & StringTable.ListSeparator()
+                cc = cc & cd & StringTable.ListSeparator()
             End If
         End If
 

@@ -26,11 +26,11 @@ Partial Public Class CleanupForm
     ''' Both overloads bind the same shell32 entry point, so either structure layout can be passed
     ''' to it.
     ''' </summary>
-    Public Declare Auto Function SHQueryRecycleBinA Lib "shell32" (ByVal pszRootPath As String, ByRef pSHQueryRBInfo As RecycleBinInfo) As Long
+    Public Declare Ansi Function SHQueryRecycleBinA Lib "shell32" (ByVal pszRootPath As String, ByRef pSHQueryRBInfo As RecycleBinInfo) As Integer
 
-    Public Declare Auto Function SHQueryRecycleBinA Lib "shell32" (ByVal pszRootPath As String, ByRef pSHQueryRBInfo As RecycleBinStatus) As Long
+    Public Declare Ansi Function SHQueryRecycleBinA Lib "shell32" (ByVal pszRootPath As String, ByRef pSHQueryRBInfo As RecycleBinStatus) As Integer
 
-    Public Declare Auto Function SHEmptyRecycleBinA Lib "shell32" (ByVal hwnd As Integer, ByVal pszRootPath As String, ByVal dwFlags As Integer) As Long
+    Public Declare Ansi Function SHEmptyRecycleBinA Lib "shell32" (ByVal hwnd As IntPtr, ByVal pszRootPath As String, ByVal dwFlags As Integer) As Integer
 
     ''' <summary>
     ''' For each checked item, writes two settings under the item's Tag as key. The value written to
@@ -477,7 +477,7 @@ Partial Public Class CleanupForm
             Result = value.Replace(StringTable.CachedText927(), System.Environment.ExpandEnvironmentVariables(StringTable.CachedText928()))
             If Result.Contains(StringTable.CachedText927()) = True Or Result.Contains(StringTable.CachedString558()) = True Then
             Else
-                Drive = Result + StringTable.CachedString589()
+                Drive = Drive + Result + StringTable.CachedString589()
             End If
         End If
 

@@ -738,9 +738,9 @@ Namespace App
 
                             AccumulateTotals(itemKey, False, 0, StringTable.GetString1002() & location.Root.ToString + StringTable.GetString847() & location.SubKeyPath & StringTable.GetString603(), StringTable.GetFirstString())
                         Catch ex As Exception
-                            ' On failure the estimate is subtracted and the message becomes a
-                            ' note, which makes EvaluateItem mark the item Failed.
-                            If _animateTransitions Then
+                            ' On failure the estimate, if it was added above, is subtracted and the
+                            ' message becomes a note, which makes EvaluateItem mark the item Failed.
+                            If _animateTransitions And exclusions.Count() = 0 And valueFilters.Count() = 0 Then
                                 AccumulateTotals(itemKey, False, sizeEstimate * -1, StringTable.GetFirstString(), StringTable.GetString1003() & location.Root.ToString + StringTable.GetString847() & location.SubKeyPath & StringTable.GetString1004() & ex.Message & StringTable.GetString603())
                             Else
                                 AccumulateTotals(itemKey, False, 0, StringTable.GetFirstString(), StringTable.GetString1003() & location.Root.ToString + StringTable.GetString847() & location.SubKeyPath & StringTable.GetString1004() & ex.Message & StringTable.GetString603())
@@ -750,6 +750,7 @@ Namespace App
                     End If
 
                 End If
+                key.Close()
             End If
         End Sub
 

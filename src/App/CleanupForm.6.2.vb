@@ -20,33 +20,33 @@ Partial Public Class CleanupForm
   ) As Integer
     End Function
 
-    <DllImport("shell32", EntryPoint:="SHQueryRecycleBinA", CharSet:=CharSet.Auto, SetLastError:=True)>
+    <DllImport("shell32", EntryPoint:="SHQueryRecycleBinA", CharSet:=CharSet.Ansi, SetLastError:=True)>
     Public Shared Function SHQueryRecycleBinA(
-        <MarshalAs(UnmanagedType.VBByRefStr)>
-        ByRef lpszRootPath As String,
+        <MarshalAs(UnmanagedType.LPStr)>
+        ByVal lpszRootPath As String,
         ByRef pSHQueryRBinfo As RecycleBinInfo
-    ) As Long
+    ) As Integer
     End Function
 
-    <DllImport("shell32", EntryPoint:="SHQueryRecycleBinA", CharSet:=CharSet.Auto, SetLastError:=True)>
+    <DllImport("shell32", EntryPoint:="SHQueryRecycleBinA", CharSet:=CharSet.Ansi, SetLastError:=True)>
     Public Shared Function SHQueryRecycleBinA(
-        <MarshalAs(UnmanagedType.VBByRefStr)>
-        ByRef lpszRootPath As String,
+        <MarshalAs(UnmanagedType.LPStr)>
+        ByVal lpszRootPath As String,
         ByRef pSHQueryRBinfo As RecycleBinStatus
-    ) As Long
+    ) As Integer
     End Function
 
-    <DllImport("shell32", EntryPoint:="SHEmptyRecycleBinA", CharSet:=CharSet.Auto, SetLastError:=True)>
+    <DllImport("shell32", EntryPoint:="SHEmptyRecycleBinA", CharSet:=CharSet.Ansi, SetLastError:=True)>
     Public Shared Function SHEmptyRecycleBinA(
-        ByVal hWnd As Integer,
-        <MarshalAs(UnmanagedType.VBByRefStr)>
-        ByRef pszRootPath As String,
+        ByVal hWnd As IntPtr,
+        <MarshalAs(UnmanagedType.LPStr)>
+        ByVal pszRootPath As String,
         ByVal dwFlags As Integer
-    ) As Long
+    ) As Integer
     End Function
 
     <DllImport("kernel32", EntryPoint:="FlushFileBuffers", ExactSpelling:=True, CharSet:=CharSet.Ansi, SetLastError:=True)>
-    Private Shared Function FlushFileBuffers(ByVal hFile As Long) As Long
+    Private Shared Function FlushFileBuffers(ByVal hFile As IntPtr) As Integer
     End Function
 
 #End Region
@@ -155,7 +155,7 @@ Partial Public Class CleanupForm
                 ' A read error is logged but does not skip the value. It is still listed below
                 ' and, when deleting, still removed, with whatever size was counted before the
                 ' error.
-                Call AccumulateTotals(category, False, 0, StringTable.GetBlankText, StringTable.GetString1006 & location.Root.ToString & StringTable.GetString847 & location.SubKeyPath & StringTable.GetString847 & location.Name & StringTable.GetString1004 & ex.Message & StringTable.GetLineEnd)
+                Call AccumulateTotals(category, False, 0, StringTable.GetBlankText, StringTable.GetString1006 & location.Root.ToString & StringTable.GetString847 & location.SubKeyPath & StringTable.GetString847 & valueName & StringTable.GetString1004 & ex.Message & StringTable.GetLineEnd)
             End Try
             entry.Root = location.Root
             entry.SubKeyPath = location.SubKeyPath
@@ -174,6 +174,7 @@ Partial Public Class CleanupForm
                 End Try
             End If
         Next
+        key.Close()
     End Sub
 
     ''' <summary>
@@ -306,10 +307,10 @@ Partial Public Class CleanupForm
                         folderInfo.Delete()
                         Call AccumulateTotals(category, False, 0, StringTable.GetString1002 & target.Path & StringTable.GetLineEnd, StringTable.GetBlankText)
                     Catch ex As System.Exception
-                        If _animateTransitions = True Then
+                        If _animateTransitions = True And exclusions.Count = 0 Then
                             ' This takes back the path length added when the folder was listed.
-                            ' That length was only added with _animateTransitions, so the same
-                            ' flag guards this subtraction.
+                            ' That length was only added with _animateTransitions and no
+                            ' exclusions, so the same conditions guard this subtraction.
                             Call AccumulateTotals(category, False, target.Path.Length * -1, StringTable.GetBlankText, StringTable.GetString1003 & target.Path & StringTable.GetString1004 & ex.Message & StringTable.GetLineEnd)
                         Else
                             Call AccumulateTotals(category, False, 0, StringTable.GetBlankText, StringTable.GetString1003 & target.Path & StringTable.GetString1004 & ex.Message & StringTable.GetLineEnd)
@@ -438,9 +439,11 @@ Partial Public Class CleanupForm
             Exit Sub
         End Try
         Try
-            ' If the query fails, this database ends here without an error line.
+            ' If the query fails, a read error line is written and this database ends here.
             reader = command.ExecuteReader()
         Catch ex As System.Exception
+            Call AccumulateTotals(category, False, 0, StringTable.GetBlankText, StringTable.GetString1023 & ex.Message & StringTable.GetLineEnd)
+            connection.Close()
             Exit Sub
         End Try
         Dim lastField As Integer
@@ -473,6 +476,7 @@ Partial Public Class CleanupForm
         Catch ex As System.Exception
             Call AccumulateTotals(category, False, 0, StringTable.GetBlankText, StringTable.GetString1023 & ex.Message & StringTable.GetLineEnd)
         End Try
+        reader.Close()
         ' The delete runs even when reading stopped partway through, so it can remove rows that
         ' were never listed.
         If deleteItems = True Then

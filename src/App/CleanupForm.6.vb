@@ -16,16 +16,16 @@ Partial Public Class CleanupForm
     <DllImport("uxtheme.dll", EntryPoint:="SetWindowTheme", ExactSpelling:=True, CharSet:=CharSet.Unicode)>
     Private Shared Function SetWindowTheme(ByVal hWnd As IntPtr, ByVal subAppName As String, ByVal subIdList As String) As Integer
     End Function
-    Public Declare Auto Function SHQueryRecycleBinA Lib "shell32" _
+    Public Declare Ansi Function SHQueryRecycleBinA Lib "shell32" _
         Alias "SHQueryRecycleBinA" _
-        (ByVal sRootPath As String, ByRef info As RecycleBinInfo) As Long
-    Public Declare Auto Function SHQueryRecycleBinA Lib "shell32" _
+        (ByVal sRootPath As String, ByRef info As RecycleBinInfo) As Integer
+    Public Declare Ansi Function SHQueryRecycleBinA Lib "shell32" _
           Alias "SHQueryRecycleBinA" _
-      (ByVal sRootPath As String, ByRef status As RecycleBinStatus) As Long
-    Public Declare Auto Function SHEmptyRecycleBinA Lib "shell32" _
+      (ByVal sRootPath As String, ByRef status As RecycleBinStatus) As Integer
+    Public Declare Ansi Function SHEmptyRecycleBinA Lib "shell32" _
       Alias "SHEmptyRecycleBinA" _
-    (ByVal hWnd As Integer, ByVal sRootPath As String, ByVal flags As Integer) As Long
-    Private Declare Function FlushFileBuffers Lib "kernel32" (ByVal hFile As Long) As Long
+    (ByVal hWnd As IntPtr, ByVal sRootPath As String, ByVal flags As Integer) As Integer
+    Private Declare Function FlushFileBuffers Lib "kernel32" (ByVal hFile As IntPtr) As Integer
 
     Private Sub CleanRegistryKey(ByVal deleteMode As Boolean, ByVal setName As String, ByVal location As RegistryLocation,
                   ByVal includeFilters() As String, ByVal options As String, ByVal excludeFilters() As String,
@@ -92,7 +92,7 @@ Partial Public Class CleanupForm
                             location.Root.DeleteSubKey(location.SubKey)
                             RecordSizeAndRefresh(setName, False, 0, StringTable.CachedText1003() & location.Root.ToString & StringTable.CachedText848() & location.SubKey & StringTable.CachedString604(), StringTable.Literal0())
                         Catch ex As Exception
-                            If _keepSelection Then
+                            If _keepSelection And excludeFilters.Count = 0 And includeFilters.Count = 0 Then
                                 RecordSizeAndRefresh(setName, False, entrySize * -1, StringTable.Literal0(), StringTable.CachedText1004() & location.Root.ToString & StringTable.CachedText848() & location.SubKey & StringTable.CachedText1005() & ex.Message & StringTable.CachedString604())
                             Else
                                 RecordSizeAndRefresh(setName, False, 0, StringTable.Literal0(), StringTable.CachedText1004() & location.Root.ToString & StringTable.CachedText848() & location.SubKey & StringTable.CachedText1005() & ex.Message & StringTable.CachedString604())
@@ -101,6 +101,7 @@ Partial Public Class CleanupForm
                     End If
                 End If
             End If
+            key.Close()
         End If
     End Sub
 
@@ -184,7 +185,7 @@ Partial Public Class CleanupForm
                 Catch ex As Exception
                     ' A read failure is reported, but the value is still listed below with
                     ' whatever size was gathered. In delete mode it is still deleted.
-                    RecordSizeAndRefresh(setName, False, 0, StringTable.Literal0(), StringTable.CachedText1007() & location.Root.ToString & StringTable.CachedText848() & location.SubKey & StringTable.CachedText848() & location.ValueName & StringTable.CachedText1005() & ex.Message & StringTable.CachedString604())
+                    RecordSizeAndRefresh(setName, False, 0, StringTable.Literal0(), StringTable.CachedText1007() & location.Root.ToString & StringTable.CachedText848() & location.SubKey & StringTable.CachedText848() & valueName & StringTable.CachedText1005() & ex.Message & StringTable.CachedString604())
                 End Try
                 Dim entry As New RegistryLocation
                 entry.Root = location.Root
@@ -203,6 +204,7 @@ Partial Public Class CleanupForm
                 End If
             End If
         Next
+        key.Close()
     End Sub
 
     Private Sub CleanDirectoryTargets(ByVal deleteMode As Boolean, ByVal setName As String, ByVal entry As String, ByVal excludeFilters() As String)
@@ -335,7 +337,7 @@ Partial Public Class CleanupForm
                             info.Delete()
                             RecordSizeAndRefresh(setName, False, 0, StringTable.CachedText1003() & target.FolderPath & StringTable.CachedString604(), StringTable.Literal0())
                         Catch ex As Exception
-                            If _keepSelection Then
+                            If _keepSelection And excludeFilters.Count = 0 Then
                                 RecordSizeAndRefresh(setName, False, target.FolderPath.Length * -1, StringTable.Literal0(), StringTable.CachedText1004() & target.FolderPath & StringTable.CachedText1005() & ex.Message & StringTable.CachedString604())
                             Else
                                 RecordSizeAndRefresh(setName, False, 0, StringTable.Literal0(), StringTable.CachedText1004() & target.FolderPath & StringTable.CachedText1005() & ex.Message & StringTable.CachedString604())
@@ -469,6 +471,8 @@ Partial Public Class CleanupForm
         Try
             reader = selectCommand.ExecuteReader()
         Catch ex As Exception
+            RecordSizeAndRefresh(setName, False, 0, StringTable.Literal0(), StringTable.CachedText1024() & ex.Message & StringTable.CachedString604())
+            connection.Close()
             Return
         End Try
         Try
@@ -494,6 +498,7 @@ Partial Public Class CleanupForm
         Catch ex As Exception
             RecordSizeAndRefresh(setName, False, 0, StringTable.Literal0(), StringTable.CachedText1024() & ex.Message & StringTable.CachedString604())
         End Try
+        reader.Close()
         If deleteMode Then
             Try
                 Dim deleteCommand As SQLiteCommand

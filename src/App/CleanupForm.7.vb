@@ -19,10 +19,10 @@ Partial Public Class CleanupForm
     ''' These two overloads differ only in the structure passed. The argument type chosen at the
     ''' call site decides which layout the shell fills in.
     ''' </summary>
-    Public Declare Auto Function SHQueryRecycleBinA Lib "shell32" (ByRef pszRootPath As String, ByRef pSHQueryRBInfo As RecycleBinInfo) As Long
-    Public Declare Auto Function SHQueryRecycleBinA Lib "shell32" (ByRef pszRootPath As String, ByRef pSHQueryRBInfo As RecycleBinStatus) As Long
-    Public Declare Auto Function SHEmptyRecycleBinA Lib "shell32" (ByVal hWnd As Integer, ByRef pszRootPath As String, ByVal dwFlags As Integer) As Long
-    Private Declare Function FlushFileBuffers Lib "kernel32" (ByVal hFile As Long) As Long
+    Public Declare Ansi Function SHQueryRecycleBinA Lib "shell32" (ByVal pszRootPath As String, ByRef pSHQueryRBInfo As RecycleBinInfo) As Integer
+    Public Declare Ansi Function SHQueryRecycleBinA Lib "shell32" (ByVal pszRootPath As String, ByRef pSHQueryRBInfo As RecycleBinStatus) As Integer
+    Public Declare Ansi Function SHEmptyRecycleBinA Lib "shell32" (ByVal hWnd As IntPtr, ByVal pszRootPath As String, ByVal dwFlags As Integer) As Integer
+    Private Declare Function FlushFileBuffers Lib "kernel32" (ByVal hFile As IntPtr) As Integer
 
     Private ScanDirectory As String = Helpers.afk & Text.StringTable.aM()
     Private _footerText As String = Helpers.afj & Text.StringTable.am()
