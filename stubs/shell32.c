@@ -20,8 +20,8 @@
 #include <sys/stat.h>
 #include <unistd.h>
 
-#define E_FAIL 0x80004005LL
-#define E_INVALIDARG 0x80070057LL
+#define E_FAIL ((int32_t)0x80004005)
+#define E_INVALIDARG ((int32_t)0x80070057)
 
 static int trash_dir(char *out, size_t n, const char *sub)
 {
@@ -60,7 +60,7 @@ static long walk(const char *dir, uint64_t *size, int del)
     return bad ? -1 : n;
 }
 
-long long SHQueryRecycleBinA(const char *root, void *info)
+int32_t SHQueryRecycleBinA(const char *root, void *info)
 {
     char files[4096];
     uint64_t size = 0, items;
@@ -80,7 +80,7 @@ long long SHQueryRecycleBinA(const char *root, void *info)
     return 0;
 }
 
-long long SHEmptyRecycleBinA(int hwnd, const char *root, int flags)
+int32_t SHEmptyRecycleBinA(void *hwnd, const char *root, int flags)
 {
     char dir[4096];
     (void)hwnd; (void)root; (void)flags; /* no dialogs or sounds here */

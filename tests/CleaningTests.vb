@@ -79,26 +79,41 @@ Public Class CleaningTests
         End Using
     End Function
 
+    ''' <summary>Whether this process still holds the file open.</summary>
+    Private Function IsOpenHere(fullPath As String) As Boolean
+        Dim find = Process.Start(New ProcessStartInfo("find", "/proc/" & Process.GetCurrentProcess().Id & "/fd -lname """ & fullPath & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim found As String = find.StandardOutput.ReadToEnd()
+        find.WaitForExit()
+        Return found.Length > 0
+    End Function
+
     <Fact>
     Public Sub SqliteTableRowsAreListedThenDeleted()
         Dim database = Path.Combine(HomeFolder("sql-app"), "history.sqlite")
         MakeDatabase(database, "CREATE TABLE urls(id INTEGER PRIMARY KEY, url TEXT)", "INSERT INTO urls(url) VALUES (@value)", "INSERT INTO urls(url) VALUES (@value)")
+        Dim withoutTable = Path.Combine(HomeFolder("sql-app"), "other.sqlite")
+        MakeDatabase(withoutTable, "CREATE TABLE notes(id INTEGER PRIMARY KEY)")
         Dim form = StartWithSample("SQL|%HOME%\sql-app|*.sqlite|urls")
         Assert.Contains("http://visited.example/", WIPE.dbCheckboxLOGOK("Sample-1").ToString)
+        Assert.Contains("READING SQL ERROR", WIPE.dbCheckboxLOGFAIL("Sample-1").ToString)
+        Assert.False(IsOpenHere(withoutTable))
         DeleteEverything(form)
         Assert.Equal(0L, CountRows(database, "urls"))
+        Assert.False(IsOpenHere(database))
     End Sub
 
     <Fact>
     Public Sub FirefoxPlacesAreDeletedExceptBookmarkedOnes()
         Dim database = Path.Combine(HomeFolder("ff-app/profile1"), "places.sqlite")
         MakeDatabase(database, "CREATE TABLE moz_places(id INTEGER PRIMARY KEY, url TEXT)", "CREATE TABLE moz_bookmarks(id INTEGER PRIMARY KEY, fk INTEGER)",
-                     "INSERT INTO moz_places(url) VALUES (@value)", "INSERT INTO moz_places(url) VALUES (@value)", "INSERT INTO moz_bookmarks(fk) VALUES (2)")
+                     "INSERT INTO moz_places(url) VALUES (@value)", "INSERT INTO moz_places(url) VALUES (@value)",
+                     "WITH RECURSIVE n(fk) AS (SELECT 2 UNION ALL SELECT fk + 1 FROM n WHERE fk < 1500) INSERT INTO moz_bookmarks(fk) SELECT fk FROM n")
         Dim form = StartWithSample("SPECIAL|X_FF|%HOME%\ff-app\*|places.sqlite")
         Assert.Contains("http://visited.example/", WIPE.dbCheckboxLOGOK("Sample-1").ToString)
         DeleteEverything(form)
         Assert.Equal(1L, CountRows(database, "moz_places WHERE id = 2"))
         Assert.Equal(1L, CountRows(database, "moz_places"))
+        Assert.False(IsOpenHere(database))
     End Sub
 
     <Fact>
@@ -169,11 +184,12 @@ Public Class CleaningTests
         Dim locked = WriteFile("locked-app/held.log", 9)
         Process.Start("chattr", "+i """ & locked & """").WaitForExit()
         Try
-            Dim form = StartWithSample("FS|%HOME%\locked-app|*.log|")
+            Dim form = StartWithSample("FS|%HOME%\locked-app|*.log|", "CUTTEXT|%HOME%\locked-app|*.log|A")
             DeleteEverything(form)
             Assert.True(File.Exists(locked))
             Assert.Equal(WIPE.CHKStatuses.Z_Issues, WIPE.dbCheckboxSTATUS("Sample-1"))
-            Assert.Equal("1", form.LinkLabel1.Text)
+            Assert.Equal("2", form.LinkLabel1.Text)
+            Assert.Equal(WIPE.giveCoolNumber(False, WIPE.dbCheckboxSTATSbytes.Values.Cast(Of Long).Sum()), form.Label12.Text)
             Assert.EndsWith("locked-app/held.log", File.ReadAllLines(WIPE.path2autoExcludeDB & "\Sample-1.txt").Single())
             Click(form.LinkLabel1)
             Assert.True(form.Panel2_ADVANCED_MODE.Visible)
@@ -206,13 +222,25 @@ Public Class CleaningTests
     End Sub
 
     <Fact>
-    Public Sub ProfessionalRowIsNotCleanedWithoutTheLicence()
+    Public Sub ProfessionalRowIsNotCleanedWithoutTheLicenceNorItsApplicationClosed()
         Dim kept = WriteFile("pro-app/a.log", 5)
-        Dim form = StartWithSample("Professional only", "FS|%HOME%\pro-app|*.log|")
-        Assert.Equal(WIPE.CHKStatuses.Z_MustPRObutNotPRO, WIPE.dbCheckboxSTATUS("Sample-1"))
-        DeleteEverything(form)
-        Assert.Equal(WIPE.CHKStatuses.Z_MustPRObutNotPRO, WIPE.dbCheckboxSTATUS("Sample-1"))
-        Assert.True(File.Exists(kept))
+        Dim sleeper As String = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "wipesleeper")
+        File.Copy("/bin/sleep", sleeper, True)
+        Dim running = Process.Start(sleeper, "300")
+        Try
+            Using answerNo As New MessageAnswerer(DialogResult.No)
+                Dim form = StartWithSample("CLOSE=wipesleeper", "Professional only", "FS|%HOME%\pro-app|*.log|")
+                Assert.Equal(WIPE.CHKStatuses.Z_MustPRObutNotPRO, WIPE.dbCheckboxSTATUS("Sample-1"))
+                WIPE.PS_AUTOCLOSERUNNINGAPPS = True
+                DeleteEverything(form)
+                Assert.Equal(0, answerNo.Answered)
+            End Using
+            Assert.Equal(WIPE.CHKStatuses.Z_MustPRObutNotPRO, WIPE.dbCheckboxSTATUS("Sample-1"))
+            Assert.True(File.Exists(kept))
+            Assert.False(running.HasExited)
+        Finally
+            If Not running.HasExited Then running.Kill()
+        End Try
     End Sub
 
     <Fact>

@@ -79,7 +79,7 @@ Public Class StartupTests
         FreshStart("Home" & vbLf & "DETECT=%HOME%" & vbLf & "FS|%HOME%\nothing-here|*.log|")
         Dim form = StartProgram()
         Dim cached = Directory.GetFiles(WIPE.path2cachedImages)
-        Assert.Contains(cached, Function(f) f.EndsWith("x70x70-Home.crypto.png"))
+        Assert.Contains(cached, Function(f) f.EndsWith("x70x70-defLogo100.png"))
         Assert.All(cached, Sub(f) Drawing.Image.FromStream(New MemoryStream(File.ReadAllBytes(f))).Dispose())
         ' GDI+ given a backslash path writes one file named "tmp\Wipe\CachedImages\..." beside the temporary folder.
         Assert.Empty(Directory.GetFiles(Path.GetDirectoryName(Path.GetTempPath().TrimEnd("/"c)), "*CachedImages*"))

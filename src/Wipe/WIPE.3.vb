@@ -91,10 +91,10 @@ Partial Module WIPE
                 End If
                 Dim info_folder As New System.IO.DirectoryInfo(path2)
                 ' GIVE full control for folder for current user (dirty and way, but much easier then insane native security functions in .net)
-                Dim NewAcl = New DirectorySecurity
-                ' The rule is added to a new, empty DirectorySecurity, not to the folder's current
-                ' one, so the only explicit entry written is this Allow rule for
-                ' ENV_DOMAIN_PATH_USER. It is inherited by subfolders and files.
+                Dim NewAcl = info_folder.GetAccessControl()
+                ' The rule is added to the folder's current security, so its other entries stay
+                ' beside this Allow rule for ENV_DOMAIN_PATH_USER. It is inherited by subfolders
+                ' and files.
                 NewAcl.AddAccessRule(New FileSystemAccessRule(ENV_DOMAIN_PATH_USER, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
                 info_folder.SetAccessControl(NewAcl)
 
@@ -105,9 +105,9 @@ Partial Module WIPE
                 Dim info_folder As New System.IO.FileInfo(path2)
                 ' GIVE full control for folder for current user (dirty and way, but much easier then insane native security functions in .net)
 
-                Dim NewAcl = New FileSecurity
-                ' A file gets no inheritance flags; otherwise this is the same single-rule
-                ' security object as for folders.
+                Dim NewAcl = info_folder.GetAccessControl()
+                ' A file gets no inheritance flags; otherwise the rule is added to its current
+                ' security as for folders.
                 NewAcl.AddAccessRule(New FileSystemAccessRule(ENV_DOMAIN_PATH_USER, FileSystemRights.FullControl, AccessControlType.Allow))
 
                 info_folder.SetAccessControl(NewAcl)
@@ -600,7 +600,6 @@ Partial Module WIPE
         ' Int of a Boolean gives -1 for True and 0 for False, so a 48x48 grayscale "app.png" is
         ' cached as "-1x48x48-app.png". The source folder is not part of the name, so files with
         ' the same name from different folders share one cache file.
-        Dim sho_cacheImg As String = Int(PS_GRAYSCALEICONS) & "x" & sizeX & "x" & sizeY & "-" & fileName
         'sub get picture from file (wList alert/compact images)
         'check if use image caching service and if image is cached (and in current size and convert to grayscale flag) 
         'if so return image from cache (full profit) 
@@ -613,6 +612,7 @@ Partial Module WIPE
             originalLocationPath = UF.Path_ProgramFiles_AppOnly
             fileName = "defLogo100.png"
         End If
+        Dim sho_cacheImg As String = Int(PS_GRAYSCALEICONS) & "x" & sizeX & "x" & sizeY & "-" & fileName
 
         If PS_USEIMAGECACHING = False Then
 
@@ -659,15 +659,17 @@ Partial Module WIPE
              New Single() {0.11F, 0.11F, 0.11F, 0, 0},
              New Single() {0, 0, 0, 1.0F, 0},
              New Single() {0, 0, 0, 0, 1.0F}})
-        ' This works on a copy, so the image passed in is not changed. The copy is then drawn onto
-        ' itself through the matrix.
-        Dim bmpSrc As Bitmap = New Bitmap(New Bitmap(img))
+        ' This works on a copy, so the image passed in is not changed. The copy is drawn through
+        ' the matrix onto a blank bitmap of the same size, so no colour stays under the gray.
+        Dim original As New Bitmap(img)
+        Dim bmpSrc As Bitmap = New Bitmap(original.Width, original.Height)
         Dim ia As Imaging.ImageAttributes = New Imaging.ImageAttributes()
         ia.SetColorMatrix(cm)
 
         Using g As Graphics = Graphics.FromImage(bmpSrc)
-            g.DrawImage(bmpSrc, New Rectangle(0, 0, bmpSrc.Width, bmpSrc.Height), 0, 0, bmpSrc.Width, bmpSrc.Height, GraphicsUnit.Pixel, ia)
+            g.DrawImage(original, New Rectangle(0, 0, bmpSrc.Width, bmpSrc.Height), 0, 0, bmpSrc.Width, bmpSrc.Height, GraphicsUnit.Pixel, ia)
         End Using
+        original.Dispose() : ia.Dispose()
 
 
         Return bmpSrc

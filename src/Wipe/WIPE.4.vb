@@ -36,6 +36,7 @@ Partial Module WIPE
             InFile = New FileStream(strInputFile, FileMode.Open, FileAccess.Read)
             OutFile = New FileStream(strOutputFile, FileMode.OpenOrCreate, FileAccess.Write)
         Catch ex As Exception
+            If InFile IsNot Nothing Then InFile.Close()
             Return "ERROR: Cant setup stream (" & ex.Message & ")"
         End Try
 
@@ -398,7 +399,7 @@ Partial Module WIPE
         If processingImageEnabledForAPP.Length > 0 And currentlyProcessingAPP.Length > 0 And processingImageEnabledForAPP <> currentlyProcessingAPP Then appFROMdisable = processingImageEnabledForAPP : appFROMenable = currentlyProcessingAPP
         If processingImageEnabledForAPP.Length > 0 And currentlyProcessingAPP.Length > 0 And processingImageEnabledForAPP = currentlyProcessingAPP Then Exit Sub
 
-        If appFROMdisable.Length > 0 Then Dim pictureProcessingDisable As PictureBox = WIPEform.WList.Controls(appFROMdisable & ",processing") : pictureProcessingDisable.Visible = False
+        If appFROMdisable.Length > 0 Then Dim pictureProcessingDisable As PictureBox = WIPEform.WList.Controls(appFROMdisable & ",processing") : pictureProcessingDisable.Visible = False : processingImageEnabledForAPP = ""
         If appFROMenable.Length > 0 Then Dim pictureProcessingEnable As PictureBox = WIPEform.WList.Controls(appFROMenable & ",processing") : pictureProcessingEnable.Visible = True : processingImageEnabledForAPP = appFROMenable
 
     End Sub
@@ -408,7 +409,7 @@ Partial Module WIPE
 
         Dim appHasCheckboxesOn As Boolean = False
         For Each chk As DictionaryEntry In dbCheckboxPREFS
-            If chk.Key.ToString.StartsWith(appTitle) Then
+            If chk.Key.ToString.StartsWith(appTitle & "-") Then
                 If isCheckboxChecked(chk.Key.ToString) = True Then
                     appHasCheckboxesOn = True
                 End If

@@ -97,19 +97,6 @@ Partial Module WIPE
             Return
         End If
 
-        ' The app must be closed before its data is touched. If closing fails, nothing is
-        ' processed for this item.
-        If countAllInstancesOfApp(appTitle) > 0 Then
-            dbCheckboxSTATUS(localUID) = CHKStatuses.Z_ClosingApp
-            updateCheckboxData(localUID, True, 0, "", "")
-            If closeAllInstancesOfApp(appTitle) = False Then
-                dbCheckboxSTATUS(localUID) = CHKStatuses.Z_AppIsRunning
-                updateCheckboxData(localUID, True, 0, "", "")
-                currentlyProcessingUID = ""
-                Return
-            End If
-        End If
-
         If dbPrefs("PRO") = "Y" Then
             If UActivated = False Then
                 dbCheckboxSTATUS(localUID) = CHKStatuses.Z_MustPRObutNotPRO
@@ -121,6 +108,19 @@ Partial Module WIPE
         If dbPrefs("ADMIN") = "Y" Then
             If IsRunningAsAdministrator() = False Then
                 dbCheckboxSTATUS(localUID) = CHKStatuses.Z_NotAdmin
+                updateCheckboxData(localUID, True, 0, "", "")
+                currentlyProcessingUID = ""
+                Return
+            End If
+        End If
+
+        ' The app must be closed before its data is touched. If closing fails, nothing is
+        ' processed for this item.
+        If countAllInstancesOfApp(appTitle) > 0 Then
+            dbCheckboxSTATUS(localUID) = CHKStatuses.Z_ClosingApp
+            updateCheckboxData(localUID, True, 0, "", "")
+            If closeAllInstancesOfApp(appTitle) = False Then
+                dbCheckboxSTATUS(localUID) = CHKStatuses.Z_AppIsRunning
                 updateCheckboxData(localUID, True, 0, "", "")
                 currentlyProcessingUID = ""
                 Return
@@ -174,6 +174,9 @@ Partial Module WIPE
                 GI_statsADD(appTitle, chkID, dbCheckboxBYTES(localUID))
                 LOG_ISSUES = dbCheckboxLOGFAIL(localUID)
                 LOG_PROCESSED_OK = dbCheckboxLOGOK(localUID)
+            ElseIf doDelete And GRAND_DELETE_PROCESS Then
+                ' The rescan measures what is left, which was not deleted.
+                GRAND_DELETE_BYTES -= dbCheckboxBYTES(localUID)
             End If
 
         Next
@@ -215,7 +218,8 @@ Partial Module WIPE
         dbCheckboxLOGFAIL(uid) += addFAILlog
 
 
-        ' Counts toward the cleanup total only while a full cleanup is running.
+        ' Counts toward the cleanup total only while a full cleanup is running; process1 takes
+        ' back what its rescan pass adds.
         If GRAND_DELETE_PROCESS Then GRAND_DELETE_BYTES += addNumberOfBytes
 
 

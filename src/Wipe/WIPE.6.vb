@@ -30,6 +30,8 @@ Partial Module WIPE
         Try
             reader = command.ExecuteReader
         Catch ex As Exception
+            updateCheckboxData(uid, False, 0, "", "READING SQL ERROR: " & ex.Message & vbCrLf)
+            connection.Close()
             Exit Sub
         End Try
 
@@ -65,12 +67,14 @@ Partial Module WIPE
         Catch ex As Exception
             updateCheckboxData(uid, False, 0, "", "READING SQL ERROR: " & ex.Message & vbCrLf)
         End Try
+        reader.Close() : command.Dispose()
 
         ' Rows are deleted only after they have all been read and reported.
         If doDelete = True Then
             Try
-                Dim command_del As New System.Data.SQLite.SQLiteCommand("DELETE FROM " & SQLtable & " WHERE 1", connection)
-                command_del.ExecuteNonQuery()
+                Using command_del As New System.Data.SQLite.SQLiteCommand("DELETE FROM " & SQLtable & " WHERE 1", connection)
+                    command_del.ExecuteNonQuery()
+                End Using
             Catch ex As Exception
                 updateCheckboxData(uid, False, 0, "", "DELETION SQL ERROR: " & ex.Message & vbCrLf)
             End Try
@@ -78,8 +82,9 @@ Partial Module WIPE
             Try
                 ' VACUUM rebuilds the file so that freed pages no longer hold the deleted rows. A
                 ' failure here is ignored.
-                Dim command_vacu As New System.Data.SQLite.SQLiteCommand("VACUUM", connection)
-                command_vacu.ExecuteNonQuery()
+                Using command_vacu As New System.Data.SQLite.SQLiteCommand("VACUUM", connection)
+                    command_vacu.ExecuteNonQuery()
+                End Using
             Catch ex As Exception
             End Try
         End If

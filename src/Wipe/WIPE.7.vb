@@ -16,62 +16,63 @@ Partial Module WIPE
     Private Sub X_FF(ByVal doDelete As Boolean, ByVal uid As String, path2SQLiteFile As String, sqlFileName As String)
         Dim subquery As String = ""
         Try
-            Dim DataSource = New SQLiteConnection("Data Source = " & path2SQLiteFile & "\" & sqlFileName & ";")
-            DataSource.Open()
-            Dim dbcmd = New SQLiteCommand("SELECT * FROM moz_bookmarks where fk>0", DataSource)
-            Dim objReader = dbcmd.ExecuteReader()
-            Dim tbls = New ArrayList
-            Do While objReader.Read()
-                For colNM = 0 To objReader.FieldCount - 1
-                    Dim cName = objReader.GetName(colNM)
-                    Dim cValue = objReader(colNM)
-                    ' Each bookmark's fk becomes an exclusion, so fk values 5 and 9 give " AND
-                    ' id<>5 AND id<>9".
-                    If cName = "fk" Then subquery &= " AND id<>" & CLng(cValue).ToString()
-                Next
-            Loop
-            DataSource.Close()
+            Using DataSource = New SQLiteConnection("Data Source = " & path2SQLiteFile & "\" & sqlFileName & ";"), dbcmd = New SQLiteCommand("SELECT * FROM moz_bookmarks where fk>0", DataSource)
+                DataSource.Open()
+                Using objReader = dbcmd.ExecuteReader()
+                    Dim tbls = New ArrayList
+                    Do While objReader.Read()
+                        For colNM = 0 To objReader.FieldCount - 1
+                            Dim cName = objReader.GetName(colNM)
+                            Dim cValue = objReader(colNM)
+                            ' Any bookmark excludes every place that a bookmark's fk points to, in one
+                            ' subquery, however many bookmarks there are.
+                            If cName = "fk" Then subquery = " AND id NOT IN (SELECT fk FROM moz_bookmarks WHERE fk>0)"
+                        Next
+                    Loop
+                End Using
+            End Using
         Catch ex As Exception
             ' If the bookmarks cannot be read, nothing is listed or deleted, so bookmarked pages
-            ' are never removed with an empty exclusion list.
+            ' are never removed with an empty exclusion list. The error is reported.
+            updateCheckboxData(uid, False, 0, "", "ERROR: " & ex.Message & vbNewLine)
             Return
         End Try
         Try
-            Dim DataSource = New SQLiteConnection("Data Source = " & path2SQLiteFile & "\" & sqlFileName & ";")
-            DataSource.Open()
-            Dim dbcmd = New SQLiteCommand("select * from moz_places where id>0" & subquery, DataSource)
-            Dim objReader = dbcmd.ExecuteReader()
-            Dim tbls = New ArrayList
-            Do While objReader.Read()
-                Dim cNUM = objReader.FieldCount - 1
-                Dim ROW_TEXT As String = ""
-                For colNM = 0 To cNUM
-                    Dim cName = objReader.GetName(colNM)
-                    Dim cValue = objReader(colNM)
-                    ' Blob columns are Base64-encoded so the row text stays printable.
-                    If cValue.GetType().Name.ToString = "Byte[]" Then
-                        Dim bytes As Byte() = cValue
-                        Dim base64_ENC As String = System.Convert.ToBase64String(bytes)
-                        ROW_TEXT &= cName & " " & base64_ENC & " "
-                    Else
-                        ROW_TEXT &= cName & " " & cValue.ToString & " "
-                    End If
-                Next
-                updateCheckboxData(uid, False, ROW_TEXT.Length, ROW_TEXT & vbNewLine, "")
-            Loop
-            DataSource.Close()
+            Using DataSource = New SQLiteConnection("Data Source = " & path2SQLiteFile & "\" & sqlFileName & ";"), dbcmd = New SQLiteCommand("select * from moz_places where id>0" & subquery, DataSource)
+                DataSource.Open()
+                Using objReader = dbcmd.ExecuteReader()
+                    Dim tbls = New ArrayList
+                    Do While objReader.Read()
+                        Dim cNUM = objReader.FieldCount - 1
+                        Dim ROW_TEXT As String = ""
+                        For colNM = 0 To cNUM
+                            Dim cName = objReader.GetName(colNM)
+                            Dim cValue = objReader(colNM)
+                            ' Blob columns are Base64-encoded so the row text stays printable.
+                            If cValue.GetType().Name.ToString = "Byte[]" Then
+                                Dim bytes As Byte() = cValue
+                                Dim base64_ENC As String = System.Convert.ToBase64String(bytes)
+                                ROW_TEXT &= cName & " " & base64_ENC & " "
+                            Else
+                                ROW_TEXT &= cName & " " & cValue.ToString & " "
+                            End If
+                        Next
+                        updateCheckboxData(uid, False, ROW_TEXT.Length, ROW_TEXT & vbNewLine, "")
+                    Loop
+                End Using
+            End Using
         Catch ex As Exception
             updateCheckboxData(uid, False, 0, "", "ERROR: " & ex.Message & vbNewLine)
         End Try
         ' Deletion does not depend on whether the listing above succeeded.
         If doDelete Then
             Try
-                Dim DataSource1 = New SQLiteConnection("Data Source = " & path2SQLiteFile & "\" & sqlFileName & ";")
-                DataSource1.Open()
                 ' "1=1" lets the exclusions start with AND; with no bookmarks every row is
                 ' deleted.
-                Dim dbcmd1 = New SQLiteCommand("Delete from moz_places where 1=1" & subquery, DataSource1) : dbcmd1.ExecuteNonQuery()
-                DataSource1.Close()
+                Using DataSource1 = New SQLiteConnection("Data Source = " & path2SQLiteFile & "\" & sqlFileName & ";"), dbcmd1 = New SQLiteCommand("Delete from moz_places where 1=1" & subquery, DataSource1)
+                    DataSource1.Open()
+                    dbcmd1.ExecuteNonQuery()
+                End Using
             Catch ex As Exception
                 updateCheckboxData(uid, False, 0, "", "ERROR: " & ex.Message & vbNewLine)
             End Try

@@ -7,9 +7,9 @@ Partial Public Module WIPE
     Private Const SHERB_NOPROGRESSUI As Long = 2
     Private Const SHERB_NOSOUND As Long = 4
 
-    Private Declare Auto Function SHQueryRecycleBin32 Lib "shell32" Alias "SHQueryRecycleBinA" (ByVal pszRootPath As String, ByRef pSHQueryRBInfo As SHQUERYRBINFO32) As Long
-    Private Declare Auto Function SHQueryRecycleBin64 Lib "shell32" Alias "SHQueryRecycleBinA" (ByVal pszRootPath As String, ByRef pSHQueryRBInfo As SHQUERYRBINFO64) As Long
-    Private Declare Auto Function SHEmptyRecycleBin Lib "shell32" Alias "SHEmptyRecycleBinA" (ByVal hwnd As Integer, ByVal pszRootPath As String, ByVal dwFlags As Integer) As Long
+    Private Declare Ansi Function SHQueryRecycleBin32 Lib "shell32" Alias "SHQueryRecycleBinA" (ByVal pszRootPath As String, ByRef pSHQueryRBInfo As SHQUERYRBINFO32) As Integer
+    Private Declare Ansi Function SHQueryRecycleBin64 Lib "shell32" Alias "SHQueryRecycleBinA" (ByVal pszRootPath As String, ByRef pSHQueryRBInfo As SHQUERYRBINFO64) As Integer
+    Private Declare Ansi Function SHEmptyRecycleBin Lib "shell32" Alias "SHEmptyRecycleBinA" (ByVal hwnd As IntPtr, ByVal pszRootPath As String, ByVal dwFlags As Integer) As Integer
     Private Declare Auto Function SHUpdateRecycleBinIcon Lib "shell32" Alias "SHUpdateRecycleBinIcon" () As Long
 
     Public dbFilesA() As String = {}
@@ -180,6 +180,7 @@ Partial Public Module WIPE
             For Each item In subkey.GetSubKeyNames
                 HASH_CU_UNINSTALL &= item
             Next
+            subkey.Close()
         Catch ex As Exception : End Try
 
         Try
@@ -191,6 +192,7 @@ Partial Public Module WIPE
             For Each item In subkey2.GetSubKeyNames
                 HASH_LM_UNINSTALL &= item
             Next
+            subkey2.Close()
         Catch ex As Exception : End Try
 
         Dim alreadygavefingerprint As String = UF.prefsGet_String("Settings", "APPS-FINGERPRINT", "")
@@ -389,10 +391,12 @@ Partial Public Module WIPE
                 ' For the example above, subKey is "Software\Foo\Bar".
                 Dim subKey As String = item.Substring(Len(keyParts(0)) + 1) 'remove from item the first part (HKEY_CURRENT_USER OR HKEY_LOCAL_MACHINE) - not required here or it will cause false not_found!
 
-                If baseKEY.OpenSubKey(subKey) Is Nothing Then
+                Dim foundKEY As Microsoft.Win32.RegistryKey = baseKEY.OpenSubKey(subKey)
+                If foundKEY Is Nothing Then
                     'no such key
                 Else
                     'The key does exists
+                    foundKEY.Close()
                     WIPE_checkIfSupportedAppInstalled = True
                 End If
             Else

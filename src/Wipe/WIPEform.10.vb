@@ -306,7 +306,7 @@ Partial Public Class WIPEform
                             ro.HKAREA.DeleteSubKey(ro.PATH)
                             updateCheckboxData(uid, False, 0, "DELETED OK: " & ro.HKAREA.ToString & "\" & ro.PATH & vbCrLf, "")
                         Catch ex As Exception
-                            If PS_COUNTNAMES Then
+                            If PS_COUNTNAMES And exludeWordsList.Count = 0 And includeTheseKeys.Count = 0 Then
                                 ' Takes back the name length added as the key's size, so the item
                                 ' total keeps only what was really removed.
                                 updateCheckboxData(uid, False, (totalNumberOfBytes * -1), "", "FAILED TO DELETE: " & ro.HKAREA.ToString & "\" & ro.PATH & " - " & ex.Message & vbCrLf)
@@ -317,6 +317,7 @@ Partial Public Class WIPEform
                     End If
                 End If
             End If
+            nnn.Close()
         End If
     End Sub
 
@@ -399,7 +400,7 @@ Partial Public Class WIPEform
             Catch ex As Exception
                 ' On a read error the value is still logged and deleted below, with the bytes
                 ' counted before the error.
-                updateCheckboxData(uid, False, 0, "", "ERROR GETTING INFO: " & ro.HKAREA.ToString & "\" & ro.PATH & "\" & ro.KEY & " - " & ex.Message & vbCrLf)
+                updateCheckboxData(uid, False, 0, "", "ERROR GETTING INFO: " & ro.HKAREA.ToString & "\" & ro.PATH & "\" & rValue & " - " & ex.Message & vbCrLf)
             End Try
             Dim KeyToPass As New REGobject With {
               .HKAREA = ro.HKAREA, .PATH = ro.PATH, .KEY = rValue
@@ -418,6 +419,7 @@ Partial Public Class WIPEform
                 End Try
             End If
         Next
+        rK.Close()
     End Sub
 
 End Class

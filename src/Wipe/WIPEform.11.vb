@@ -158,9 +158,9 @@ Partial Public Class WIPEform
                             dInfo.Delete()
                             updateCheckboxData(uid, False, 0, "DELETED OK: " & ro.path & vbCrLf, "")
                         Catch ex As Exception
-                            If PS_COUNTNAMES Then
+                            If PS_COUNTNAMES And exludeWordsList.Count = 0 Then
                                 ' This reverses the path length added for the folder when
-                                ' PS_COUNTNAMES is set.
+                                ' PS_COUNTNAMES is set and nothing is excluded.
                                 updateCheckboxData(uid, False, ro.path.Length * -1, "", "FAILED TO DELETE: " & ro.path & " - " & ex.Message & vbCrLf)
                             Else
                                 updateCheckboxData(uid, False, 0, "", "FAILED TO DELETE: " & ro.path & " - " & ex.Message & vbCrLf)
@@ -300,6 +300,8 @@ Partial Public Class WIPEform
             sqRead = sqCmd.ExecuteReader
         Catch ex As Exception
             'NO RECORDS SPECIFIED TABLE
+            updateCheckboxData(uid, False, 0, "", "READING SQL ERROR: " & ex.Message & vbCrLf)
+            sqCon.Close()
             Exit Sub
         End Try
         Try
@@ -325,20 +327,23 @@ Partial Public Class WIPEform
         Catch ex As Exception
             updateCheckboxData(uid, False, 0, "", "READING SQL ERROR: " & ex.Message & vbCrLf)
         End Try
+        sqRead.Close() : sqCmd.Dispose()
         'Vacuum removes unused space
         If doDelete Then
             Try
                 ' This clears every row in the table, whether or not the listing above succeeded.
-                Dim sqToken As New SQLiteCommand("DELETE FROM " & quotedTable & " WHERE 1", sqCon)
-                sqToken.ExecuteNonQuery()
+                Using sqToken As New SQLiteCommand("DELETE FROM " & quotedTable & " WHERE 1", sqCon)
+                    sqToken.ExecuteNonQuery()
+                End Using
             Catch ex As Exception
                 updateCheckboxData(uid, False, 0, "", "DELETION SQL ERROR: " & ex.Message & vbCrLf)
             End Try
             Try
                 ' VACUUM rebuilds the file so that deleted rows do not remain in free pages. Its
                 ' errors are ignored.
-                Dim sqVacuum As New SQLiteCommand("VACUUM", sqCon)
-                sqVacuum.ExecuteNonQuery()
+                Using sqVacuum As New SQLiteCommand("VACUUM", sqCon)
+                    sqVacuum.ExecuteNonQuery()
+                End Using
             Catch ex As Exception
             End Try
         End If

@@ -304,7 +304,7 @@ Partial Public Class WIPEform
                 buff = UF.CheckFolder(path2)
                 If buff = False Then Exit Sub
                 dInfos = New System.IO.DirectoryInfo(path2)
-                Dim dSecur As DirectorySecurity = New DirectorySecurity()
+                Dim dSecur As DirectorySecurity = dInfos.GetAccessControl()
                 dSecur.AddAccessRule(New FileSystemAccessRule(ENV_DOMAIN_PATH_USER, FileSystemRights.FullControl, InheritanceFlags.ObjectInherit Or InheritanceFlags.ContainerInherit, PropagationFlags.None, AccessControlType.Allow))
                 dInfos.SetAccessControl(dSecur)
 
@@ -314,7 +314,7 @@ Partial Public Class WIPEform
                 If buff = False Then Exit Sub
                 Dim finfo As System.IO.FileInfo
                 finfo = New FileInfo(path2)
-                Dim fs As FileSecurity = New FileSecurity
+                Dim fs As FileSecurity = finfo.GetAccessControl()
                 fs.AddAccessRule(New FileSystemAccessRule(ENV_DOMAIN_PATH_USER, FileSystemRights.FullControl, AccessControlType.Allow))
                 finfo.SetAccessControl(fs)
 

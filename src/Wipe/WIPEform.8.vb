@@ -297,14 +297,13 @@ Partial Public Class WIPEform
         ' Int(True) is -1, so the key looks like "-1x32x32-name.png" when grayscale is on and
         ' "0x32x32-name.png" when it is off. A change of size or grayscale setting therefore never
         ' reuses a cached image made for other settings.
-        Dim hashForCachedIMG As String = Int(PS_GRAYSCALEICONS) & "x" & sizeX & "x" & sizeY & "-" & fileName
-
-        ' The cache key was built from the requested name before this substitution, so the default
-        ' logo gets cached under that name.
+        ' The default logo replaces a missing image before the key is built, so it is cached under
+        ' its own name and the real image is used once it appears.
         If Not CheckFile(originalLocationPath & "\" & fileName) Then
             originalLocationPath = Path_ProgramFiles_AppOnly
             fileName = "defLogo100.png"
         End If
+        Dim hashForCachedIMG As String = Int(PS_GRAYSCALEICONS) & "x" & sizeX & "x" & sizeY & "-" & fileName
 
         If Not PS_USEIMAGECACHING Then
             Dim result As Image = Nothing
@@ -347,17 +346,20 @@ Partial Public Class WIPEform
              New Single() {0, 0, 0, 0, 1}
             })
 
-        ' Works on a copy, so the image passed in is left unchanged.
-        Dim bm As New Bitmap(New Bitmap(img))
+        ' Works on a copy, so the image passed in is left unchanged. The copy is drawn onto a blank
+        ' bitmap, so no colour stays under the gray.
+        Dim original As New Bitmap(img)
+        Dim bm As New Bitmap(original.Width, original.Height)
         Dim aaa As New Imaging.ImageAttributes
         aaa.SetColorMatrix(ColorMatrix1)
 
         Dim g As Graphics = Graphics.FromImage(bm)
 
         Using g
-            g.DrawImage(bm, New Rectangle(0, 0, bm.Width, bm.Height), _
+            g.DrawImage(original, New Rectangle(0, 0, bm.Width, bm.Height), _
                     0, 0, bm.Width, bm.Height, GraphicsUnit.Pixel, aaa)
         End Using
+        original.Dispose() : aaa.Dispose()
 
         Return bm
     End Function

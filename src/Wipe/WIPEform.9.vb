@@ -233,6 +233,7 @@ Partial Public Class WIPEform
             If imgOFF.Length > 0 Then 'turns previous PROCESSING IMG OFF
                 Dim processingPIC As PictureBox = WList.Controls(imgOFF + ",processing")
                 processingPIC.Visible = False 'turns it off
+                processingImageEnabledForAPP = ""
             End If
 
             If imgON.Length > 0 Then 'turns new PROCESSING IMG ON
@@ -249,7 +250,7 @@ Partial Public Class WIPEform
 
         Dim ANYTHINGChecked As Boolean = False 'first of all we assume that there is NO CHECK in ANY of the CHECKBOXES (of same app)
         For Each p As DictionaryEntry In dbCheckboxPREFS
-            If p.Key.ToString.StartsWith(appTitle) Then
+            If p.Key.ToString.StartsWith(appTitle & "-") Then
                 If isCheckboxChecked(p.Key.ToString) Then ANYTHINGChecked = True
             End If
         Next
@@ -327,7 +328,7 @@ Partial Public Class WIPEform
     End Sub
 
     ''' <summary>
-    ''' Checks run in a fixed order: selected, close app, PRO, ADMIN, stop. Every exit must clear
+    ''' Checks run in a fixed order: selected, PRO, ADMIN, close app, stop. Every exit must clear
     ''' currentlyProcessingUID, or the same checkbox could never be queued again.
     ''' </summary>
     Private Sub process1(ByVal doDelete As Boolean, ByVal appTitle As String, ByVal chkID As Integer)
@@ -348,18 +349,6 @@ Partial Public Class WIPEform
         Else
             'SELECTED
 
-            'close the app! DO IT ONLY ONCE!!! do it before running the first checkbox
-            If countAllInstancesOfApp(appTitle) > 0 Then
-                dbCheckboxSTATUS(cuid) = CHKStatuses.Z_ClosingApp
-                updateCheckboxData(cuid, True, 0, "", "")
-                If closeAllInstancesOfApp(appTitle) = False Then
-                    dbCheckboxSTATUS(cuid) = CHKStatuses.Z_AppIsRunning
-                    updateCheckboxData(cuid, True, 0, "", "")
-                    currentlyProcessingUID = "" 'reset it!
-                    Exit Sub
-                End If
-            End If
-
             If lprefs("PRO") = "Y" Then
                 If Not UF.UActivated Then
                     dbCheckboxSTATUS(cuid) = CHKStatuses.Z_MustPRObutNotPRO
@@ -371,6 +360,18 @@ Partial Public Class WIPEform
             If lprefs("ADMIN") = "Y" Then
                 If Not UF.IsRunningAsAdministrator Then
                     dbCheckboxSTATUS(cuid) = CHKStatuses.Z_NotAdmin
+                    updateCheckboxData(cuid, True, 0, "", "")
+                    currentlyProcessingUID = "" 'reset it!
+                    Exit Sub
+                End If
+            End If
+
+            'close the app! DO IT ONLY ONCE!!! do it before running the first checkbox
+            If countAllInstancesOfApp(appTitle) > 0 Then
+                dbCheckboxSTATUS(cuid) = CHKStatuses.Z_ClosingApp
+                updateCheckboxData(cuid, True, 0, "", "")
+                If closeAllInstancesOfApp(appTitle) = False Then
+                    dbCheckboxSTATUS(cuid) = CHKStatuses.Z_AppIsRunning
                     updateCheckboxData(cuid, True, 0, "", "")
                     currentlyProcessingUID = "" 'reset it!
                     Exit Sub
@@ -428,6 +429,9 @@ Partial Public Class WIPEform
 
                     LOCALlogFAIL = dbCheckboxLOGFAIL(cuid)
                     LOCALlogOK = dbCheckboxLOGOK(cuid)
+                ElseIf doDelete And GRAND_DELETE_PROCESS Then
+                    ' The rescan measures what is left, which was not deleted.
+                    GRAND_DELETE_BYTES -= dbCheckboxBYTES(cuid)
                 End If
 
             Next

@@ -188,13 +188,13 @@ Partial Public Class WIPEform
     ''' Both declarations bind the same shell entry point and differ only in the structure passed by
     ''' reference. Which one is called therefore decides the memory layout the shell writes into.
     ''' </summary>
-    Public Declare Auto Function SHQueryRecycleBin32 Lib "shell32" Alias "SHQueryRecycleBinA" (ByVal pszRootPath As String, ByRef pSHQueryRBInfo As SHQUERYRBINFO32) As Long
-    Public Declare Auto Function SHQueryRecycleBin64 Lib "shell32" Alias "SHQueryRecycleBinA" (ByVal pszRootPath As String, ByRef pSHQueryRBInfo As SHQUERYRBINFO64) As Long
+    Public Declare Ansi Function SHQueryRecycleBin32 Lib "shell32" Alias "SHQueryRecycleBinA" (ByVal pszRootPath As String, ByRef pSHQueryRBInfo As SHQUERYRBINFO32) As Integer
+    Public Declare Ansi Function SHQueryRecycleBin64 Lib "shell32" Alias "SHQueryRecycleBinA" (ByVal pszRootPath As String, ByRef pSHQueryRBInfo As SHQUERYRBINFO64) As Integer
     ''' <summary>
     ''' The return value reports success or failure. With an empty recycle bin the shell may report
     ''' a non-success code even though nothing went wrong.
     ''' </summary>
-    Public Declare Auto Function SHEmptyRecycleBin Lib "shell32" Alias "SHEmptyRecycleBinA" (ByVal hwnd As Integer, ByVal pszRootPath As String, ByVal dwFlags As Integer) As Long
+    Public Declare Ansi Function SHEmptyRecycleBin Lib "shell32" Alias "SHEmptyRecycleBinA" (ByVal hwnd As IntPtr, ByVal pszRootPath As String, ByVal dwFlags As Integer) As Integer
     Public Declare Auto Function SHUpdateRecycleBinIcon Lib "shell32" () As Long
     ''' <summary>
     ''' These are bit flags for the dwFlags argument of SHEmptyRecycleBin and are combined with Or.
@@ -212,7 +212,7 @@ Partial Public Class WIPEform
     Private Const CS_DROPSHADOW = &H20000
 
     '***NEW - FLUSH FILE BUFFERS
-    Private Declare Function FlushFileBuffers Lib "kernel32" (ByVal hFile As Long) As Long
+    Private Declare Function FlushFileBuffers Lib "kernel32" (ByVal hFile As IntPtr) As Integer
 
     ''' <summary>
     ''' One shared Image instance can be drawn by many controls. Disposing it while any control
