@@ -198,11 +198,16 @@ Public Class CleaningTests
         End Try
     End Sub
 
-    <Fact>
-    Public Sub RunningApplicationIsClosedFirstOrItsRowWaits()
+    ''' <summary>Starts a process named "wipesleeper", the application that CLOSE=wipesleeper names.</summary>
+    Private Function StartSleeper() As Process
         Dim sleeper As String = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "wipesleeper")
         File.Copy("/bin/sleep", sleeper, True)
-        Dim running = Process.Start(sleeper, "300")
+        Return Process.Start(sleeper, "300")
+    End Function
+
+    <Fact>
+    Public Sub RunningApplicationIsClosedFirstOrItsRowWaits()
+        Dim running = StartSleeper()
         Try
             Using answerNo As New MessageAnswerer(DialogResult.No)
                 Dim form = StartWithSample("CLOSE=wipesleeper", "FS|%HOME%\nothing-here|*.log|")
@@ -224,9 +229,7 @@ Public Class CleaningTests
     <Fact>
     Public Sub ProfessionalRowIsNotCleanedWithoutTheLicenceNorItsApplicationClosed()
         Dim kept = WriteFile("pro-app/a.log", 5)
-        Dim sleeper As String = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "wipesleeper")
-        File.Copy("/bin/sleep", sleeper, True)
-        Dim running = Process.Start(sleeper, "300")
+        Dim running = StartSleeper()
         Try
             Using answerNo As New MessageAnswerer(DialogResult.No)
                 Dim form = StartWithSample("CLOSE=wipesleeper", "Professional only", "FS|%HOME%\pro-app|*.log|")
