@@ -128,58 +128,58 @@ Partial Module WIPE
     ''' Overwrites path2 with the external tool, unpacking the tool first if it is missing, and
     ''' blocks until the tool exits or is stopped.
     ''' </summary>
-    Private Sub dllModule_runOnFile(ByVal path2 As String)
+    Private Sub eraseTool_runOnFile(ByVal path2 As String)
 
-        If Not UF.CheckFile(dllModule) Then
-            Dim pathToEncryptedKDM As String
+        If Not UF.CheckFile(eraseToolPath) Then
+            Dim pathToEncryptedTool As String
             ' A 64-bit system uses template2.bin, a 32-bit one template1.bin.
             If Environment.Is64BitOperatingSystem Then
-                pathToEncryptedKDM = UF.Path_ProgramFiles_AppOnly & "\" & "template2.bin"
+                pathToEncryptedTool = UF.Path_ProgramFiles_AppOnly & "\" & "template2.bin"
             Else
-                pathToEncryptedKDM = UF.Path_ProgramFiles_AppOnly & "\" & "template1.bin"
+                pathToEncryptedTool = UF.Path_ProgramFiles_AppOnly & "\" & "template1.bin"
             End If
-            If Not UF.CheckFile(pathToEncryptedKDM) Then
+            If Not UF.CheckFile(pathToEncryptedTool) Then
                 ' Every failure to produce the tool clears PS_SECURELYERASEFILES.
                 PS_SECURELYERASEFILES = False
                 MsgBox("3300: Incorrect installation, please re-install.", MsgBoxStyle.Critical, perAppOnly.SoftwareTitle) : Return
             End If
-            Dim decrypted_DATA = UF.FileDecryptionX(perAppOnly.SoftwareTitle, pathToEncryptedKDM, dllModule, Nothing)
+            Dim decryptError = UF.FileDecryptionX(perAppOnly.SoftwareTitle, pathToEncryptedTool, eraseToolPath, Nothing)
             ' A non-empty result is the error text to show.
-            If decrypted_DATA.Length > 0 Then
+            If decryptError.Length > 0 Then
                 PS_SECURELYERASEFILES = False
-                MsgBox(decrypted_DATA, MsgBoxStyle.Critical, perAppOnly.SoftwareTitle)
+                MsgBox(decryptError, MsgBoxStyle.Critical, perAppOnly.SoftwareTitle)
                 Return
             End If
-            If Not UF.CheckFile(dllModule) Then
+            If Not UF.CheckFile(eraseToolPath) Then
                 PS_SECURELYERASEFILES = False
                 MsgBox("3302: The template could not be saved.", MsgBoxStyle.Critical, perAppOnly.SoftwareTitle)
                 Return
             End If
         End If
         ' PS_PASSES sets the overwrite count; the path is quoted so spaces survive.
-        Dim pr As New ProcessStartInfo(dllModule, "-accepteula -nobanner -q -s -p " & PS_PASSES & " """ & path2 & """")
+        Dim pr As New ProcessStartInfo(eraseToolPath, "-accepteula -nobanner -q -s -p " & PS_PASSES & " """ & path2 & """")
         pr.CreateNoWindow = True : pr.UseShellExecute = False : pr.RedirectStandardOutput = True
         pr.WindowStyle = ProcessWindowStyle.Hidden
         ' If the tool cannot start, the file is left untouched and no error is shown.
         Try
-            pr_dllModule = Start(pr)
-            pr_dllModule.PriorityBoostEnabled = True
-            pr_dllModule.PriorityClass = ProcessPriorityClass.RealTime
+            eraseToolProcess = Start(pr)
+            eraseToolProcess.PriorityBoostEnabled = True
+            eraseToolProcess.PriorityClass = ProcessPriorityClass.RealTime
             ' Output is read asynchronously so a full output pipe cannot stall the tool.
-            pr_dllModule.BeginOutputReadLine()
+            eraseToolProcess.BeginOutputReadLine()
         Catch ex As Exception : Return
         End Try
         ' DoEvents keeps the form responsive, so stopFLAG can be set while polling every 200 ms.
-        Do Until pr_dllModule.HasExited
+        Do Until eraseToolProcess.HasExited
             If stopFLAG Then
-                Try : pr_dllModule.Kill() : Catch ex As Exception : End Try
+                Try : eraseToolProcess.Kill() : Catch ex As Exception : End Try
             End If
             Application.DoEvents() : Thread.Sleep(200)
         Loop
-        Try : pr_dllModule.Dispose() : pr_dllModule.Close() : Application.DoEvents() : Catch ex As Exception : End Try
+        Try : eraseToolProcess.Dispose() : eraseToolProcess.Close() : Application.DoEvents() : Catch ex As Exception : End Try
         Thread.Sleep(200)
         Try
-            If pr_dllModule IsNot Nothing Then pr_dllModule.Kill()
+            If eraseToolProcess IsNot Nothing Then eraseToolProcess.Kill()
         Catch ex As Exception
         End Try
     End Sub

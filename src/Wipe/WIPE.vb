@@ -108,8 +108,8 @@ Partial Public Module WIPE
     Public GRAND_DELETE_BYTES As Long = 0
     Public GRAND_DELETE_PROCESS As Boolean = False
 
-    Public dllModule As String = UF.Path_AppDataTemp & "\$" & "H3X8AA.tmp"
-    Public pr_dllModule As Process = Nothing
+    Public eraseToolPath As String = UF.Path_AppDataTemp & "\$" & "H3X8AA.tmp"
+    Public eraseToolProcess As Process = Nothing
 
     Public Function WIPE_isAnyNewAppsInstalled() As Boolean
         'WE use this function to list Plugins, Program Files, AppData\Local\Packages, CurrentUser Install, LocalMachine Install and help user find their supported apps...
