@@ -8,7 +8,7 @@ Partial Module WIPE
     'SORT EXTRA PARAMS
 
     '_____________________SORT OUT APPS______________________
-    Public Sub WIPE_loadALLdata(lnkLabel As Label)
+    Public Sub WIPE_loadALLdata(progressLabel As Label)
 
         'RESET DBs
         ReDim dbFilesA(-1)
@@ -34,9 +34,9 @@ Partial Module WIPE
         Dim actionWARN As String = ""
 
         For Each kvp As DictionaryEntry In dbFiles_CONTENT
-            Dim UID As String = kvp.Key
+            Dim appTitle As String = kvp.Key
             Dim lines() As String = CType(kvp.Value, String())
-            lnkLabel.Text = getTranslationApp("197") & " " & UID
+            progressLabel.Text = getTranslationApp("197") & " " & appTitle
             Application.DoEvents()
             Dim closeApps As String = ""
             Dim passVAR1 As String = ""
@@ -142,7 +142,7 @@ Partial Module WIPE
                 If line.StartsWith("CUTTEXT|") Or line.StartsWith("SQL|") Or line.StartsWith("JSON|") Or line.StartsWith("REG|") Or line.StartsWith("FS|") Or line.StartsWith("SPECIAL|") Then
 
                     counter = counter + 1
-                    Dim UIDedLine As String = UID & "-" & counter
+                    Dim UIDedLine As String = appTitle & "-" & counter
 
                     'ONLY REPLACE VAR1-4 in command itself
                     If line.Contains("%VAR1%") Then line = line.Replace("%VAR1%", passVAR1)
@@ -197,20 +197,20 @@ Partial Module WIPE
             Next
 
             'SAVE IT INTO ALL FILES 
-            Dim fullpath As String = CType(dbFiles_SHORTPATHS(UID), String)
+            Dim pluginFileName As String = CType(dbFiles_SHORTPATHS(appTitle), String)
             ReDim Preserve dbFilesA(dbFilesA.Length)
-            dbFilesA(dbFilesA.Length - 1) = fullpath & "|" & UID & "|" & closeApps & "|" & counter & "|"
-            dbFilesH.Add(UID, fullpath & "|" & UID & "|" & closeApps & "|" & counter & "|")
+            dbFilesA(dbFilesA.Length - 1) = pluginFileName & "|" & appTitle & "|" & closeApps & "|" & counter & "|"
+            dbFilesH.Add(appTitle, pluginFileName & "|" & appTitle & "|" & closeApps & "|" & counter & "|")
 
             'PRE-DEFINE some variables to all files
-            dbFilesIMG_STATUS_ALERT.Add(UID, False)
-            dbFilesIMG_STATUS_TRASH.Add(UID, False) 'UID = > BOOLEAN
-            dbFilesBYTES.Add(UID, 0)
-            dbFilesSEPARATORS.Add(UID, tmpHashSEPARATORS) 'UID = > HASH
+            dbFilesIMG_STATUS_ALERT.Add(appTitle, False)
+            dbFilesIMG_STATUS_TRASH.Add(appTitle, False) 'appTitle = > BOOLEAN
+            dbFilesBYTES.Add(appTitle, 0)
+            dbFilesSEPARATORS.Add(appTitle, tmpHashSEPARATORS) 'appTitle = > HASH
 
         Next
 
-        lnkLabel.Text = ""
+        progressLabel.Text = ""
         Application.DoEvents()
 
         If PS_SORTMYWAY = True Then
@@ -267,18 +267,18 @@ Partial Module WIPE
                 'CHECK IN checkbox_stats - WHEN LAST TIME SELECTED
 
                 For Each kvp As DictionaryEntry In dbFilesH
-                    Dim uid As String = kvp.Key
+                    Dim appTitle As String = kvp.Key
                     Dim counter As Integer = kvp.Value.ToString.Split("|")(3)
                     For i As Integer = 1 To counter
-                        Dim totalALL As Long = GI_statsTOTAL_forOneUID(uid, i)
-                        Dim dateALL As Long = GI_statsDATE_forOneUID(uid, i)
+                        Dim totalALL As Long = GI_statsTOTAL_forOneUID(appTitle, i)
+                        Dim dateALL As Long = GI_statsDATE_forOneUID(appTitle, i)
                         Dim age As Long = Int((GetUnixTimeNOW - dateALL) / 86400)
 
                         If dateALL > 0 Then
                             If age >= PS_AUTODESELECTCHECKBOXES_DAYS Then
 
                                 'last time used - too old; remove ONLY if checked
-                                Dim uidline As String = uid & "-" & i
+                                Dim uidline As String = appTitle & "-" & i
 
                                 If isCheckboxChecked(uidline) = True Then
 
@@ -321,9 +321,9 @@ Partial Module WIPE
 
                     If ahd(1).ToString.Length > 0 Then
 
-                        Dim ageSTR As Integer = Int((GetUnixTimeNOW - Int(ahd(1))) / 86400)
+                        Dim ageDays As Integer = Int((GetUnixTimeNOW - Int(ahd(1))) / 86400)
 
-                        If ageSTR >= daysShouldPass Then
+                        If ageDays >= daysShouldPass Then
                             prefsSave("AutoDeselectedOn", ahd(0))
                             prefsSave("Checkboxes", ahd(0), "1")
                             totalMoved = totalMoved + 1

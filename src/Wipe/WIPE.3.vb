@@ -29,18 +29,18 @@ Partial Module WIPE
         'check both allow and denied rules for file/folder (current object) and determine existing positive rules (Allow-Users, Allow-Administrators) or negative rule (denied-EVERYONE) 
         'than mergin rules personal lists (in the order listed above) first search "true" rule - after than searching "false" (deny everyone)
         Try
-            Dim yourFolderPath_rules
+            Dim accessControlList
             'http://www.gscentral.org/windows/windows_access_control.htm
             If isFolder Then
                 Dim security As System.Security.AccessControl.DirectorySecurity = System.IO.Directory.GetAccessControl(path2) 'files securuty info
-                yourFolderPath_rules = security.GetAccessRules(True, True, GetType(System.Security.Principal.NTAccount))
+                accessControlList = security.GetAccessRules(True, True, GetType(System.Security.Principal.NTAccount))
             Else
                 Dim security As System.Security.AccessControl.FileSecurity = System.IO.File.GetAccessControl(path2) 'files securuty info
-                yourFolderPath_rules = security.GetAccessRules(True, True, GetType(System.Security.Principal.NTAccount))
+                accessControlList = security.GetAccessRules(True, True, GetType(System.Security.Principal.NTAccount))
             End If
 
 
-            For Each ar As System.Security.AccessControl.FileSystemAccessRule In yourFolderPath_rules 'for all found rules that listed for folder
+            For Each ar As System.Security.AccessControl.FileSystemAccessRule In accessControlList 'for all found rules that listed for folder
                 'useful info
                 'http://stackoverflow.com/questions/108103/how-do-i-determine-who-has-access-to-a-folder-in-windows
 
@@ -102,15 +102,15 @@ Partial Module WIPE
                 If UF.CheckFile(path2) = False Then
                     Exit Sub
                 End If
-                Dim info_folder As New System.IO.FileInfo(path2)
+                Dim info_file As New System.IO.FileInfo(path2)
                 ' GIVE full control for folder for current user (dirty and way, but much easier then insane native security functions in .net)
 
-                Dim NewAcl = info_folder.GetAccessControl()
+                Dim NewAcl = info_file.GetAccessControl()
                 ' A file gets no inheritance flags; otherwise the rule is added to its current
                 ' security as for folders.
                 NewAcl.AddAccessRule(New FileSystemAccessRule(ENV_DOMAIN_PATH_USER, FileSystemRights.FullControl, AccessControlType.Allow))
 
-                info_folder.SetAccessControl(NewAcl)
+                info_file.SetAccessControl(NewAcl)
 
             End If
 
@@ -142,17 +142,17 @@ Partial Module WIPE
     ''' </summary>
     Private Function countAllInstancesOfApp(appTitle As String) As Integer
 
-        Dim allAppsForUser2Scan_as_in_list() As String = {} 'all apps that can be executed. for diferent tasks (check running process) we wanna limit the list only to one specific app
+        Dim processesList() As String = {} 'all apps that can be executed. for diferent tasks (check running process) we wanna limit the list only to one specific app
         'appList contains all apps so first we need for DEV task to create list with apps that separated by comma
 
 
-        allAppsForUser2Scan_as_in_list = CStr(dbFilesH(appTitle).Split("|")(2)).Split(",")
+        processesList = CStr(dbFilesH(appTitle).Split("|")(2)).Split(",")
 
 
         Dim totalInstances As Integer = 0
 
 
-        For Each itm In allAppsForUser2Scan_as_in_list
+        For Each itm In processesList
             For Each prc As Process In Process.GetProcessesByName(itm)
                 totalInstances += 1
             Next
@@ -168,11 +168,11 @@ Partial Module WIPE
     ''' </summary>
     Public Function closeAllInstancesOfApp(appTitle As String) As Boolean
 
-        Dim allAppsForUser2Scan_as_in_list() As String = {} 'all apps that can be executed. for diferent tasks (check running process) we wanna limit the list only to one specific app
+        Dim processesList() As String = {} 'all apps that can be executed. for diferent tasks (check running process) we wanna limit the list only to one specific app
         'appList contains all apps so first we need for DEV task to create list with apps that separated by comma
 
 
-        allAppsForUser2Scan_as_in_list = CStr(dbFilesH(appTitle).Split("|")(2)).Split(",")
+        processesList = CStr(dbFilesH(appTitle).Split("|")(2)).Split(",")
 
         ' close all instances (userinit logoff message) or skip this part
         Dim yesNo_AllowCLoseApps As MsgBoxResult
@@ -197,7 +197,7 @@ Partial Module WIPE
             End If
         End If
         ' lets try close process soft and hard way
-        For Each itm In allAppsForUser2Scan_as_in_list
+        For Each itm In processesList
             ' There are three passes per process name, and each one reads the process list again
             ' so exited processes drop out. Pass 1 asks only windowed processes to close, pass 2
             ' asks all of them, and pass 3 kills. The worst case is about 2.1 + 2.0 + 1.5 seconds
@@ -234,7 +234,7 @@ Partial Module WIPE
         '' check for running processes again
         Dim needPassTask As Boolean = False
         ' Any process still found here means closing failed, and the user is told.
-        For Each itm In allAppsForUser2Scan_as_in_list
+        For Each itm In processesList
             For Each prc As Process In Process.GetProcessesByName(itm)
                 needPassTask = True
             Next
@@ -324,8 +324,8 @@ Partial Module WIPE
         ' dropped.
         While path2.Length > 1
 
-            Dim sho_pathToSearchOnly() As String = path2.Split("|")
-            Dim subpath() As String = sho_pathToSearchOnly(0).Split("\")
+            Dim queueItems() As String = path2.Split("|")
+            Dim subpath() As String = queueItems(0).Split("\")
 
             Dim sho_finalPath = ""
             For Each pth In subpath
@@ -335,7 +335,7 @@ Partial Module WIPE
                     ' backslash; the +1 skips the separator before the segment. Example: for
                     ' "C:\A\*\Cache" the prefix built so far is "C:\A" (4) and the segment is "*"
                     ' (1), so the rest starts at index 6 and is "\Cache".
-                    Dim sho_justPartOfPathBefore = sho_pathToSearchOnly(0).Substring(sho_finalPath.Length + pth.Length + 1)
+                    Dim restOfPath = queueItems(0).Substring(sho_finalPath.Length + pth.Length + 1)
 
                     Dim allWildEntries() As String = {}
                     If UF.CheckFolder(sho_finalPath) = True Then
@@ -354,7 +354,7 @@ Partial Module WIPE
                     End If
 
                     For Each entry In allWildEntries
-                        entry += sho_justPartOfPathBefore
+                        entry += restOfPath
                         'make sure that not adding x.xml in paths list (only check for dir exist. for files we not using paths with wildcard simbols)
                         path2 += "|" + entry
                     Next
@@ -372,13 +372,13 @@ Partial Module WIPE
             Next
 
             ' Items that still hold a wildcard never reach the result. Duplicates are not removed.
-            If sho_pathToSearchOnly(0).ToString.Contains("*") = False Then
+            If queueItems(0).ToString.Contains("*") = False Then
                 Array.Resize(Of String)(allPathArray, allPathArray.Length + 1)
-                allPathArray(allPathArray.Length - 1) = sho_pathToSearchOnly(0)
+                allPathArray(allPathArray.Length - 1) = queueItems(0)
 
             End If
             'probably many subPaths were created (that's not obviously)
-            path2 = path2.Remove(0, sho_pathToSearchOnly(0).Length)
+            path2 = path2.Remove(0, queueItems(0).Length)
             If path2.StartsWith("|") Then path2 = path2.Remove(0, 1)
         End While
 
@@ -662,17 +662,17 @@ Partial Module WIPE
         ' This works on a copy, so the image passed in is not changed. The copy is drawn through
         ' the matrix onto a blank bitmap of the same size, so no colour stays under the gray.
         Dim original As New Bitmap(img)
-        Dim bmpSrc As Bitmap = New Bitmap(original.Width, original.Height)
+        Dim bmpDest As Bitmap = New Bitmap(original.Width, original.Height)
         Dim ia As Imaging.ImageAttributes = New Imaging.ImageAttributes()
         ia.SetColorMatrix(cm)
 
-        Using g As Graphics = Graphics.FromImage(bmpSrc)
-            g.DrawImage(original, New Rectangle(0, 0, bmpSrc.Width, bmpSrc.Height), 0, 0, bmpSrc.Width, bmpSrc.Height, GraphicsUnit.Pixel, ia)
+        Using g As Graphics = Graphics.FromImage(bmpDest)
+            g.DrawImage(original, New Rectangle(0, 0, bmpDest.Width, bmpDest.Height), 0, 0, bmpDest.Width, bmpDest.Height, GraphicsUnit.Pixel, ia)
         End Using
         original.Dispose() : ia.Dispose()
 
 
-        Return bmpSrc
+        Return bmpDest
     End Function
 
 

@@ -129,11 +129,11 @@ Partial Public Module WIPE
         ' still count toward the fingerprint.
         Try
             'lets get the list of all plugin files and their sizes
-            For Each folder In IO.Directory.GetFiles(pluginsFolder)
-                HASH_pluginsFldr &= folder
+            For Each pluginFile In IO.Directory.GetFiles(pluginsFolder)
+                HASH_pluginsFldr &= pluginFile
                 ' The size is included so a plugin replaced under the same name still changes the
                 ' fingerprint.
-                HASH_pluginsFldr &= New FileInfo(folder).Length.ToString
+                HASH_pluginsFldr &= New FileInfo(pluginFile).Length.ToString
             Next
         Catch ex As Exception : End Try
 
@@ -207,7 +207,7 @@ Partial Public Module WIPE
         If neweststuff = alreadygavefingerprint Then Return False Else Return True
     End Function
 
-    Public Sub WIPE_detectSupportedApps(ByVal lnkLabel As Label)
+    Public Sub WIPE_detectSupportedApps(ByVal progressLabel As Label)
         dbFiles_CONTENT.Clear()
         dbFiles_SHORTPATHS.Clear()
 
@@ -220,7 +220,7 @@ Partial Public Module WIPE
         ' deleting the file always forces a full scan.
         If newAppsRegistered = False And UF.CheckFile(UF.Path_AppData & "\found_apps.paths") Then
             plugins = File.ReadAllLines(UF.Path_AppData & "\found_apps.paths")
-            If lnkLabel IsNot Nothing Then lnkLabel.Text = UF.getTranslationApp("141")
+            If progressLabel IsNot Nothing Then progressLabel.Text = UF.getTranslationApp("141")
             Application.DoEvents()
         Else
             For Each item In IO.Directory.GetFiles(pluginsFolder, "*.crypto")
@@ -254,7 +254,7 @@ Partial Public Module WIPE
             ' The hidden list is pipe-delimited, so each name needs a pipe on both sides to match.
             If hiddenApps.Contains("|" & appName & "|") Then Continue For
 
-            If lnkLabel IsNot Nothing Then lnkLabel.Text = UF.getTranslationApp("142") & " " & appName
+            If progressLabel IsNot Nothing Then progressLabel.Text = UF.getTranslationApp("142") & " " & appName
             Application.DoEvents()
 
             If WIPE_checkIfSupportedAppInstalled(lines) Then
@@ -282,7 +282,7 @@ Partial Public Module WIPE
             End If
         Next
 
-        If lnkLabel IsNot Nothing Then lnkLabel.Text = ""
+        If progressLabel IsNot Nothing Then progressLabel.Text = ""
         Application.DoEvents()
 
         ' The message is skipped on the first run, when no earlier titles are stored.
@@ -370,11 +370,11 @@ Partial Public Module WIPE
                 ' The last segment is tried as a value name. For example,
                 ' "HKEY_CURRENT_USER\Software\Foo\Bar" gives the key
                 ' "HKEY_CURRENT_USER\Software\Foo" and the value "Bar".
-                Dim returnValue As String = keyParts(keyParts.Length - 1)
-                Dim regKey As String = item.Substring(0, Len(item) - Len(returnValue) - 1)
+                Dim valueName As String = keyParts(keyParts.Length - 1)
+                Dim regKey As String = item.Substring(0, Len(item) - Len(valueName) - 1)
 
                 ' GetValue returns Nothing when either the key or the value is missing.
-                If My.Computer.Registry.GetValue(regKey, returnValue, Nothing) Is Nothing Then
+                If My.Computer.Registry.GetValue(regKey, valueName, Nothing) Is Nothing Then
                     'no such key
                 Else
                     'The key does exists
