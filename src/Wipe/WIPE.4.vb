@@ -7,23 +7,23 @@ Partial Module WIPE
 
     Function WIPE_Cryptoz(ByVal strPassword As String, ByVal strInputFile As String, ByVal strOutputFile As String, ByVal Direction As Int32) As String
         Dim sPassword As Char() = strPassword.ToCharArray     ' Get password characters
-        Dim uPasswordLength As Integer = sPassword.GetUpperBound(0)   ' Get password length
+        Dim passwordUpperBound As Integer = sPassword.GetUpperBound(0)   ' Get password length
         Dim SHA512 As New SHA512Managed   ' Create hash instance
-        Dim PS_PASS0() As Byte = New Byte(uPasswordLength) {}
+        Dim passwordBytes() As Byte = New Byte(passwordUpperBound) {}
         For i = 0 To sPassword.GetUpperBound(0)
-            PS_PASS0(i) = Asc(sPassword(i))
+            passwordBytes(i) = Asc(sPassword(i))
         Next
-        Dim hash() As Byte = SHA512.ComputeHash(PS_PASS0)
+        Dim hash() As Byte = SHA512.ComputeHash(passwordBytes)
         Dim key(31) As Byte
         For i = 0 To 31
             key(i) = hash(i)
         Next
 
-        Dim PS_PASS1() As Byte = New Byte(uPasswordLength) {}
+        Dim passwordBytesB() As Byte = New Byte(passwordUpperBound) {}
         For i = 0 To sPassword.GetUpperBound(0)
-            PS_PASS1(i) = Asc(sPassword(i))
+            passwordBytesB(i) = Asc(sPassword(i))
         Next
-        Dim hashB() As Byte = SHA512.ComputeHash(PS_PASS1)
+        Dim hashB() As Byte = SHA512.ComputeHash(passwordBytesB)
         Dim IV(15) As Byte
         For i = 32 To 47
             IV(i - 32) = hashB(i)
@@ -48,25 +48,25 @@ Partial Module WIPE
             Dim BytesWritten As Long = 0
             Dim FileLength As Long = InFile.Length
 
-            Dim CryptoTransform As CryptoStream = Nothing
+            Dim cipherStream As CryptoStream = Nothing
             Dim RMCrypto As RijndaelManaged = New RijndaelManaged()
 
 
             Select Case Direction
                 Case 1
-                    CryptoTransform = New CryptoStream(OutFile, RMCrypto.CreateEncryptor(key, IV), CryptoStreamMode.Write)
+                    cipherStream = New CryptoStream(OutFile, RMCrypto.CreateEncryptor(key, IV), CryptoStreamMode.Write)
                 Case -1
-                    CryptoTransform = New CryptoStream(OutFile, RMCrypto.CreateDecryptor(key, IV), CryptoStreamMode.Write)
+                    cipherStream = New CryptoStream(OutFile, RMCrypto.CreateDecryptor(key, IV), CryptoStreamMode.Write)
             End Select
 
             Dim X As Integer
             Do Until BytesWritten >= FileLength
                 X = InFile.Read(Buffer, 0, 4096)
-                CryptoTransform.Write(Buffer, 0, X)
+                cipherStream.Write(Buffer, 0, X)
                 BytesWritten += X
             Loop
 
-            CryptoTransform.Close()
+            cipherStream.Close()
             errorText = ""
         Catch ex As Exception
             errorText = "ERROR: " & ex.Message.ToString
@@ -84,9 +84,9 @@ Partial Module WIPE
     Private Function autoDescription(ByVal originalDescription As String, ByVal action As String, ByVal selectedByDefault As String, ByVal xAdmin As String, ByVal excluding As String, ByVal proOnly As String) As Tuple(Of String, String, String)
         Dim tmpDes As String = action
         Dim splitted() As String = tmpDes.Split(New Char() {"|"c})
-        Dim APPname As String = ""
+        Dim actionTypeLabel As String = ""
 
-        Select Case splitted(0) : Case "REG" : APPname = getTranslationApp("152") : Case "FS" : APPname = getTranslationApp("153") : Case "CUTTEXT" : APPname = getTranslationApp("154") : Case "SPECIAL" : APPname = getTranslationApp("155") : Case "JSON" : APPname = getTranslationApp("156") : Case "SQL" : APPname = getTranslationApp("157") : End Select
+        Select Case splitted(0) : Case "REG" : actionTypeLabel = getTranslationApp("152") : Case "FS" : actionTypeLabel = getTranslationApp("153") : Case "CUTTEXT" : actionTypeLabel = getTranslationApp("154") : Case "SPECIAL" : actionTypeLabel = getTranslationApp("155") : Case "JSON" : actionTypeLabel = getTranslationApp("156") : Case "SQL" : actionTypeLabel = getTranslationApp("157") : End Select
         Do While splitted.Length < 4
             ReDim Preserve splitted(splitted.Length)
             splitted(splitted.Length - 1) = ""
@@ -107,7 +107,7 @@ Partial Module WIPE
         If extractedPATH.Length = 0 Then ReDim Preserve extractedPATH(extractedPATH.Length) : extractedPATH(extractedPATH.Length - 1) = splitted(1)
 
 
-        Dim specEXT As String = extractedPATH(0).Split(New Char() {"\"c})(extractedPATH(0).Split(New Char() {"\"c}).Length - 1)
+        Dim lastFolderName As String = extractedPATH(0).Split(New Char() {"\"c})(extractedPATH(0).Split(New Char() {"\"c}).Length - 1)
 
         Dim allEXT As String = splitted(2)
         Dim specCMD As String = splitted(3)
@@ -133,13 +133,13 @@ Partial Module WIPE
             End If
         End If
 
-        additonalInfo &= getTranslationApp("167") & " " & specEXT & " "
+        additonalInfo &= getTranslationApp("167") & " " & lastFolderName & " "
 
 
         Dim pathCount As Integer = 0
-        For Each eachSpecEXT In extractedPATH
+        For Each eachPath In extractedPATH
             pathCount += 1
-            specialInfoDES &= UCase(getTranslationApp("168")) & " " & pathCount & ": " & eachSpecEXT & vbCrLf
+            specialInfoDES &= UCase(getTranslationApp("168")) & " " & pathCount & ": " & eachPath & vbCrLf
         Next
 
         If specCMD.Contains("DIVE") Then
@@ -155,9 +155,9 @@ Partial Module WIPE
         End If
 
         If originalDescription.Length > 0 Then
-            Return New Tuple(Of String, String, String)(APPname, originalDescription, specialInfoDES)
+            Return New Tuple(Of String, String, String)(actionTypeLabel, originalDescription, specialInfoDES)
         Else
-            Return New Tuple(Of String, String, String)(APPname, additonalInfo, specialInfoDES)
+            Return New Tuple(Of String, String, String)(actionTypeLabel, additonalInfo, specialInfoDES)
         End If
 
     End Function
@@ -186,9 +186,9 @@ Partial Module WIPE
         Dim chkHashtbl As New Hashtable : chkHashtbl = dbCheckboxPREFS(appTitle & "-" & checkboxID.ToString)
         Dim chkMD5stringID As String = GetMD5string(chkHashtbl("ACTION"))
 
-        Dim chkID As String = appTitle & "-" & chkMD5stringID
-        If dbCheckboxSTATSdates.ContainsKey(chkID) Then
-            Return dbCheckboxSTATSdates(chkID)
+        Dim statsKey As String = appTitle & "-" & chkMD5stringID
+        If dbCheckboxSTATSdates.ContainsKey(statsKey) Then
+            Return dbCheckboxSTATSdates(statsKey)
         Else
             Return 0
         End If
@@ -247,18 +247,18 @@ Partial Module WIPE
         Dim chkHashtbl As New Hashtable : chkHashtbl = dbCheckboxPREFS(appTitle & "-" & checkboxID.ToString)
         Dim chkMD5stringID As String = GetMD5string(chkHashtbl("ACTION"))
 
-        Dim chkID As String = appTitle & "-" & chkMD5stringID
-        If dbCheckboxSTATSbytes.ContainsKey(chkID) Then
-            dbCheckboxSTATSbytes(chkID) += bytes2add
+        Dim statsKey As String = appTitle & "-" & chkMD5stringID
+        If dbCheckboxSTATSbytes.ContainsKey(statsKey) Then
+            dbCheckboxSTATSbytes(statsKey) += bytes2add
         Else
-            dbCheckboxSTATSbytes.Add(chkID, bytes2add)
+            dbCheckboxSTATSbytes.Add(statsKey, bytes2add)
         End If
 
         If bytes2add > 0 Then
-            If dbCheckboxSTATSdates.ContainsKey(chkID) Then
-                dbCheckboxSTATSdates(chkID) = GetUnixTimeNOW()
+            If dbCheckboxSTATSdates.ContainsKey(statsKey) Then
+                dbCheckboxSTATSdates(statsKey) = GetUnixTimeNOW()
             Else
-                dbCheckboxSTATSdates.Add(chkID, GetUnixTimeNOW)
+                dbCheckboxSTATSdates.Add(statsKey, GetUnixTimeNOW)
             End If
         End If
     End Sub
@@ -332,13 +332,13 @@ Partial Module WIPE
         theHeart_Processing = theHeart_QUEUE(indexQueue)
         theHeart_QUEUE(indexQueue) = ""
 
-        Dim appTitle As String = theHeart_Processing.Split(New Char() {"|"c})(0)
+        Dim cuid As String = theHeart_Processing.Split(New Char() {"|"c})(0)
         Dim doDelete As Integer = theHeart_Processing.Split(New Char() {"|"c})(1)
-        Dim chkID As Integer = appTitle.Split(New Char() {"-"c})(1)
-        Dim APPNamE As String = appTitle.Split(New Char() {"-"c})(0)
+        Dim chkID As Integer = cuid.Split(New Char() {"-"c})(1)
+        Dim appTitle As String = cuid.Split(New Char() {"-"c})(0)
 
 
-        process1(doDelete, APPNamE, chkID)
+        process1(doDelete, appTitle, chkID)
         theHeart_Processing = ""
 
     End Sub

@@ -364,10 +364,10 @@ Partial Module WIPE
         ' The action is "REG|key|excludes|flags". Only fields 1 to 3 are read.
         Dim bbb As String() = createArray_fixMissingItems(action, "|", 4)
         Dim k_regkey As String = bbb(1)
-        Dim regexcludeWords As String() = {}
+        Dim listOfKeys As String() = {}
         ' "*" means no exclude words. An empty exclude field also sets killAllFLAG below.
         If bbb(2) = "*" Then bbb(2) = ""
-        If bbb(2).Length > 0 Then regexcludeWords = bbb(2).Split(";")
+        If bbb(2).Length > 0 Then listOfKeys = bbb(2).Split(";")
 
         Dim fflags As String = bbb(3)
 
@@ -405,7 +405,7 @@ Partial Module WIPE
         Dim killAllFLAG As Boolean = False
         If bbb(2) = "" Then killAllFLAG = True
 
-        WIPEform.doREGISTRY_RegScanner(doDelete, uid, regscannerSTARTOBJECT, regexcludeWords, fflags, exludeWordsList, divePRG, True, allowROOTdelete, killAllFLAG)
+        WIPEform.doREGISTRY_RegScanner(doDelete, uid, regscannerSTARTOBJECT, listOfKeys, fflags, exludeWordsList, divePRG, True, allowROOTdelete, killAllFLAG)
 
     End Sub
 

@@ -96,7 +96,7 @@ Partial Module WIPE
     End Sub
 
     Private Sub doJSON(ByVal doDelete As Boolean, ByVal uid As String, ByVal action As String, ByVal exludeWordsList As String())
-        Dim fileList_Array As String() = {}
+        Dim pathsX As String() = {}
 
         ' The action is split on "|". Field 1 is the folder, field 2 holds file patterns separated
         ' by ";", and field 3 is the token path. An empty pattern field means no file is scanned.
@@ -108,9 +108,9 @@ Partial Module WIPE
 
         Dim token As String = dataTemp(3)
 
-        fileList_Array = allPossiblePathInPath_AlsoExpandingENVvars(path2json)
+        pathsX = allPossiblePathInPath_AlsoExpandingENVvars(path2json)
 
-        For Each item_PATH As String In fileList_Array
+        For Each item_PATH As String In pathsX
 
             If UF.CheckFolder(item_PATH) = False Then Continue For
 
@@ -200,7 +200,7 @@ Partial Module WIPE
     End Sub
 
     Private Sub doCUTTEXT(ByVal doDelete As Boolean, ByVal uid As String, ByVal action As String, ByVal exludeWordsList As String())
-        Dim fileList_Array As String() = {}
+        Dim pathsX As String() = {}
 
         Dim dataTemp As String() = createArray_fixMissingItems(action, "|", 4)
         Dim path As String = dataTemp(1)
@@ -210,9 +210,9 @@ Partial Module WIPE
 
         Dim StringContain As String = dataTemp(3)
 
-        fileList_Array = allPossiblePathInPath_AlsoExpandingENVvars(path)
+        pathsX = allPossiblePathInPath_AlsoExpandingENVvars(path)
 
-        For Each item_PATH As String In fileList_Array
+        For Each item_PATH As String In pathsX
 
             If UF.CheckFolder(item_PATH) = False Then Continue For
 

@@ -13,11 +13,11 @@ Partial Module WIPE
     ''' Lists every moz_places row of the given database to the uid entry and, if doDelete is set,
     ''' deletes the rows that no bookmark points to.
     ''' </summary>
-    Private Sub X_FF(ByVal doDelete As Boolean, ByVal uid As String, path2SQLiteFile As String, sqlFileName As String)
+    Private Sub X_FF(ByVal doDelete As Boolean, ByVal uid As String, path2SQLiteFolder As String, sqlFileName As String)
         Dim subquery As String = ""
         Try
-            Using DataSource = New SQLiteConnection("Data Source = " & path2SQLiteFile & "\" & sqlFileName & ";"), dbcmd = New SQLiteCommand("SELECT * FROM moz_bookmarks where fk>0", DataSource)
-                DataSource.Open()
+            Using connection = New SQLiteConnection("Data Source = " & path2SQLiteFolder & "\" & sqlFileName & ";"), dbcmd = New SQLiteCommand("SELECT * FROM moz_bookmarks where fk>0", connection)
+                connection.Open()
                 Using objReader = dbcmd.ExecuteReader()
                     Dim tbls = New ArrayList
                     Do While objReader.Read()
@@ -38,8 +38,8 @@ Partial Module WIPE
             Return
         End Try
         Try
-            Using DataSource = New SQLiteConnection("Data Source = " & path2SQLiteFile & "\" & sqlFileName & ";"), dbcmd = New SQLiteCommand("select * from moz_places where id>0" & subquery, DataSource)
-                DataSource.Open()
+            Using connection = New SQLiteConnection("Data Source = " & path2SQLiteFolder & "\" & sqlFileName & ";"), dbcmd = New SQLiteCommand("select * from moz_places where id>0" & subquery, connection)
+                connection.Open()
                 Using objReader = dbcmd.ExecuteReader()
                     Dim tbls = New ArrayList
                     Do While objReader.Read()
@@ -69,8 +69,8 @@ Partial Module WIPE
             Try
                 ' "1=1" lets the exclusions start with AND; with no bookmarks every row is
                 ' deleted.
-                Using DataSource1 = New SQLiteConnection("Data Source = " & path2SQLiteFile & "\" & sqlFileName & ";"), dbcmd1 = New SQLiteCommand("Delete from moz_places where 1=1" & subquery, DataSource1)
-                    DataSource1.Open()
+                Using connection1 = New SQLiteConnection("Data Source = " & path2SQLiteFolder & "\" & sqlFileName & ";"), dbcmd1 = New SQLiteCommand("Delete from moz_places where 1=1" & subquery, connection1)
+                    connection1.Open()
                     dbcmd1.ExecuteNonQuery()
                 End Using
             Catch ex As Exception
