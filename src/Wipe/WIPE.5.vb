@@ -10,28 +10,28 @@ Partial Module WIPE
     Sub update_forAllTheTimeLabels()
 
         If PS_SAVESTATS = True Then
-            Dim xx As Long = prefsGet_Long("Settings", "FirstUseUNIX", 0) 'always exists!
+            Dim firstUsed_UNIX As Long = prefsGet_Long("Settings", "FirstUseUNIX", 0) 'always exists!
             ' The result is whole days since first use, rounded down. For example, 200000 seconds
             ' / 86400 = 2.31, which shows 2 days.
-            Dim xxdays As Long = Int((GetUnixTimeNOW() - xx) / 86400)
+            Dim daysSinceFirstUsed_UNIX As Long = Int((GetUnixTimeNOW() - firstUsed_UNIX) / 86400)
 
-            Dim gggt As Long = GI_statsTOTAL()
-            Dim gggtxt As String = giveCoolNumber(True, gggt)
+            Dim bytesFromAllApps As Long = GI_statsTOTAL()
+            Dim bytesFromAllApps4tooltip As String = giveCoolNumber(True, bytesFromAllApps)
 
-            Dim fff As String = gggtxt & " (" & getTranslationApp("185") & " " & xxdays & " " & getTranslationApp("39") & ")"
+            Dim bytesFromAllApps4indicator As String = bytesFromAllApps4tooltip & " (" & getTranslationApp("185") & " " & daysSinceFirstUsed_UNIX & " " & getTranslationApp("39") & ")"
             ' When nothing has been cleaned yet, powerInfo() is shown instead of a zero total.
-            If gggt > 0 Then
-                WIPEform.Label1.Text = getTranslationApp("184") & vbCrLf & gggtxt
-                WIPEform.Label9.Text = getTranslationApp("183") & ": " & fff
-                WIPEform.Label16.Text = getTranslationApp("183") & ": " & fff
+            If bytesFromAllApps > 0 Then
+                WIPEform.Label1.Text = getTranslationApp("184") & vbCrLf & bytesFromAllApps4tooltip
+                WIPEform.Label9.Text = getTranslationApp("183") & ": " & bytesFromAllApps4indicator
+                WIPEform.Label16.Text = getTranslationApp("183") & ": " & bytesFromAllApps4indicator
             Else
                 WIPEform.Label1.Text = powerInfo()
                 WIPEform.Label9.Text = powerInfo()
                 WIPEform.Label16.Text = powerInfo()
             End If
 
-            WIPEform.Label17.Text = getTranslationApp("183") & ": " & fff
-            WIPEform.Label14.Text = fff
+            WIPEform.Label17.Text = getTranslationApp("183") & ": " & bytesFromAllApps4indicator
+            WIPEform.Label14.Text = bytesFromAllApps4indicator
 
 
         Else
@@ -45,12 +45,12 @@ Partial Module WIPE
         If appTitle_InAList.Length > 0 Then 'if we ever click on an element from WLIST
             If PS_SAVESTATS = True Then
 
-                Dim ggg As Long = 0
+                Dim bytesForThisApp As Long = 0
                 ' Per-app statistics are stored under keys that begin with "appTitle-", so their
                 ' sum gives the all-time total for this app.
-                For Each uuu As DictionaryEntry In dbCheckboxSTATSbytes
-                    If uuu.Key.ToString.StartsWith(appTitle_InAList & "-") Then
-                        ggg += uuu.Value
+                For Each stat As DictionaryEntry In dbCheckboxSTATSbytes
+                    If stat.Key.ToString.StartsWith(appTitle_InAList & "-") Then
+                        bytesForThisApp += stat.Value
                     End If
                 Next
 
@@ -60,10 +60,10 @@ Partial Module WIPE
                     dbCheckboxSTATSdates.Add(appTitle_InAList & "-firstSeen", GetUnixTimeNOW)
                 End If
 
-                Dim xy As Long = Int((GetUnixTimeNOW() - dbCheckboxSTATSdates(appTitle_InAList & "-firstSeen")) / 86400)
+                Dim daysSinceFirstSeen_forThisApp As Long = Int((GetUnixTimeNOW() - dbCheckboxSTATSdates(appTitle_InAList & "-firstSeen")) / 86400)
 
-                Dim aaa As Label = WIPEform.AList.Controls(appTitle_InAList & ",alist,forallthetime")
-                aaa.Text = getTranslationApp("187") & ": " & giveCoolNumber(True, ggg) & " (" & getTranslationApp("185") & " " & xy & " " & getTranslationApp("39") & ")"
+                Dim forAllTheTimeLabel As Label = WIPEform.AList.Controls(appTitle_InAList & ",alist,forallthetime")
+                forAllTheTimeLabel.Text = getTranslationApp("187") & ": " & giveCoolNumber(True, bytesForThisApp) & " (" & getTranslationApp("185") & " " & daysSinceFirstSeen_forThisApp & " " & getTranslationApp("39") & ")"
 
             End If
         End If
@@ -252,8 +252,8 @@ Partial Module WIPE
             ' The grand total is the sum of the cached per-app totals, so other apps do not need
             ' to be recounted.
             Dim grandTotal As Long = 0
-            For Each aaa As DictionaryEntry In dbFilesBYTES
-                grandTotal += aaa.Value
+            For Each appBytes As DictionaryEntry In dbFilesBYTES
+                grandTotal += appBytes.Value
             Next
 
             If withIssues = True And PS_SHOWALERTICONOVERAPP = True Then
@@ -268,20 +268,20 @@ Partial Module WIPE
             End If
 
             '/// wlist
-            Dim aaa1 As LinkLabel = WIPEform.WList.Controls(appTitle & ",gengar")
+            Dim gengarLink As LinkLabel = WIPEform.WList.Controls(appTitle & ",gengar")
             If totalForApp > 0 Then
-                aaa1.Text = giveCoolNumber(False, totalForApp)
+                gengarLink.Text = giveCoolNumber(False, totalForApp)
             Else
-                aaa1.Text = ""
+                gengarLink.Text = ""
             End If
 
             If PS_REDOVERZERO = True Then
                 If totalForApp > 0 Then
-                    aaa1.LinkColor = Color.Red
-                    aaa1.BackColor = Color.MistyRose
+                    gengarLink.LinkColor = Color.Red
+                    gengarLink.BackColor = Color.MistyRose
                 Else
-                    aaa1.LinkColor = Color.Black
-                    aaa1.BackColor = Color.Transparent
+                    gengarLink.LinkColor = Color.Black
+                    gengarLink.BackColor = Color.Transparent
                 End If
             End If
             '/// wlist statistics
@@ -305,24 +305,24 @@ Partial Module WIPE
                     garcounter.LinkColor = Color.Black
                 End If
 
-                Dim aaa As CheckBox = WIPEform.AList.Controls(uid & ",alist,chk")
+                Dim rowCheckBox As CheckBox = WIPEform.AList.Controls(uid & ",alist,chk")
                 If dbCheckboxSTATUS(uid) = CHKStatuses.A_Processing Then
-                    aaa.Enabled = False
+                    rowCheckBox.Enabled = False
                 Else
-                    aaa.Enabled = True
+                    rowCheckBox.Enabled = True
                 End If
 
-                Dim bbb As PictureBox = WIPEform.AList.Controls(uid & ",alist,trash")
+                Dim rowTrash As PictureBox = WIPEform.AList.Controls(uid & ",alist,trash")
                 ' The trash icon stays hidden while an item is unselected, in progress, waiting,
                 ' or blocked by a running app, missing rights or missing PRO.
                 If dbCheckboxSTATUS(uid) = CHKStatuses.A_Processing Or dbCheckboxSTATUS(uid) = CHKStatuses.A_NotSelected Or dbCheckboxSTATUS(uid) = CHKStatuses.A_Waiting Or dbCheckboxSTATUS(uid) = CHKStatuses.Z_AppIsRunning Or dbCheckboxSTATUS(uid) = CHKStatuses.Z_ClosingApp Or dbCheckboxSTATUS(uid) = CHKStatuses.Z_NotAdmin Or dbCheckboxSTATUS(uid) = CHKStatuses.Z_MustPRObutNotPRO Then
-                    bbb.Visible = False
+                    rowTrash.Visible = False
                 Else
-                    bbb.Visible = True
+                    rowTrash.Visible = True
                 End If
 
-                Dim bbb1 As Label = WIPEform.AList.Controls(appTitle & ",alist,gentrackc")
-                bbb1.Text = giveCoolNumber(True, totalForApp)
+                Dim appTotalLabel As Label = WIPEform.AList.Controls(appTitle & ",alist,gentrackc")
+                appTotalLabel.Text = giveCoolNumber(True, totalForApp)
 
             End If
         End If
@@ -346,15 +346,15 @@ Partial Module WIPE
         ElseIf dbCheckboxSTATUS(uid) = CHKStatuses.A_Processing Or dbCheckboxSTATUS(uid) = CHKStatuses.A_DoneReady Then
             Return giveCoolNumber(False, dbCheckboxBYTES(uid))
         Else
-            Dim cca As String = "NA"
-            If dbCheckboxSTATUS(uid) = CHKStatuses.A_Waiting Then cca = getTranslationApp("188")
-            If dbCheckboxSTATUS(uid) = CHKStatuses.Z_AppIsRunning Then cca = getTranslationApp("189")
-            If dbCheckboxSTATUS(uid) = CHKStatuses.Z_Canceled Then cca = getTranslationApp("190")
-            If dbCheckboxSTATUS(uid) = CHKStatuses.Z_ClosingApp Then cca = getTranslationApp("191")
-            If dbCheckboxSTATUS(uid) = CHKStatuses.Z_Issues Then cca = getTranslationApp("192")
-            If dbCheckboxSTATUS(uid) = CHKStatuses.Z_NotAdmin Then cca = getTranslationApp("193")
-            If dbCheckboxSTATUS(uid) = CHKStatuses.Z_MustPRObutNotPRO Then cca = getTranslationApp("194")
-            Return cca
+            Dim statusText As String = "NA"
+            If dbCheckboxSTATUS(uid) = CHKStatuses.A_Waiting Then statusText = getTranslationApp("188")
+            If dbCheckboxSTATUS(uid) = CHKStatuses.Z_AppIsRunning Then statusText = getTranslationApp("189")
+            If dbCheckboxSTATUS(uid) = CHKStatuses.Z_Canceled Then statusText = getTranslationApp("190")
+            If dbCheckboxSTATUS(uid) = CHKStatuses.Z_ClosingApp Then statusText = getTranslationApp("191")
+            If dbCheckboxSTATUS(uid) = CHKStatuses.Z_Issues Then statusText = getTranslationApp("192")
+            If dbCheckboxSTATUS(uid) = CHKStatuses.Z_NotAdmin Then statusText = getTranslationApp("193")
+            If dbCheckboxSTATUS(uid) = CHKStatuses.Z_MustPRObutNotPRO Then statusText = getTranslationApp("194")
+            Return statusText
         End If
     End Function
 
@@ -362,14 +362,14 @@ Partial Module WIPE
     Private Sub doREGISTRY(ByVal doDelete As Boolean, ByVal uid As String, ByVal action As String, ByVal exludeWordsList() As String)
 
         ' The action is "REG|key|excludes|flags". Only fields 1 to 3 are read.
-        Dim bbb As String() = createArray_fixMissingItems(action, "|", 4)
-        Dim k_regkey As String = bbb(1)
+        Dim infoPARTS As String() = createArray_fixMissingItems(action, "|", 4)
+        Dim k_regkey As String = infoPARTS(1)
         Dim listOfKeys As String() = {}
         ' "*" means no exclude words. An empty exclude field also sets killAllFLAG below.
-        If bbb(2) = "*" Then bbb(2) = ""
-        If bbb(2).Length > 0 Then listOfKeys = bbb(2).Split(";")
+        If infoPARTS(2) = "*" Then infoPARTS(2) = ""
+        If infoPARTS(2).Length > 0 Then listOfKeys = infoPARTS(2).Split(";")
 
-        Dim fflags As String = bbb(3)
+        Dim fflags As String = infoPARTS(3)
 
         ' The hive is HKEY_CURRENT_USER unless the key starts with HKEY_LOCAL_MACHINE.
         Dim HKAREA As RegistryKey = Microsoft.Win32.Registry.CurrentUser
@@ -391,11 +391,11 @@ Partial Module WIPE
 
 
         If PS_MANUALLY_EXCLUDED_ITEMS.Count > 0 Then
-            For DRKT = 0 To PS_MANUALLY_EXCLUDED_ITEMS.Length - 1
+            For i = 0 To PS_MANUALLY_EXCLUDED_ITEMS.Length - 1
                 ' The parameter is ByVal, so resizing it creates a new array here. The caller's
                 ' array is left without the manual exclusions.
                 Array.Resize(exludeWordsList, exludeWordsList.Length + 1)
-                exludeWordsList(exludeWordsList.Length - 1) = PS_MANUALLY_EXCLUDED_ITEMS(DRKT)
+                exludeWordsList(exludeWordsList.Length - 1) = PS_MANUALLY_EXCLUDED_ITEMS(i)
             Next
         End If
 
@@ -403,7 +403,7 @@ Partial Module WIPE
         regscannerSTARTOBJECT.HKAREA = HKAREA
         regscannerSTARTOBJECT.PATH = path
         Dim killAllFLAG As Boolean = False
-        If bbb(2) = "" Then killAllFLAG = True
+        If infoPARTS(2) = "" Then killAllFLAG = True
 
         WIPEform.doREGISTRY_RegScanner(doDelete, uid, regscannerSTARTOBJECT, listOfKeys, fflags, exludeWordsList, divePRG, True, allowROOTdelete, killAllFLAG)
 

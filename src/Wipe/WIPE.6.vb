@@ -320,16 +320,16 @@ Partial Module WIPE
         End If
 
         If mode = "X_CLIPBOARD" Then
-            Dim resS As String = getClipboardContents()
-            updateCheckboxData(uid, False, resS.Length, resS & vbCrLf, "")
+            Dim clipboardText As String = getClipboardContents()
+            updateCheckboxData(uid, False, clipboardText.Length, clipboardText & vbCrLf, "")
             ' The contents are reported before the clipboard is cleared.
             If doDelete = True Then My.Computer.Clipboard.Clear()
         End If
 
         If mode = "X_BIN" Then
-            Dim B As Long = BIN_Calculate()
-            ' B may be -1 on failure or capped at &H7FFFFFFF.
-            updateCheckboxData(uid, False, B, "", "")
+            Dim binSize As Long = BIN_Calculate()
+            ' binSize may be -1 on failure or capped at &H7FFFFFFF.
+            updateCheckboxData(uid, False, binSize, "", "")
             If doDelete = True Then BIN_Empty()
         End If
 
@@ -343,9 +343,9 @@ Partial Module WIPE
         ' the prompt does not repeat.
         Dim started As Long = UF.prefsGet_Long("Settings", "AutoExcludeStarted", 0)
         If started = 0 Then
-            Dim A As MsgBoxResult = MsgBox(UF.getTranslationApp("195") & vbCrLf & vbCrLf & path2problemFileOrFolder & vbCrLf & vbCrLf & UF.getTranslationApp("196"), MsgBoxStyle.Exclamation + MsgBoxStyle.YesNo, perAppOnly.SoftwareTitle)
+            Dim answer As MsgBoxResult = MsgBox(UF.getTranslationApp("195") & vbCrLf & vbCrLf & path2problemFileOrFolder & vbCrLf & vbCrLf & UF.getTranslationApp("196"), MsgBoxStyle.Exclamation + MsgBoxStyle.YesNo, perAppOnly.SoftwareTitle)
             ' Answering No turns the feature off for this session and saves "N".
-            If A = MsgBoxResult.No Then
+            If answer = MsgBoxResult.No Then
                 PS_AUTOEXCLUDE = False
                 UF.prefsSave("Settings", "AutoExcludeFiles", "N")
                 Exit Sub
@@ -476,17 +476,17 @@ Partial Module WIPE
 
         If UF.CheckFolder(WPath) = False Then Exit Sub
 
-        Dim DB As String() = {}
+        Dim cacheFiles As String() = {}
         Try
-            DB = Directory.GetFiles(WPath, "*.db", SearchOption.AllDirectories)
+            cacheFiles = Directory.GetFiles(WPath, "*.db", SearchOption.AllDirectories)
         Catch ex As Exception
             Exit Sub
         End Try
 
-        For Each L As String In DB
+        For Each cacheFile As String In cacheFiles
             ' EndsWith is case-sensitive, so a name ending in ".DB" is listed by GetFiles but
             ' neither reported nor deleted.
-            If L.EndsWith(".db") Then updateCheckboxData(uid, False, 0, L & vbCrLf, "")
+            If cacheFile.EndsWith(".db") Then updateCheckboxData(uid, False, 0, cacheFile & vbCrLf, "")
         Next
 
         ' Only the root IconCache.db is counted toward the size, not the other .db files.
@@ -499,14 +499,14 @@ Partial Module WIPE
 
         If doDelete = True Then
 
-            Dim X As New ProcessStartInfo()
+            Dim startInfo As New ProcessStartInfo()
             Try
                 ' Explorer is killed first so it releases its hold on the cache files. The 200 ms
                 ' pause gives it time to exit before the deletes.
-                X.Arguments = "/F /IM explorer.exe"
-                X.FileName = "taskkill"
-                X.WindowStyle = ProcessWindowStyle.Hidden
-                Process.Start(X).WaitForExit()
+                startInfo.Arguments = "/F /IM explorer.exe"
+                startInfo.FileName = "taskkill"
+                startInfo.WindowStyle = ProcessWindowStyle.Hidden
+                Process.Start(startInfo).WaitForExit()
                 Application.DoEvents()
                 Thread.Sleep(200)
             Catch ex As Exception
@@ -515,11 +515,11 @@ Partial Module WIPE
 
             ' The list gathered before Explorer was killed is reused, so no new cache file is
             ' deleted.
-            For Each L As String In DB
-                If L.EndsWith(".db") Then
+            For Each cacheFile As String In cacheFiles
+                If cacheFile.EndsWith(".db") Then
                     Try
-                        SetAttr(L, FileAttribute.Normal)
-                        Kill(L)
+                        SetAttr(cacheFile, FileAttribute.Normal)
+                        Kill(cacheFile)
                     Catch ex As Exception
                     End Try
                 End If
@@ -528,10 +528,10 @@ Partial Module WIPE
             ' Explorer is restarted even if some deletes failed, because it was killed above.
             Try
 
-                X.Arguments = ""
-                X.FileName = "explorer.exe"
-                X.WindowStyle = ProcessWindowStyle.Normal
-                Process.Start(X)
+                startInfo.Arguments = ""
+                startInfo.FileName = "explorer.exe"
+                startInfo.WindowStyle = ProcessWindowStyle.Normal
+                Process.Start(startInfo)
             Catch ex As Exception
                 updateCheckboxData(uid, False, 0, "", "Failed to restart EXPLORER" & vbCrLf)
             End Try
