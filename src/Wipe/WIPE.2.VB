@@ -80,20 +80,20 @@ Partial Module WIPE
 
             If closeApps.EndsWith(",") = True Then closeApps = closeApps.Substring(0, closeApps.Length - 1)
 
-            For Each FFa As String In filesAdded
-                If CheckFile(FFa) = True Then
+            For Each addedFile As String In filesAdded
+                If CheckFile(addedFile) = True Then
                     Dim filecontent() As String = {}
-                    If FFa.EndsWith(".crypto") = True Then
-                        WIPE_Cryptoz(SoftwareTitle, FFa, Path_AppDataTemp & "\tempE.tmp", -1)
+                    If addedFile.EndsWith(".crypto") = True Then
+                        WIPE_Cryptoz(SoftwareTitle, addedFile, Path_AppDataTemp & "\tempE.tmp", -1)
                         filecontent = File.ReadAllLines(Path_AppDataTemp & "\tempE.tmp")
                         KillFileIfExists(Path_AppDataTemp & "\tempE.tmp")
                     End If
-                    If FFa.EndsWith(".txt") = True Then
-                        filecontent = File.ReadAllLines(FFa)
+                    If addedFile.EndsWith(".txt") = True Then
+                        filecontent = File.ReadAllLines(addedFile)
                     End If
-                    For Each LL In filecontent
+                    For Each addedLine In filecontent
                         ReDim Preserve lines(lines.Length)
-                        lines(lines.Length - 1) = LL
+                        lines(lines.Length - 1) = addedLine
                     Next
                 End If
             Next
@@ -218,12 +218,12 @@ Partial Module WIPE
             'Sort apps way I want it
             ' SEE FILE: apps_sorting.titles
             Dim dbFilesB() As String = {}
-            Dim linesX() As String = {}
+            Dim sortingTitles() As String = {}
             If CheckFile(Path_AppData & "\apps_sorting.titles") = True Then
-                linesX = File.ReadAllLines(Path_AppData & "\apps_sorting.titles")
+                sortingTitles = File.ReadAllLines(Path_AppData & "\apps_sorting.titles")
             End If
 
-            For Each line In linesX
+            For Each line In sortingTitles
                 For Each line2 In dbFilesA
                     If line2.Contains("|" & line & "|") = True Then
                         ReDim Preserve dbFilesB(dbFilesB.Length)
@@ -257,12 +257,12 @@ Partial Module WIPE
         If PS_AUTODESELECTCHECKBOXES = True Then
 
             'CHECK .INI' file (one that appears once each day)
-            Dim datax As Long = prefsGet_Long("Settings", "AutoDeselectRecentCheck", 0)
-            If datax < GetUnixTimeNOW() - 86400 Then
+            Dim lastCheck As Long = prefsGet_Long("Settings", "AutoDeselectRecentCheck", 0)
+            If lastCheck < GetUnixTimeNOW() - 86400 Then
                 prefsSave("Settings", "AutoDeselectRecentCheck", GetUnixTimeNOW())
 
-                Dim ohm As New Hashtable
-                ohm.Clear()
+                Dim checkboxes2disable As New Hashtable
+                checkboxes2disable.Clear()
 
                 'CHECK IN checkbox_stats - WHEN LAST TIME SELECTED
 
@@ -282,7 +282,7 @@ Partial Module WIPE
 
                                 If isCheckboxChecked(uidline) = True Then
 
-                                    ohm.Add(uidline, age)
+                                    checkboxes2disable.Add(uidline, age)
 
                                 End If
 
@@ -291,8 +291,8 @@ Partial Module WIPE
                     Next
                 Next
 
-                If ohm.Count > 0 Then
-                    autoDisableChk_DIALOG(ohm)
+                If checkboxes2disable.Count > 0 Then
+                    autoDisableChk_DIALOG(checkboxes2disable)
                 End If
 
             End If
@@ -317,15 +317,15 @@ Partial Module WIPE
 
             For Each line In linesA
                 If line.Contains("=") = True Then
-                    Dim ahd() As String = line.Split("=")
+                    Dim keyValue() As String = line.Split("=")
 
-                    If ahd(1).ToString.Length > 0 Then
+                    If keyValue(1).ToString.Length > 0 Then
 
-                        Dim ageDays As Integer = Int((GetUnixTimeNOW - Int(ahd(1))) / 86400)
+                        Dim ageDays As Integer = Int((GetUnixTimeNOW - Int(keyValue(1))) / 86400)
 
                         If ageDays >= daysShouldPass Then
-                            prefsSave("AutoDeselectedOn", ahd(0))
-                            prefsSave("Checkboxes", ahd(0), "1")
+                            prefsSave("AutoDeselectedOn", keyValue(0))
+                            prefsSave("Checkboxes", keyValue(0), "1")
                             totalMoved = totalMoved + 1
                         End If
 
@@ -404,12 +404,12 @@ Partial Module WIPE
 
             'hash PREFS = > 'ACTION', ['DESCRIPTION-WHERE'], ['DESCRIPTION-SHORT'], ['DESCRIPTION-LONG'], ['ADMIN'], ['ASK'], ['EXCLUDE', ''], ['BY-DEFAULT'], ['PRO']
 
-            Dim hashTMP1 As New Hashtable
-            hashTMP1 = CType(dbCheckboxPREFS(CType(kvp.Key.ToString, String)), Hashtable)
+            Dim checkboxPrefs As New Hashtable
+            checkboxPrefs = CType(dbCheckboxPREFS(CType(kvp.Key.ToString, String)), Hashtable)
 
             Dim appUID As String() = kvp.Key.ToString.Split("-")
             Dim item As New ListViewItem(appUID(0))
-            item.SubItems.Add(hashTMP1("DESCRIPTION-SHORT"))
+            item.SubItems.Add(checkboxPrefs("DESCRIPTION-SHORT"))
             item.SubItems.Add(kvp.Value)
             item.Checked = True
             item.Tag = kvp.Key.ToString
@@ -472,14 +472,14 @@ Partial Module WIPE
         Dim uform As Form = sender.parent
         Dim listV As ListView = uform.Controls("area-listview")
 
-        For Each mf As ListViewItem In listV.Items
+        For Each item As ListViewItem In listV.Items
 
-            If mf.Checked = True Then
+            If item.Checked = True Then
 
                 'mark them for next time when they
                 'are selected automatically
 
-                Dim uid As String = mf.Tag.ToString
+                Dim uid As String = item.Tag.ToString
                 prefsSave("Checkboxes", uid, "0")
                 prefsSave("AutoDeselectedOn", uid, GetUnixTimeNOW())
 
@@ -490,13 +490,13 @@ Partial Module WIPE
 
     Private Sub autoDisableChk_button3_click(sender As Object, e As EventArgs)
 
-        Dim newX As Integer = PS_AUTODESELECTCHECKBOXES_DAYS + 14
+        Dim newDays As Integer = PS_AUTODESELECTCHECKBOXES_DAYS + 14
 
-        Dim mm As MsgBoxResult = MsgBox("This will extend check period from " & PS_AUTODESELECTCHECKBOXES_DAYS & " to " & newX & " days. Are you sure?", MsgBoxStyle.Information + MsgBoxStyle.YesNo, SoftwareTitle)
-        If mm = MsgBoxResult.No Then Exit Sub
+        Dim answer As MsgBoxResult = MsgBox("This will extend check period from " & PS_AUTODESELECTCHECKBOXES_DAYS & " to " & newDays & " days. Are you sure?", MsgBoxStyle.Information + MsgBoxStyle.YesNo, SoftwareTitle)
+        If answer = MsgBoxResult.No Then Exit Sub
 
-        PS_AUTODESELECTCHECKBOXES_DAYS = newX
-        prefsSave("Settings", "AutoDeselectCheckboxes-DAYS", newX.ToString)
+        PS_AUTODESELECTCHECKBOXES_DAYS = newDays
+        prefsSave("Settings", "AutoDeselectCheckboxes-DAYS", newDays.ToString)
 
         Dim uform As Form = sender.parent
         uform.Close()

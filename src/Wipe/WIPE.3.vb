@@ -127,14 +127,14 @@ Partial Module WIPE
     ''' Example: "a|b" with "|" and 4 gives {"a","b","",""}.
     ''' </summary>
     Public Function createArray_fixMissingItems(stri As String, splitter As String, shouldBeLength As Integer) As String()
-        Dim b() As String = stri.Split(splitter)
+        Dim parts() As String = stri.Split(splitter)
 
-        While b.Length < shouldBeLength
-            Array.Resize(Of String)(b, b.Length + 1)
-            b(b.Length - 1) = ""
+        While parts.Length < shouldBeLength
+            Array.Resize(Of String)(parts, parts.Length + 1)
+            parts(parts.Length - 1) = ""
         End While
 
-        Return b
+        Return parts
     End Function
 
     ''' <summary>
@@ -232,14 +232,14 @@ Partial Module WIPE
         Next
 
         '' check for running processes again
-        Dim needPassTask As Boolean = False
+        Dim failedToClose As Boolean = False
         ' Any process still found here means closing failed, and the user is told.
         For Each itm In processesList
             For Each prc As Process In Process.GetProcessesByName(itm)
-                needPassTask = True
+                failedToClose = True
             Next
         Next
-        If needPassTask = True Then
+        If failedToClose = True Then
             MsgBox(UF.getTranslationApp("151") + vbNewLine + vbNewLine + CStr(appTitle), vbExclamation, perAppOnly.SoftwareTitle)
             Return False
         End If
@@ -327,7 +327,7 @@ Partial Module WIPE
             Dim queueItems() As String = path2.Split("|")
             Dim subpath() As String = queueItems(0).Split("\")
 
-            Dim sho_finalPath = ""
+            Dim prefixPath = ""
             For Each pth In subpath
 
                 If pth.Contains("*") Then
@@ -335,16 +335,16 @@ Partial Module WIPE
                     ' backslash; the +1 skips the separator before the segment. Example: for
                     ' "C:\A\*\Cache" the prefix built so far is "C:\A" (4) and the segment is "*"
                     ' (1), so the rest starts at index 6 and is "\Cache".
-                    Dim restOfPath = queueItems(0).Substring(sho_finalPath.Length + pth.Length + 1)
+                    Dim restOfPath = queueItems(0).Substring(prefixPath.Length + pth.Length + 1)
 
                     Dim allWildEntries() As String = {}
-                    If UF.CheckFolder(sho_finalPath) = True Then
+                    If UF.CheckFolder(prefixPath) = True Then
                         Try
                             ' Only the top level of the prefix is searched, so the mask matches
                             ' one folder name. A match such as C:\A\X goes onto the queue as
                             ' "C:\A\X\Cache". If the prefix folder is missing or cannot be listed
                             ' there are no matches, and the item yields nothing.
-                            For Each foundFolderByPattern As String In My.Computer.FileSystem.GetDirectories(sho_finalPath, FileIO.SearchOption.SearchTopLevelOnly, pth)
+                            For Each foundFolderByPattern As String In My.Computer.FileSystem.GetDirectories(prefixPath, FileIO.SearchOption.SearchTopLevelOnly, pth)
                                 Array.Resize(Of String)(allWildEntries, allWildEntries.Length + 1)
                                 allWildEntries(allWildEntries.Length - 1) = foundFolderByPattern
                             Next
@@ -363,10 +363,10 @@ Partial Module WIPE
                     ' are expanded when the new items come round in the queue.
                     Exit For 'on first found wildcard pattern full upper loop should be aborted, all found subPaths are added (if any) or no one path is created (if no folder matched by mask)
                 Else
-                    If sho_finalPath.Length = 0 Then
-                        sho_finalPath = pth
+                    If prefixPath.Length = 0 Then
+                        prefixPath = pth
                     Else
-                        sho_finalPath += "\" + pth
+                        prefixPath += "\" + pth
                     End If
                 End If
             Next
@@ -384,7 +384,7 @@ Partial Module WIPE
 
         Return allPathArray
     End Function
-    Private Function convertSpecialVariables(aaa As String) As String
+    Private Function convertSpecialVariables(encodedPath As String) As String
 
         'APPDATA
         'LOCALAPPDATA
@@ -400,8 +400,8 @@ Partial Module WIPE
         Dim result = ""
         Dim paths2Check As String = ""
         Dim paths2CheckX86 As String
-        If aaa.Contains("%locallow%") Then
-            paths2Check = aaa.Replace("%locallow%", Environment.ExpandEnvironmentVariables("%appdata%\..\LocalLow"))
+        If encodedPath.Contains("%locallow%") Then
+            paths2Check = encodedPath.Replace("%locallow%", Environment.ExpandEnvironmentVariables("%appdata%\..\LocalLow"))
             ' If %appdata% could not be expanded, the replaced text still holds a variable and no
             ' result is taken from it.
             If paths2Check.Contains("%locallow%") Or paths2Check.Contains("%appdata%") Then
@@ -410,15 +410,15 @@ Partial Module WIPE
             End If
         End If
 
-        If aaa.Contains("%packages%") Then
-            paths2Check = aaa.Replace("%packages%", Environment.ExpandEnvironmentVariables("%localappdata%\Packages"))
+        If encodedPath.Contains("%packages%") Then
+            paths2Check = encodedPath.Replace("%packages%", Environment.ExpandEnvironmentVariables("%localappdata%\Packages"))
             If paths2Check.Contains("%packages%") Or paths2Check.Contains("%localappdata%") Then
             Else
                 result = paths2Check + "|"
             End If
         End If
 
-        If aaa.Contains("%pf2%") Then
+        If encodedPath.Contains("%pf2%") Then
 
             'http://www.windows-on-net.com/2012/04/detailed-guide-%E2%80%93-how-to-access-wow64-view-of-registry-hklm%CB%86softwarewow64node-{4d36e973-e325-11ce-bfc1-08002be10318}/
             paths2Check = Environment.ExpandEnvironmentVariables("%programfiles%")
@@ -433,15 +433,15 @@ Partial Module WIPE
 
             ' Example: "%pf2%\App" becomes "C:\Program Files\App|C:\Program Files (x86)\App" once
             ' the trailing "|" is removed below.
-            If paths2Check.Length > 0 Then result += aaa.Replace("%pf2%", paths2Check) + "|"
-            If paths2CheckX86.Length > 0 Then result += aaa.Replace("%pf2%", paths2CheckX86) + "|"
+            If paths2Check.Length > 0 Then result += encodedPath.Replace("%pf2%", paths2Check) + "|"
+            If paths2CheckX86.Length > 0 Then result += encodedPath.Replace("%pf2%", paths2CheckX86) + "|"
         End If
 
         If result.Length > 0 Then
             Return result.Remove(result.Length - 1)
         Else
             ' No variable was resolved, so the input comes back unchanged, % signs included.
-            Return (aaa)
+            Return (encodedPath)
         End If
     End Function
     Public Function giveCoolNumber(isGeneralCounter As Boolean, someNumber As Long) As String
@@ -612,7 +612,7 @@ Partial Module WIPE
             originalLocationPath = UF.Path_ProgramFiles_AppOnly
             fileName = "defLogo100.png"
         End If
-        Dim sho_cacheImg As String = Int(PS_GRAYSCALEICONS) & "x" & sizeX & "x" & sizeY & "-" & fileName
+        Dim cachedImageName As String = Int(PS_GRAYSCALEICONS) & "x" & sizeX & "x" & sizeY & "-" & fileName
 
         If PS_USEIMAGECACHING = False Then
 
@@ -623,26 +623,26 @@ Partial Module WIPE
             Return img
         Else
             'if image && requested image size && requested type == cached one .. return cached
-            If CheckFile(path2cachedImages + "\" + sho_cacheImg) = True Then
+            If CheckFile(path2cachedImages + "\" + cachedImageName) = True Then
 
                 ' A cache hit is returned as stored, with no resize and no gray conversion.
-                Dim sho_img_cached As Image = GetImageFromFile_WithoutLocking(path2cachedImages + "\" + sho_cacheImg)
+                Dim sho_img_cached As Image = GetImageFromFile_WithoutLocking(path2cachedImages + "\" + cachedImageName)
                 Return sho_img_cached
             End If
             'image found but size != requested size (cache miss). rebuild requested size image anyway
 
-            Dim sho_img As Image = Nothing
-            sho_img = GetImageFromFile_WithoutLocking(originalLocationPath + "\" + fileName)
-            sho_img = reSizeImage(sho_img, sizeX, sizeY)
-            If PS_GRAYSCALEICONS Then sho_img = convert2grayscale(sho_img)
+            Dim img As Image = Nothing
+            img = GetImageFromFile_WithoutLocking(originalLocationPath + "\" + fileName)
+            img = reSizeImage(img, sizeX, sizeY)
+            If PS_GRAYSCALEICONS Then img = convert2grayscale(img)
             ' The cache folder must already exist, because Save does not create it; any error here
             ' goes to the caller.
-            Using cachedFile As New FileStream(path2cachedImages + "\" + sho_cacheImg, FileMode.Create)
-                sho_img.Save(cachedFile, Imaging.ImageFormat.Png)
+            Using cachedFile As New FileStream(path2cachedImages + "\" + cachedImageName, FileMode.Create)
+                img.Save(cachedFile, Imaging.ImageFormat.Png)
             End Using
 
 
-            Return sho_img 'return resized image (size that requested) with convert 2 gray if needed
+            Return img 'return resized image (size that requested) with convert 2 gray if needed
 
 
         End If

@@ -195,16 +195,16 @@ Partial Public Module WIPE
             subkey2.Close()
         Catch ex As Exception : End Try
 
-        Dim alreadygavefingerprint As String = UF.prefsGet_String("Settings", "APPS-FINGERPRINT", "")
+        Dim storedFingerprint As String = UF.prefsGet_String("Settings", "APPS-FINGERPRINT", "")
         ' Changing the order or set of parts joined here changes every stored fingerprint, so each
         ' user gets one full rescan after such a change.
-        Dim neweststuff As String = UF.GetMD5string(HASH_DATE & HASH_APPVER & HASH_pluginsFldr & HASH_ProgramFiles & HASH_ProgramFiles86 & HASH_LocalPackages & HASH_CU_UNINSTALL & HASH_LM_UNINSTALL)
+        Dim newFingerprint As String = UF.GetMD5string(HASH_DATE & HASH_APPVER & HASH_pluginsFldr & HASH_ProgramFiles & HASH_ProgramFiles86 & HASH_LocalPackages & HASH_CU_UNINSTALL & HASH_LM_UNINSTALL)
         ' The new fingerprint is saved before detection runs, so a second call in the same session
         ' returns False unless something changed in between.
-        UF.prefsSave("Settings", "APPS-FINGERPRINT", neweststuff)
+        UF.prefsSave("Settings", "APPS-FINGERPRINT", newFingerprint)
 
         ' Also returns True on first run, when no fingerprint is stored yet.
-        If neweststuff = alreadygavefingerprint Then Return False Else Return True
+        If newFingerprint = storedFingerprint Then Return False Else Return True
     End Function
 
     Public Sub WIPE_detectSupportedApps(ByVal progressLabel As Label)
