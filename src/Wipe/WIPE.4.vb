@@ -44,7 +44,6 @@ Partial Module WIPE
             OutFile.SetLength(0)
 
             Dim Buffer(4096) As Byte
-            Dim BytesRead As Long
             Dim BytesWritten As Long = 0
             Dim FileLength As Long = InFile.Length
 
@@ -59,11 +58,11 @@ Partial Module WIPE
                     cipherStream = New CryptoStream(OutFile, RMCrypto.CreateDecryptor(key, IV), CryptoStreamMode.Write)
             End Select
 
-            Dim X As Integer
+            Dim BytesRead As Integer
             Do Until BytesWritten >= FileLength
-                X = InFile.Read(Buffer, 0, 4096)
-                cipherStream.Write(Buffer, 0, X)
-                BytesWritten += X
+                BytesRead = InFile.Read(Buffer, 0, 4096)
+                cipherStream.Write(Buffer, 0, BytesRead)
+                BytesWritten += BytesRead
             Loop
 
             cipherStream.Close()
@@ -117,19 +116,19 @@ Partial Module WIPE
         If splitted(0) = "SQL" Then additonalInfo &= specCMD & " table in db " : specialInfoDES &= "SQL TABLE: " & specCMD & vbCrLf
 
 
-        Dim chkSTR As String = UCase(getTranslationApp("210"))
-        If splitted(0) = "REG" Then chkSTR = UCase(getTranslationApp("211"))
+        Dim valueType As String = UCase(getTranslationApp("210"))
+        If splitted(0) = "REG" Then valueType = UCase(getTranslationApp("211"))
 
         If allEXT.Contains(";") Then
             additonalInfo &= allEXT.Split(New Char() {";"c})(0) & " " & getTranslationApp("165") & " "
-            specialInfoDES &= chkSTR & ": " & allEXT.Replace(";", "; ") & vbCrLf
+            specialInfoDES &= valueType & ": " & allEXT.Replace(";", "; ") & vbCrLf
         Else
             If allEXT = "*" Or allEXT = "*.*" Or allEXT.Length = 0 Then
                 additonalInfo &= getTranslationApp("166") & " "
-                specialInfoDES &= chkSTR & ": " & getTranslationApp("166") & vbCrLf
+                specialInfoDES &= valueType & ": " & getTranslationApp("166") & vbCrLf
             Else
                 additonalInfo &= allEXT & " "
-                specialInfoDES &= chkSTR & ": " & allEXT & vbCrLf
+                specialInfoDES &= valueType & ": " & allEXT & vbCrLf
             End If
         End If
 
