@@ -143,13 +143,13 @@ Partial Module WIPE
         Dim LOG_ISSUES As String = ""
         Dim LOG_PROCESSED_OK As String = ""
 
-        Dim DOIT() As Boolean
+        Dim deletePasses() As Boolean
 
         ' A scan runs one pass that deletes nothing. A delete runs two passes: first it deletes,
         ' then it rescans, so the size shown afterwards is what remains.
-        If doDelete = False Then DOIT = {False}
-        If doDelete = True Then DOIT = {True, False}
-        For Each itsTime In DOIT
+        If doDelete = False Then deletePasses = {False}
+        If doDelete = True Then deletePasses = {True, False}
+        For Each deleteThisPass In deletePasses
 
             ' Each pass starts from zero bytes and empty logs. Without this, the rescan would add
             ' its bytes on top of the delete pass.
@@ -161,16 +161,16 @@ Partial Module WIPE
 
             ' ACTION begins with a type prefix, and the whole string is passed on to that handler.
             ' SPECIAL is the only handler that gets no exclude list.
-            If dbPrefs("ACTION").StartsWith("CUTTEXT|") = True Then doCUTTEXT(itsTime, localUID, dbPrefs("ACTION"), excludeWordsList)
-            If dbPrefs("ACTION").StartsWith("JSON|") = True Then doJSON(itsTime, localUID, dbPrefs("ACTION"), excludeWordsList)
-            If dbPrefs("ACTION").StartsWith("SQL|") = True Then WIPEform.doSQL(itsTime, localUID, dbPrefs("ACTION"), excludeWordsList)
-            If dbPrefs("ACTION").StartsWith("SPECIAL|") = True Then doSPECIAL(itsTime, localUID, dbPrefs("ACTION"))
-            If dbPrefs("ACTION").StartsWith("REG|") = True Then doREGISTRY(itsTime, localUID, dbPrefs("ACTION"), excludeWordsList)
-            If dbPrefs("ACTION").StartsWith("FS|") = True Then WIPEform.doFILESYSTEM(itsTime, localUID, dbPrefs("ACTION"), excludeWordsList)
+            If dbPrefs("ACTION").StartsWith("CUTTEXT|") = True Then doCUTTEXT(deleteThisPass, localUID, dbPrefs("ACTION"), excludeWordsList)
+            If dbPrefs("ACTION").StartsWith("JSON|") = True Then doJSON(deleteThisPass, localUID, dbPrefs("ACTION"), excludeWordsList)
+            If dbPrefs("ACTION").StartsWith("SQL|") = True Then WIPEform.doSQL(deleteThisPass, localUID, dbPrefs("ACTION"), excludeWordsList)
+            If dbPrefs("ACTION").StartsWith("SPECIAL|") = True Then doSPECIAL(deleteThisPass, localUID, dbPrefs("ACTION"))
+            If dbPrefs("ACTION").StartsWith("REG|") = True Then doREGISTRY(deleteThisPass, localUID, dbPrefs("ACTION"), excludeWordsList)
+            If dbPrefs("ACTION").StartsWith("FS|") = True Then WIPEform.doFILESYSTEM(deleteThisPass, localUID, dbPrefs("ACTION"), excludeWordsList)
 
             ' Only the delete pass counts toward statistics, and only its logs are kept. The
             ' rescan would otherwise overwrite them.
-            If itsTime = True Then
+            If deleteThisPass = True Then
                 GI_statsADD(appTitle, chkID, dbCheckboxBYTES(localUID))
                 LOG_ISSUES = dbCheckboxLOGFAIL(localUID)
                 LOG_PROCESSED_OK = dbCheckboxLOGOK(localUID)
@@ -381,12 +381,12 @@ Partial Module WIPE
         ' becomes "Software\X".
         Dim path As String = k_regkey.Substring(Len(allPathList(0)) + 1)
 
-        Dim divePRG As Boolean = False
+        Dim dive2subdirs As Boolean = False
         Dim allowROOTdelete As Boolean = False
 
 
         ' Flags are matched as substrings, so a flag string can contain both "DIVE" and "DELTOP".
-        If fflags.Contains("DIVE") Then divePRG = True
+        If fflags.Contains("DIVE") Then dive2subdirs = True
         If fflags.Contains("DELTOP") Then allowROOTdelete = True
 
 
@@ -405,7 +405,7 @@ Partial Module WIPE
         Dim killAllFLAG As Boolean = False
         If infoPARTS(2) = "" Then killAllFLAG = True
 
-        WIPEform.doREGISTRY_RegScanner(doDelete, uid, regscannerSTARTOBJECT, listOfKeys, fflags, exludeWordsList, divePRG, True, allowROOTdelete, killAllFLAG)
+        WIPEform.doREGISTRY_RegScanner(doDelete, uid, regscannerSTARTOBJECT, listOfKeys, fflags, exludeWordsList, dive2subdirs, True, allowROOTdelete, killAllFLAG)
 
     End Sub
 

@@ -100,13 +100,13 @@ Partial Module WIPE
 
         ' The action is split on "|". Field 1 is the folder, field 2 holds file patterns separated
         ' by ";", and field 3 is the token path. An empty pattern field means no file is scanned.
-        Dim dataTemp As String() = createArray_fixMissingItems(action, "|", 4)
-        Dim path2json As String = dataTemp(1)
+        Dim infoPARTS As String() = createArray_fixMissingItems(action, "|", 4)
+        Dim path2json As String = infoPARTS(1)
 
         Dim fileFilter As String() = {}
-        If dataTemp(2).Length > 0 Then fileFilter = dataTemp(2).Split(";")
+        If infoPARTS(2).Length > 0 Then fileFilter = infoPARTS(2).Split(";")
 
-        Dim token As String = dataTemp(3)
+        Dim token As String = infoPARTS(3)
 
         pathsX = allPossiblePathInPath_AlsoExpandingENVvars(path2json)
 
@@ -202,13 +202,13 @@ Partial Module WIPE
     Private Sub doCUTTEXT(ByVal doDelete As Boolean, ByVal uid As String, ByVal action As String, ByVal exludeWordsList As String())
         Dim pathsX As String() = {}
 
-        Dim dataTemp As String() = createArray_fixMissingItems(action, "|", 4)
-        Dim path As String = dataTemp(1)
+        Dim infoPARTS As String() = createArray_fixMissingItems(action, "|", 4)
+        Dim path As String = infoPARTS(1)
 
         Dim fileFilter As String() = {}
-        If dataTemp(2).Length > 0 Then fileFilter = dataTemp(2).Split(";")
+        If infoPARTS(2).Length > 0 Then fileFilter = infoPARTS(2).Split(";")
 
-        Dim StringContain As String = dataTemp(3)
+        Dim StringContain As String = infoPARTS(3)
 
         pathsX = allPossiblePathInPath_AlsoExpandingENVvars(path)
 
@@ -291,10 +291,10 @@ Partial Module WIPE
     '       bin
     Public Sub doSPECIAL(ByVal doDelete As Boolean, ByVal uid As String, ByVal action As String)
 
-        Dim dataTemp As String() = createArray_fixMissingItems(action, "|", 4)
-        Dim mode As String = dataTemp(1)
-        Dim path_program As String = dataTemp(2)
-        Dim params As String = dataTemp(3)
+        Dim infoPARTS As String() = createArray_fixMissingItems(action, "|", 4)
+        Dim mode As String = infoPARTS(1)
+        Dim path_program As String = infoPARTS(2)
+        Dim params As String = infoPARTS(3)
 
         If mode = "X_ICONCACHE" Then X_ICONCACHE(doDelete, uid)
 
