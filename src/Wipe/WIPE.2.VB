@@ -23,7 +23,7 @@ Partial Module WIPE
         dbCheckboxPREFS.Clear()
         dbCheckboxSTATUS.Clear()
 
-        ENV_DOMAIN_PATH_USER = UCase(System.Security.Principal.WindowsIdentity.GetCurrent().Name.ToString)
+        ENV_DOMAIN_PATH_USER = UCase(System.Security.Principal.WindowsIdentity.GetCurrent().Name)
 
         Dim actionDESCRIPTION As String = ""
         Dim actionHASASK As String = ""
@@ -270,7 +270,6 @@ Partial Module WIPE
                     Dim appTitle As String = kvp.Key
                     Dim counter As Integer = kvp.Value.ToString.Split("|")(3)
                     For i As Integer = 1 To counter
-                        Dim totalALL As Long = GI_statsTOTAL_forOneUID(appTitle, i)
                         Dim dateALL As Long = GI_statsDATE_forOneUID(appTitle, i)
                         Dim age As Long = Int((GetUnixTimeNOW - dateALL) / 86400)
 
@@ -319,7 +318,7 @@ Partial Module WIPE
                 If line.Contains("=") = True Then
                     Dim keyValue() As String = line.Split("=")
 
-                    If keyValue(1).ToString.Length > 0 Then
+                    If keyValue(1).Length > 0 Then
 
                         Dim ageDays As Integer = Int((GetUnixTimeNOW - Int(keyValue(1))) / 86400)
 
@@ -404,8 +403,7 @@ Partial Module WIPE
 
             'hash PREFS = > 'ACTION', ['DESCRIPTION-WHERE'], ['DESCRIPTION-SHORT'], ['DESCRIPTION-LONG'], ['ADMIN'], ['ASK'], ['EXCLUDE', ''], ['BY-DEFAULT'], ['PRO']
 
-            Dim checkboxPrefs As New Hashtable
-            checkboxPrefs = CType(dbCheckboxPREFS(CType(kvp.Key.ToString, String)), Hashtable)
+            Dim checkboxPrefs As Hashtable = CType(dbCheckboxPREFS(kvp.Key.ToString), Hashtable)
 
             Dim appUID As String() = kvp.Key.ToString.Split("-")
             Dim item As New ListViewItem(appUID(0))

@@ -240,7 +240,7 @@ Partial Module WIPE
             Next
         Next
         If failedToClose = True Then
-            MsgBox(UF.getTranslationApp("151") + vbNewLine + vbNewLine + CStr(appTitle), vbExclamation, perAppOnly.SoftwareTitle)
+            MsgBox(UF.getTranslationApp("151") + vbNewLine + vbNewLine + appTitle, vbExclamation, perAppOnly.SoftwareTitle)
             Return False
         End If
         Return True
@@ -372,7 +372,7 @@ Partial Module WIPE
             Next
 
             ' Items that still hold a wildcard never reach the result. Duplicates are not removed.
-            If queueItems(0).ToString.Contains("*") = False Then
+            If queueItems(0).Contains("*") = False Then
                 Array.Resize(Of String)(allPathArray, allPathArray.Length + 1)
                 allPathArray(allPathArray.Length - 1) = queueItems(0)
 

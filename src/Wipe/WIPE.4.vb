@@ -68,7 +68,7 @@ Partial Module WIPE
             cipherStream.Close()
             errorText = ""
         Catch ex As Exception
-            errorText = "ERROR: " & ex.Message.ToString
+            errorText = "ERROR: " & ex.Message
         End Try
 
         Try

@@ -19,7 +19,6 @@ Partial Module WIPE
             Using connection = New SQLiteConnection("Data Source = " & path2SQLiteFolder & "\" & sqlFileName & ";"), dbcmd = New SQLiteCommand("SELECT * FROM moz_bookmarks where fk>0", connection)
                 connection.Open()
                 Using objReader = dbcmd.ExecuteReader()
-                    Dim tbls = New ArrayList
                     Do While objReader.Read()
                         For colNM = 0 To objReader.FieldCount - 1
                             Dim cName = objReader.GetName(colNM)
@@ -41,7 +40,6 @@ Partial Module WIPE
             Using connection = New SQLiteConnection("Data Source = " & path2SQLiteFolder & "\" & sqlFileName & ";"), dbcmd = New SQLiteCommand("select * from moz_places where id>0" & subquery, connection)
                 connection.Open()
                 Using objReader = dbcmd.ExecuteReader()
-                    Dim tbls = New ArrayList
                     Do While objReader.Read()
                         Dim cNUM = objReader.FieldCount - 1
                         Dim ROW_TEXT As String = ""
@@ -49,7 +47,7 @@ Partial Module WIPE
                             Dim cName = objReader.GetName(colNM)
                             Dim cValue = objReader(colNM)
                             ' Blob columns are Base64-encoded so the row text stays printable.
-                            If cValue.GetType().Name.ToString = "Byte[]" Then
+                            If cValue.GetType().Name = "Byte[]" Then
                                 Dim bytes As Byte() = cValue
                                 Dim base64_ENC As String = System.Convert.ToBase64String(bytes)
                                 ROW_TEXT &= cName & " " & base64_ENC & " "
