@@ -428,9 +428,9 @@ Partial Module WIPE
 
     Private Sub BIN_Empty()
         Try
-            ' &H7 combines the three SHERB flags: no confirmation, no progress UI and no sound. A
+            ' The three SHERB flags: no confirmation, no progress UI and no sound. A
             ' root of Nothing covers the recycle bins on all drives.
-            SHEmptyRecycleBin(0, Nothing, &H7)
+            SHEmptyRecycleBin(0, Nothing, SHERB_NOCONFIRMATION Or SHERB_NOPROGRESSUI Or SHERB_NOSOUND)
             SHUpdateRecycleBinIcon()
         Catch ex As Exception
         End Try
