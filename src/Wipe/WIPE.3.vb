@@ -142,7 +142,7 @@ Partial Module WIPE
     ''' </summary>
     Private Function countAllInstancesOfApp(appTitle As String) As Integer
 
-        Dim processesList() As String = {} 'all apps that can be executed. for diferent tasks (check running process) we wanna limit the list only to one specific app
+        Dim processesList() As String = {} 'the process names that CLOSE= lists for this app (field 2 of its dbFilesH entry)
         'appList contains all apps so first we need for DEV task to create list with apps that separated by comma
 
 
@@ -168,7 +168,7 @@ Partial Module WIPE
     ''' </summary>
     Public Function closeAllInstancesOfApp(appTitle As String) As Boolean
 
-        Dim processesList() As String = {} 'all apps that can be executed. for diferent tasks (check running process) we wanna limit the list only to one specific app
+        Dim processesList() As String = {} 'the process names that CLOSE= lists for this app (field 2 of its dbFilesH entry)
         'appList contains all apps so first we need for DEV task to create list with apps that separated by comma
 
 

@@ -7,7 +7,7 @@ Partial Module WIPE
 
     Function WIPE_Cryptoz(ByVal strPassword As String, ByVal strInputFile As String, ByVal strOutputFile As String, ByVal Direction As Int32) As String
         Dim sPassword As Char() = strPassword.ToCharArray     ' Get password characters
-        Dim passwordUpperBound As Integer = sPassword.GetUpperBound(0)   ' Get password length
+        Dim passwordUpperBound As Integer = sPassword.GetUpperBound(0)   ' Get the last index of the password
         Dim SHA512 As New SHA512Managed   ' Create hash instance
         Dim passwordBytes() As Byte = New Byte(passwordUpperBound) {}
         For i = 0 To sPassword.GetUpperBound(0)
