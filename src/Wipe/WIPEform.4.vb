@@ -10,7 +10,7 @@ Partial Public Class WIPEform
         Dim buttonHeight As Integer = 130
         Dim buttonWidth As Integer = 137
 
-        Dim extraLeftPosition As Integer = 70
+        Dim logoSize As Integer = 70
         Dim buttonFontSize As Integer = 10
 
         Const buttonGap As Integer = 5
@@ -42,15 +42,15 @@ Partial Public Class WIPEform
             appTitle = vals(1)
             buttonCount = buttonCount + 1
 
-            Dim bit2 As Integer = UF.prefsGet_Integer("newBadgeTimes", vals(1), 0)
+            Dim newBadgeTime As Integer = UF.prefsGet_Integer("newBadgeTimes", vals(1), 0)
             ' Shown only if the stored time is within the last 86400 seconds (24 hours). The
             ' default 0 never passes.
-            If bit2 > UF.GetUnixTimeNOW() - 86400 Then
+            If newBadgeTime > UF.GetUnixTimeNOW() - 86400 Then
                 Dim pic3 As PictureBox = New PictureBox()
                 pic3.Name = appTitle & ",newbadge"
                 ' With xplace 5: 5 + 68.5 - 35 - 20 = 18.5, cut to 18, which is 20 px left of the
                 ' logo at 38.
-                pic3.Left = Int(xplace + buttonWidth / 2 - extraLeftPosition / 2 - 20)
+                pic3.Left = Int(xplace + buttonWidth / 2 - logoSize / 2 - 20)
                 pic3.Top = yplace
                 pic3.Width = 30
                 pic3.Height = 14
@@ -62,7 +62,7 @@ Partial Public Class WIPEform
 
             Dim pic7 As PictureBox = New PictureBox()
             pic7.Name = appTitle & ",processing"
-            pic7.Left = Int(xplace + buttonWidth / 2 - extraLeftPosition / 2 - 20) - 1
+            pic7.Left = Int(xplace + buttonWidth / 2 - logoSize / 2 - 20) - 1
             pic7.Top = Int(yplace + 16 + 9)
             pic7.Width = 16
             pic7.Height = 16
@@ -75,8 +75,8 @@ Partial Public Class WIPEform
             pic4.Name = appTitle & ",nothsel"
             ' The top is the logo's top + 54, so this 16 px icon's bottom lines up with the 70 px
             ' logo's bottom.
-            pic4.Left = Int(xplace + buttonWidth / 2 - extraLeftPosition / 2 - 16) - 1
-            pic4.Top = Int(yplace + extraLeftPosition - 16)
+            pic4.Left = Int(xplace + buttonWidth / 2 - logoSize / 2 - 16) - 1
+            pic4.Top = Int(yplace + logoSize - 16)
             pic4.Width = 16
             pic4.Height = 16
             pic4.Cursor = Cursors.Hand
@@ -91,7 +91,7 @@ Partial Public Class WIPEform
                 pic5.Name = appTitle & ",refresh"
                 ' 5 + 68.5 + 35 = 108.5, cut to 108, is the logo's right edge. The + 1 leaves a
                 ' one-pixel gap. The alert and trash icons use the same left.
-                pic5.Left = Int(xplace + buttonWidth / 2 + extraLeftPosition / 2) + 1
+                pic5.Left = Int(xplace + buttonWidth / 2 + logoSize / 2) + 1
                 pic5.Top = yplace
                 pic5.Cursor = Cursors.Hand
                 pic5.Width = 16
@@ -105,7 +105,7 @@ Partial Public Class WIPEform
 
             Dim pic2 As PictureBox = New PictureBox()
             pic2.Name = appTitle & ",alert"
-            pic2.Left = Int(xplace + buttonWidth / 2 + extraLeftPosition / 2) + 1
+            pic2.Left = Int(xplace + buttonWidth / 2 + logoSize / 2) + 1
             pic2.Top = Int(yplace + 16 + 9)
             pic2.Width = 16
             pic2.Height = 16
@@ -118,8 +118,8 @@ Partial Public Class WIPEform
             If PS_SHOWTRASHICONOVERAPP = True Then
                 Dim pic6 As PictureBox = New PictureBox()
                 pic6.Name = appTitle & ",trash"
-                pic6.Left = Int(xplace + buttonWidth / 2 + extraLeftPosition / 2) + 1
-                pic6.Top = Int(yplace + extraLeftPosition - 16)
+                pic6.Left = Int(xplace + buttonWidth / 2 + logoSize / 2) + 1
+                pic6.Top = Int(yplace + logoSize - 16)
                 pic6.Width = 16
                 pic6.Height = 16
                 pic6.Cursor = Cursors.Hand
@@ -133,11 +133,11 @@ Partial Public Class WIPEform
             Dim pic1 As PictureBox = New PictureBox()
             pic1.Name = appTitle & ",logobig"
             ' Centers the 70 px logo in the 137 px tile: 5 + 68.5 - 35 = 38.5, cut to 38.
-            pic1.Left = Int(xplace + buttonWidth / 2 - extraLeftPosition / 2)
+            pic1.Left = Int(xplace + buttonWidth / 2 - logoSize / 2)
             pic1.Top = yplace
-            pic1.Width = extraLeftPosition
-            pic1.Height = extraLeftPosition
-            pic1.Image = getPictureFromFile_OrFromCache(pluginsFolder, dbFiles_SHORTPATHS.Item(appTitle) & ".png", extraLeftPosition, extraLeftPosition)
+            pic1.Width = logoSize
+            pic1.Height = logoSize
+            pic1.Image = getPictureFromFile_OrFromCache(pluginsFolder, dbFiles_SHORTPATHS.Item(appTitle) & ".png", logoSize, logoSize)
             pic1.Cursor = Cursors.Hand
             pic1.Tag = appTitle
             AddHandler pic1.Click, AddressOf logoCounterLinkLabelClicked
@@ -197,35 +197,35 @@ Partial Public Class WIPEform
         End If
 
         If PS_DONTSHOWQUOTEOFTHEDAY = False Then
-            Dim label32 As Label = New Label()
-            label32.Name = "bottomQOD"
-            label32.Width = WList.Width - 10
-            label32.Height = 36
-            label32.Left = 10
-            label32.Top = yplace
-            label32.Text = get_Quote_OfTheDay()
-            label32.Font = New Font("Trebuchet MS", 10)
-            label32.AutoSize = False
-            label32.ForeColor = System.Drawing.Color.DimGray
-            label32.TextAlign = ContentAlignment.BottomCenter
-            WList.Controls.Add(label32)
-            yplace = yplace + label32.Height + 15
+            Dim lblQuoteOfTheDay As Label = New Label()
+            lblQuoteOfTheDay.Name = "bottomQOD"
+            lblQuoteOfTheDay.Width = WList.Width - 10
+            lblQuoteOfTheDay.Height = 36
+            lblQuoteOfTheDay.Left = 10
+            lblQuoteOfTheDay.Top = yplace
+            lblQuoteOfTheDay.Text = get_Quote_OfTheDay()
+            lblQuoteOfTheDay.Font = New Font("Trebuchet MS", 10)
+            lblQuoteOfTheDay.AutoSize = False
+            lblQuoteOfTheDay.ForeColor = System.Drawing.Color.DimGray
+            lblQuoteOfTheDay.TextAlign = ContentAlignment.BottomCenter
+            WList.Controls.Add(lblQuoteOfTheDay)
+            yplace = yplace + lblQuoteOfTheDay.Height + 15
         End If
 
-        Dim LinkLabel11 As LinkLabel = New LinkLabel()
-        LinkLabel11.Name = "wlist,anyissues"
-        LinkLabel11.Width = WList.Width - 10
-        LinkLabel11.Height = 20
-        LinkLabel11.Left = 10
-        LinkLabel11.Top = yplace
-        LinkLabel11.Text = UF.getTranslationApp("118")
-        LinkLabel11.Font = New Font("Trebuchet MS", 10)
-        LinkLabel11.AutoSize = False
-        LinkLabel11.LinkColor = Color.Black
-        LinkLabel11.TextAlign = ContentAlignment.TopCenter
-        AddHandler LinkLabel11.LinkClicked, AddressOf letUsKnowLinkClicked
-        WList.Controls.Add(LinkLabel11)
-        yplace = yplace + LinkLabel11.Height + 15
+        Dim lnkAnyIssues As LinkLabel = New LinkLabel()
+        lnkAnyIssues.Name = "wlist,anyissues"
+        lnkAnyIssues.Width = WList.Width - 10
+        lnkAnyIssues.Height = 20
+        lnkAnyIssues.Left = 10
+        lnkAnyIssues.Top = yplace
+        lnkAnyIssues.Text = UF.getTranslationApp("118")
+        lnkAnyIssues.Font = New Font("Trebuchet MS", 10)
+        lnkAnyIssues.AutoSize = False
+        lnkAnyIssues.LinkColor = Color.Black
+        lnkAnyIssues.TextAlign = ContentAlignment.TopCenter
+        AddHandler lnkAnyIssues.LinkClicked, AddressOf letUsKnowLinkClicked
+        WList.Controls.Add(lnkAnyIssues)
+        yplace = yplace + lnkAnyIssues.Height + 15
 
         Dim howMuchDataDeletedTillToday As Label = New Label()
         howMuchDataDeletedTillToday.Name = "wlist,howmanytracksabove"
@@ -264,12 +264,12 @@ Partial Public Class WIPEform
         ' Field 1 is the title and field 3 the checkbox count. A non-numeric field 3 throws on
         ' conversion to Integer.
         Dim vals() As String = dbFilesH.Item(appTitle).Split("|")
-        Dim totalDif As Integer = vals(3)
+        Dim checkboxCount As Integer = vals(3)
 
         Dim getSecondColumn As Boolean = False
         ' Two columns are used only when the count exceeds PS_2COLUMNS_LIMIT, and never when
         ' PS_ALWAYSONECOLUMN is set.
-        If totalDif > PS_2COLUMNS_LIMIT Then getSecondColumn = True
+        If checkboxCount > PS_2COLUMNS_LIMIT Then getSecondColumn = True
         If PS_ALWAYSONECOLUMN = True Then getSecondColumn = False
 
 
@@ -281,11 +281,10 @@ Partial Public Class WIPEform
 
         Dim widthChkbox As Integer = 270
         Dim widthCounter As Integer = 90
-        ' Despite its name, Ychecky is a left (X) position: the first column's left edge.
-        Dim Ychecky = left4img 'where to draw the check box !!
+        Dim firstColumnLeft = left4img 'where to draw the check box !!
         ' The second column's left edge. In one-column mode buttonCount stays 0, so it is never
         ' used.
-        Dim left4name As Integer = 440
+        Dim secondColumnLeft As Integer = 440
         Dim offset As Integer = 2
 
         Dim topY = 0
@@ -293,7 +292,7 @@ Partial Public Class WIPEform
             topY = 30
             widthChkbox = 420
             widthCounter = 140
-            Ychecky = left4img
+            firstColumnLeft = left4img
             offset = 3
         End If
 
@@ -341,8 +340,8 @@ Partial Public Class WIPEform
         ContentAddObject2_ALIST_DB(lblX55)
 
         'line badge
-        Dim bit2 As Integer = UF.prefsGet_Integer("newBadgeTimes", vals(1), 0)
-        If bit2 > UF.GetUnixTimeNOW() - 86400 Then
+        Dim newBadgeTime As Integer = UF.prefsGet_Integer("newBadgeTimes", vals(1), 0)
+        If newBadgeTime > UF.GetUnixTimeNOW() - 86400 Then
             Dim pic3 As PictureBox = New PictureBox()
             pic3.Name = appTitle & ",alist,newbadge"
             ' Placed 60 px in from AList's right edge.
@@ -374,14 +373,14 @@ Partial Public Class WIPEform
         End If
 
         ' Checkbox keys are title + "-" + i, with i counting from 1. A count of 0 draws no rows.
-        For i = 1 To totalDif
+        For i = 1 To checkboxCount
             'draw N CHECKBOXES WITHIN A FOR LOOP
 
-            Dim justANumber3 As String = appTitle & "-" & i
+            Dim uid As String = appTitle & "-" & i
 
-            Dim chkElements As Hashtable = dbCheckboxPREFS.Item(justANumber3)
+            Dim chkElements As Hashtable = dbCheckboxPREFS.Item(uid)
             Dim chk_GRAY_STAT_COLOR As Color = Color.Black
-            Dim chk_SPAMSTAT_LISTITEMSPAMAMOUNT As String = ""
+            Dim chk_STATS_TEXT As String = ""
             If PS_SAVESTATS = True Then
                 If PS_GRAYIFNOTHINGDELETED = True Or PS_SHOWSTATSFOREVERYCHK = True Then
 
@@ -402,13 +401,13 @@ Partial Public Class WIPEform
                     Dim daysSinceDeleted As Long = Int((UF.GetUnixTimeNOW() - lastcleaned) / 86400)
 
                     If PS_SHOWSTATSFOREVERYCHK = True Then
-                        chk_SPAMSTAT_LISTITEMSPAMAMOUNT = UCase(UF.getTranslationApp("119")) & ": " & giveCoolNumber(True, lifetimeTOTAL) & " " & UF.getTranslationApp("124") & " " & howManyDaysSAVED & " " & UF.getTranslationApp("39") & vbCrLf
+                        chk_STATS_TEXT = UCase(UF.getTranslationApp("119")) & ": " & giveCoolNumber(True, lifetimeTOTAL) & " " & UF.getTranslationApp("124") & " " & howManyDaysSAVED & " " & UF.getTranslationApp("39") & vbCrLf
                         If lastcleaned > 0 Then
-                            chk_SPAMSTAT_LISTITEMSPAMAMOUNT = chk_SPAMSTAT_LISTITEMSPAMAMOUNT & UCase(UF.getTranslationApp("120")) & ": " & daysSinceDeleted & " " & UF.getTranslationApp("122")
+                            chk_STATS_TEXT = chk_STATS_TEXT & UCase(UF.getTranslationApp("120")) & ": " & daysSinceDeleted & " " & UF.getTranslationApp("122")
                         Else
-                            chk_SPAMSTAT_LISTITEMSPAMAMOUNT = chk_SPAMSTAT_LISTITEMSPAMAMOUNT & UCase(UF.getTranslationApp("120")) & ": " & UF.getTranslationApp("121")
+                            chk_STATS_TEXT = chk_STATS_TEXT & UCase(UF.getTranslationApp("120")) & ": " & UF.getTranslationApp("121")
                         End If
-                        chk_SPAMSTAT_LISTITEMSPAMAMOUNT = chk_SPAMSTAT_LISTITEMSPAMAMOUNT & vbCrLf
+                        chk_STATS_TEXT = chk_STATS_TEXT & vbCrLf
                     End If
 
                     ' Gray only if something was cleaned before and nothing for at least
@@ -419,15 +418,15 @@ Partial Public Class WIPEform
 
             'Checkbox
             Dim chk1_ As CheckBox = New CheckBox()
-            chk1_.Name = justANumber3 & ",alist,chk"
+            chk1_.Name = uid & ",alist,chk"
             chk1_.Tag = appTitle
             chk1_.Font = New Font("Trebuchet MS", fsize, FontStyle.Regular)
             If buttonCount = 0 Then
-                chk1_.Left = Ychecky
+                chk1_.Left = firstColumnLeft
             Else
 
 
-                chk1_.Left = left4name
+                chk1_.Left = secondColumnLeft
             End If
             chk1_.Top = Ychecky2
             chk1_.Height = 22
@@ -439,7 +438,7 @@ Partial Public Class WIPEform
             chk1_.TextAlign = ContentAlignment.MiddleLeft
             ' Checked is set before the CheckedChanged handler is attached, so the initial state
             ' does not fire checkboxCheckedStatusChanged.
-            If isCheckboxChecked(justANumber3) = True Then
+            If isCheckboxChecked(uid) = True Then
                 chk1_.Checked = True
             Else
                 chk1_.Checked = False
@@ -451,12 +450,12 @@ Partial Public Class WIPEform
 
             If PS_SHOW_TOOLTIPOVERCHECKBOXES = True Then
 
-                Dim autoUncheckedOrNoWarningExtraText As String = ""
+                Dim autoDeselectedText As String = ""
                 ' 0 means no auto-deselect time is stored. Otherwise the whole days since then go
                 ' into the tooltip.
-                Dim autoUncheckedOrNoWarning As Long = UF.prefsGet_Long("AutoDeselectedOn", justANumber3, 0)
-                If autoUncheckedOrNoWarning > 0 Then
-                    autoUncheckedOrNoWarningExtraText = UCase(UF.getTranslationApp("123")) & ": " & Int(((UF.GetUnixTimeNOW() - autoUncheckedOrNoWarning) / 86400)) & " " & UF.getTranslationApp("122") & vbCrLf
+                Dim autoDeselectedTime As Long = UF.prefsGet_Long("AutoDeselectedOn", uid, 0)
+                If autoDeselectedTime > 0 Then
+                    autoDeselectedText = UCase(UF.getTranslationApp("123")) & ": " & Int(((UF.GetUnixTimeNOW() - autoDeselectedTime) / 86400)) & " " & UF.getTranslationApp("122") & vbCrLf
                 End If
 
                 'tooltip
@@ -469,18 +468,18 @@ Partial Public Class WIPEform
                 msg1.IsBalloon = True
                 msg1.ToolTipIcon = ToolTipIcon.None
                 msg1.ToolTipTitle = chkElements.Item("DESCRIPTION-SHORT")
-                msg1.SetToolTip(chk1_, UCase(UF.getTranslationApp("126")) & ": " & chkElements.Item("DESCRIPTION-WHERE") & ", " & UF.getTranslationApp("212") & " #" & i & vbCrLf & chkElements.Item("DESCRIPTION-LONG") & "------------------" & vbCrLf & chk_SPAMSTAT_LISTITEMSPAMAMOUNT & autoUncheckedOrNoWarningExtraText)
+                msg1.SetToolTip(chk1_, UCase(UF.getTranslationApp("126")) & ": " & chkElements.Item("DESCRIPTION-WHERE") & ", " & UF.getTranslationApp("212") & " #" & i & vbCrLf & chkElements.Item("DESCRIPTION-LONG") & "------------------" & vbCrLf & chk_STATS_TEXT & autoDeselectedText)
                 ContentAddObject2_ALIST_DB(msg1)
 
             End If
 
             'counter
             Dim lblX1 As LinkLabel = New LinkLabel()
-            lblX1.Name = justANumber3 & ",alist,garcounter"
+            lblX1.Name = uid & ",alist,garcounter"
             lblX1.Left = chk1_.Left + chk1_.Width + offset
             lblX1.Top = Ychecky2
             lblX1.Font = New Font("Trebuchet MS", fsize)
-            lblX1.Text = checkboxCounterLinkText(justANumber3)
+            lblX1.Text = checkboxCounterLinkText(uid)
             lblX1.Width = widthCounter
             lblX1.Height = chk1_.Height
             lblX1.AutoSize = False
@@ -490,7 +489,7 @@ Partial Public Class WIPEform
             Else
                 lblX1.BackColor = Color.Gainsboro
             End If
-            lblX1.Tag = justANumber3
+            lblX1.Tag = uid
             lblX1.LinkColor = Color.Black
             lblX1.TextAlign = ContentAlignment.MiddleRight
             AddHandler lblX1.LinkClicked, AddressOf tracksViewerClicked
@@ -499,8 +498,8 @@ Partial Public Class WIPEform
 
             'trash
             Dim picTrash As PictureBox = New PictureBox()
-            picTrash.Name = justANumber3 & ",alist,trash"
-            picTrash.Tag = justANumber3
+            picTrash.Name = uid & ",alist,trash"
+            picTrash.Tag = uid
             picTrash.Left = lblX1.Left + lblX1.Width + offset
             picTrash.Top = Ychecky2 + 3
             picTrash.Width = 16
@@ -508,7 +507,7 @@ Partial Public Class WIPEform
             picTrash.Cursor = Cursors.Hand
             picTrash.Image = CACHED_IMAGE_trash
             ' The trash icon stays hidden for these six statuses and shows for every other status.
-            If dbCheckboxSTATUS.Item(justANumber3) = CHKStatuses.A_Processing Or dbCheckboxSTATUS.Item(justANumber3) = CHKStatuses.A_NotSelected Or dbCheckboxSTATUS.Item(justANumber3) = CHKStatuses.A_Waiting Or dbCheckboxSTATUS.Item(justANumber3) = CHKStatuses.Z_AppIsRunning Or dbCheckboxSTATUS.Item(justANumber3) = CHKStatuses.Z_ClosingApp Or dbCheckboxSTATUS.Item(justANumber3) = CHKStatuses.Z_NotAdmin Then
+            If dbCheckboxSTATUS.Item(uid) = CHKStatuses.A_Processing Or dbCheckboxSTATUS.Item(uid) = CHKStatuses.A_NotSelected Or dbCheckboxSTATUS.Item(uid) = CHKStatuses.A_Waiting Or dbCheckboxSTATUS.Item(uid) = CHKStatuses.Z_AppIsRunning Or dbCheckboxSTATUS.Item(uid) = CHKStatuses.Z_ClosingApp Or dbCheckboxSTATUS.Item(uid) = CHKStatuses.Z_NotAdmin Then
                 picTrash.Visible = False
             Else
                 picTrash.Visible = True
@@ -555,7 +554,7 @@ Partial Public Class WIPEform
 
         'SPACE + total space recover calculation
         If NEXTdidntYetDrawSPACEForSeparator = True Then
-            ' The same spacing rule applies before the footer. With totalDif 0 the flag stays
+            ' The same spacing rule applies before the footer. With checkboxCount 0 the flag stays
             ' False and two gaps are added.
             Ychecky2 = Ychecky2 + gapy
         Else
@@ -590,40 +589,40 @@ Partial Public Class WIPEform
         End If
 
         'link label 1
-        Dim linklabel3 As LinkLabel = New LinkLabel()
-        linklabel3.Name = appTitle & ",alist,dontshowit"
-        linklabel3.Height = 23
-        linklabel3.Left = left4img
-        linklabel3.Top = Ychecky2
-        linklabel3.Text = UF.getTranslationApp("127")
-        linklabel3.Font = New Font("Trebuchet MS", 10.0)
-        linklabel3.AutoSize = True
-        linklabel3.LinkColor = Color.Black
-        linklabel3.Tag = appTitle
-        AddHandler linklabel3.LinkClicked, AddressOf neverShowThisAppLinkClicked
-        AList.Controls.Add(linklabel3)
-        ContentAddObject2_ALIST_DB(linklabel3)
+        Dim lnkDontShowIt As LinkLabel = New LinkLabel()
+        lnkDontShowIt.Name = appTitle & ",alist,dontshowit"
+        lnkDontShowIt.Height = 23
+        lnkDontShowIt.Left = left4img
+        lnkDontShowIt.Top = Ychecky2
+        lnkDontShowIt.Text = UF.getTranslationApp("127")
+        lnkDontShowIt.Font = New Font("Trebuchet MS", 10.0)
+        lnkDontShowIt.AutoSize = True
+        lnkDontShowIt.LinkColor = Color.Black
+        lnkDontShowIt.Tag = appTitle
+        AddHandler lnkDontShowIt.LinkClicked, AddressOf neverShowThisAppLinkClicked
+        AList.Controls.Add(lnkDontShowIt)
+        ContentAddObject2_ALIST_DB(lnkDontShowIt)
 
         'space
-        Ychecky2 = Ychecky2 + linklabel3.Height + 5
+        Ychecky2 = Ychecky2 + lnkDontShowIt.Height + 5
 
         'linklabel 1
-        Dim LinkLabel7 = New LinkLabel
-        LinkLabel7.Name = appTitle & ",alist,anyissues"
-        LinkLabel7.Height = 23
-        LinkLabel7.Left = left4img
-        LinkLabel7.Top = Ychecky2
-        LinkLabel7.Text = UF.getTranslationApp("128")
-        LinkLabel7.Font = New Font("Trebuchet MS", 10.0)
-        LinkLabel7.AutoSize = True
-        LinkLabel7.LinkColor = Color.Black
-        LinkLabel7.Tag = appTitle
-        AddHandler LinkLabel7.LinkClicked, AddressOf letUsKnowLinkClicked
-        AList.Controls.Add(LinkLabel7)
-        ContentAddObject2_ALIST_DB(LinkLabel7)
+        Dim lnkAnyIssues = New LinkLabel
+        lnkAnyIssues.Name = appTitle & ",alist,anyissues"
+        lnkAnyIssues.Height = 23
+        lnkAnyIssues.Left = left4img
+        lnkAnyIssues.Top = Ychecky2
+        lnkAnyIssues.Text = UF.getTranslationApp("128")
+        lnkAnyIssues.Font = New Font("Trebuchet MS", 10.0)
+        lnkAnyIssues.AutoSize = True
+        lnkAnyIssues.LinkColor = Color.Black
+        lnkAnyIssues.Tag = appTitle
+        AddHandler lnkAnyIssues.LinkClicked, AddressOf letUsKnowLinkClicked
+        AList.Controls.Add(lnkAnyIssues)
+        ContentAddObject2_ALIST_DB(lnkAnyIssues)
 
         'space
-        Ychecky2 = Ychecky2 + LinkLabel7.Height + 5
+        Ychecky2 = Ychecky2 + lnkAnyIssues.Height + 5
 
 
         'VERY IMPORTANT: Set total WIPEform.AList size so scrolling really works good
