@@ -421,9 +421,9 @@ Partial Public Class WIPEform
         Me.Cursor = Cursors.WaitCursor
         Application.DoEvents()
 
-        For Each ach As DictionaryEntry In dbCheckboxPREFS
+        For Each entry As DictionaryEntry In dbCheckboxPREFS
 
-            prefsSave("Checkboxes", ach.Key, "0")
+            prefsSave("Checkboxes", entry.Key, "0")
         Next
 
         Me.Cursor = Cursors.Default
@@ -516,11 +516,11 @@ Partial Public Class WIPEform
         ' Stored line format is TYPE|path|value| followed by the flags, e.g.
         ' "REG|HKCU\Software\X|*|,DIVE,DELTOP". The trailing pipe ensures Split gives four fields,
         ' with the flags (possibly empty) in the fourth.
-        Dim is_whole_item As String = reg_type & "|" & TextBox3.Text & "|" & TextBox4.Text & "|"
-        If CheckBox25.Checked = True Then is_whole_item = is_whole_item & ",DIVE"
-        If CheckBox26.Checked = True Then is_whole_item = is_whole_item & ",DELTOP"
+        Dim whole_item As String = reg_type & "|" & TextBox3.Text & "|" & TextBox4.Text & "|"
+        If CheckBox25.Checked = True Then whole_item = whole_item & ",DIVE"
+        If CheckBox26.Checked = True Then whole_item = whole_item & ",DELTOP"
 
-        ListBox3.Items.Add(is_whole_item)
+        ListBox3.Items.Add(whole_item)
         TextBox3.Text = ""
         TextBox4.Text = ""
         CheckBox25.Checked = False
@@ -551,27 +551,27 @@ Partial Public Class WIPEform
         ' LOAD CUSTOM CHECKBOXES
         If Not CheckFile(path_AppData & "\custom_items.txt") Then Exit Sub
 
-        Dim text As String() = System.IO.File.ReadAllLines(path_AppData & "\custom_items.txt")
+        Dim lines As String() = System.IO.File.ReadAllLines(path_AppData & "\custom_items.txt")
 
-        For Each FILELINE As String In text
+        For Each FILELINE As String In lines
             ' Lines of five characters or fewer, or without a pipe, are skipped and do not appear
             ' in either list.
             If FILELINE.Length > 5 And FILELINE.Contains("|") Then
                 ListBox3.Items.Add(FILELINE)
 
-                ' For lines written by Button17, arx(1) is the path, arx(2) the value and arx(3)
+                ' For lines written by Button17, fields(1) is the path, fields(2) the value and fields(3)
                 ' the flag text.
-                Dim arx() As String = FILELINE.Split("|")
+                Dim fields() As String = FILELINE.Split("|")
 
                 Dim XOPT As String = ""
-                If arx(3).Contains("DIVE") Then XOPT &= "With subdirs, "
-                If arx(3).Contains("DELTOP") Then XOPT &= "With top item, "
+                If fields(3).Contains("DIVE") Then XOPT &= "With subdirs, "
+                If fields(3).Contains("DELTOP") Then XOPT &= "With top item, "
                 ' Drops the trailing separator. With both flags the text is "With subdirs, With
                 ' top item"; with none it is empty.
                 If XOPT.EndsWith(", ") Then XOPT = XOPT.Remove(XOPT.Length - 2, 2)
 
-                Dim lvi As New ListViewItem(arx(1))
-                lvi.SubItems.Add(arx(2))
+                Dim lvi As New ListViewItem(fields(1))
+                lvi.SubItems.Add(fields(2))
                 lvi.SubItems.Add(XOPT)
                 ListView1.Items.Add(lvi)
 
@@ -627,9 +627,9 @@ Partial Public Class WIPEform
 
         ' Swaps the item with the one above it, and the selection follows the moved item. The new
         ' order is saved only by save_app_settings.
-        Dim qg3 As String = ListBox4.Items(curr - 1)
+        Dim swapItem As String = ListBox4.Items(curr - 1)
         ListBox4.Items(curr - 1) = ListBox4.Items(curr)
-        ListBox4.Items(curr) = qg3
+        ListBox4.Items(curr) = swapItem
         ListBox4.SelectedIndex = curr - 1
 
     End Sub
@@ -643,9 +643,9 @@ Partial Public Class WIPEform
         ' The last item cannot move down.
         If curr = ListBox4.Items.Count - 1 Then Exit Sub
 
-        Dim qg3 As String = ListBox4.Items(curr + 1)
+        Dim swapItem As String = ListBox4.Items(curr + 1)
         ListBox4.Items(curr + 1) = ListBox4.Items(curr)
-        ListBox4.Items(curr) = qg3
+        ListBox4.Items(curr) = swapItem
         ListBox4.SelectedIndex = curr + 1
 
     End Sub
