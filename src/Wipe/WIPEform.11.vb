@@ -118,8 +118,8 @@ Partial Public Class WIPEform
             End If
             For Each it As String In subs
                 Dim flagOKx As Boolean = True
-                For Each ex As String In exludeWordsList
-                    If it.Contains(ex) Then
+                For Each excludeWord As String In exludeWordsList
+                    If it.Contains(excludeWord) Then
                         flagOKx = False
                     End If
                 Next
@@ -186,8 +186,8 @@ Partial Public Class WIPEform
         For Each itemFIL As String In files1
             'check whether excluded
             Dim flagOK As Boolean = True
-            For Each ex As String In exludeWordsList
-                If itemFIL.Contains(ex) Then
+            For Each excludeWord As String In exludeWordsList
+                If itemFIL.Contains(excludeWord) Then
                     flagOK = False
                 End If
             Next
@@ -267,8 +267,8 @@ Partial Public Class WIPEform
                 End Try
                 For Each itemFIL As String In files1
                     Dim flagOK As Boolean = True
-                    For Each ex As String In exludeWordsList
-                        If itemFIL.Contains(ex) Then
+                    For Each excludeWord As String In exludeWordsList
+                        If itemFIL.Contains(excludeWord) Then
                             flagOK = False
                         End If
                     Next
@@ -377,8 +377,8 @@ Partial Public Class WIPEform
                 End Try
                 For Each itemFIL As String In files1
                     Dim flagOK As Boolean = True
-                    For Each ex As String In exludeWordsList
-                        If itemFIL.Contains(ex) Then
+                    For Each excludeWord As String In exludeWordsList
+                        If itemFIL.Contains(excludeWord) Then
                             flagOK = False
                         End If
                     Next
@@ -463,8 +463,8 @@ Partial Public Class WIPEform
                 End Try
                 For Each itemFIL As String In files1
                     Dim flagOK As Boolean = True
-                    For Each ex As String In exludeWordsList
-                        If itemFIL.Contains(ex) Then
+                    For Each excludeWord As String In exludeWordsList
+                        If itemFIL.Contains(excludeWord) Then
                             flagOK = False
                         End If
                     Next

@@ -162,14 +162,14 @@ Partial Public Class WIPEform
     Private Function deleteFileX(path2 As String) As String
         Try
             Dim length As Long = New IO.FileInfo(path2).Length
-            Dim randomBytes As New Random()
+            Dim randomGenerator As New Random()
             Dim buffer(CInt(Math.Min(length, 65536)) - 1) As Byte
             Using stream As New IO.FileStream(path2, IO.FileMode.Open, IO.FileAccess.Write)
                 For pass = 1 To Math.Max(PS_PASSES, 1)
                     stream.Position = 0
                     Do While stream.Position < length
                         Dim count As Integer = CInt(Math.Min(buffer.Length, length - stream.Position))
-                        If PS_SD_WRITERANDOM2RANDOM AndAlso randomBytes.Next(100) < PS_SD_WRITERANDOM_PERCENTS Then randomBytes.NextBytes(buffer) Else Array.Clear(buffer, 0, buffer.Length)
+                        If PS_SD_WRITERANDOM2RANDOM AndAlso randomGenerator.Next(100) < PS_SD_WRITERANDOM_PERCENTS Then randomGenerator.NextBytes(buffer) Else Array.Clear(buffer, 0, buffer.Length)
                         stream.Write(buffer, 0, count)
                     Loop
                     stream.Flush(True)

@@ -244,19 +244,19 @@ Partial Public Class WIPEform
 
         Dim accessControlList As Object
         If isFolder Then
-            Dim dirInfos As DirectorySecurity
+            Dim dirSecurity As DirectorySecurity
             Try
-                dirInfos = Directory.GetAccessControl(path2)
-                accessControlList = dirInfos.GetAccessRules(True, True, GetType(System.Security.Principal.NTAccount))
+                dirSecurity = Directory.GetAccessControl(path2)
+                accessControlList = dirSecurity.GetAccessRules(True, True, GetType(System.Security.Principal.NTAccount))
             Catch ex As Exception
                 Return False
             End Try
 
         Else
-            Dim fileInfos As FileSecurity
+            Dim fileSecurity As FileSecurity
             Try
-                fileInfos = File.GetAccessControl(path2)
-                accessControlList = fileInfos.GetAccessRules(True, True, GetType(System.Security.Principal.NTAccount))
+                fileSecurity = File.GetAccessControl(path2)
+                accessControlList = fileSecurity.GetAccessRules(True, True, GetType(System.Security.Principal.NTAccount))
             Catch ex As Exception
                 Return False
             End Try

@@ -303,7 +303,7 @@ Partial Public Class WIPEform
             originalLocationPath = Path_ProgramFiles_AppOnly
             fileName = "defLogo100.png"
         End If
-        Dim hashForCachedIMG As String = Int(PS_GRAYSCALEICONS) & "x" & sizeX & "x" & sizeY & "-" & fileName
+        Dim cachedImageName As String = Int(PS_GRAYSCALEICONS) & "x" & sizeX & "x" & sizeY & "-" & fileName
 
         If Not PS_USEIMAGECACHING Then
             Dim result As Image = Nothing
@@ -314,9 +314,9 @@ Partial Public Class WIPEform
 
             Return result
         Else
-            If CheckFile(path2cachedImages & "\" & hashForCachedIMG) Then
+            If CheckFile(path2cachedImages & "\" & cachedImageName) Then
                 Dim result As Image
-                result = GetImageFromFile_WithoutLocking(path2cachedImages & "\" & hashForCachedIMG)
+                result = GetImageFromFile_WithoutLocking(path2cachedImages & "\" & cachedImageName)
 
                 Return result
             Else
@@ -325,7 +325,7 @@ Partial Public Class WIPEform
                 result = reSizeImage(result, sizeX, sizeY)
                 If PS_GRAYSCALEICONS Then result = convert2grayscale(result)
                 ' Saved after resizing and graying, so a cache hit needs no further processing.
-                Using cachedFile As New FileStream(path2cachedImages & "\" & hashForCachedIMG, FileMode.Create)
+                Using cachedFile As New FileStream(path2cachedImages & "\" & cachedImageName, FileMode.Create)
                     result.Save(cachedFile, Imaging.ImageFormat.Png)
                 End Using
 
@@ -388,8 +388,8 @@ Partial Public Class WIPEform
             actionS(actionS.Length - 1) = ""
         Loop
 
-        Dim pathROOT As String = ""
-        Dim pathSEARCH As String = ""
+        Dim specialInfoDES As String = ""
+        Dim additonalInfo As String = ""
         Dim extra As String = ""
 
         If selectedByDefault = "N" Then extra &= getTranslationApp("158") & ControlChars.NewLine
@@ -408,25 +408,25 @@ Partial Public Class WIPEform
 
 
         ' The short description names only the last folder of the first resolved path.
-        Dim pathROOT_e As String = pathLocation(0).Split("\")(pathLocation(0).Split("\").Length - 1)
+        Dim lastFolderName As String = pathLocation(0).Split("\")(pathLocation(0).Split("\").Length - 1)
 
         Dim valueNAME As String = actionS(2)
         Dim valueDATA As String = actionS(3)
 
 
         If actionS(0) = "CUTTEXT" Then
-            pathSEARCH &= valueDATA & " " & getTranslationApp("163") & " "
-            pathROOT &= UCase(getTranslationApp("162")) & ": " & valueDATA & ControlChars.NewLine
+            additonalInfo &= valueDATA & " " & getTranslationApp("163") & " "
+            specialInfoDES &= UCase(getTranslationApp("162")) & ": " & valueDATA & ControlChars.NewLine
         End If
 
         If actionS(0) = "JSON" Then
-            pathSEARCH &= valueDATA & " " & getTranslationApp("163") & " "
-            pathROOT &= UCase(getTranslationApp("164")) & ": " & valueDATA & ControlChars.NewLine
+            additonalInfo &= valueDATA & " " & getTranslationApp("163") & " "
+            specialInfoDES &= UCase(getTranslationApp("164")) & ": " & valueDATA & ControlChars.NewLine
         End If
 
         If actionS(0) = "SQL" Then
-            pathSEARCH &= valueDATA & " table in db "
-            pathROOT &= "SQL TABLE: " & valueDATA & ControlChars.NewLine
+            additonalInfo &= valueDATA & " table in db "
+            specialInfoDES &= "SQL TABLE: " & valueDATA & ControlChars.NewLine
         End If
 
         Dim valueType As String = UCase(getTranslationApp("210"))
@@ -434,44 +434,44 @@ Partial Public Class WIPEform
 
 
         If valueNAME.Contains(";") Then
-            pathSEARCH &= valueNAME.Split(";")(0) & " " & getTranslationApp("165") & " "
-            pathROOT &= valueType & ": " & valueNAME.Replace(";", "; ") & ControlChars.NewLine
+            additonalInfo &= valueNAME.Split(";")(0) & " " & getTranslationApp("165") & " "
+            specialInfoDES &= valueType & ": " & valueNAME.Replace(";", "; ") & ControlChars.NewLine
         Else
             If valueNAME = "*" Or valueNAME = "*.*" Or valueNAME.Length = 0 Then
-                pathSEARCH &= getTranslationApp("166") & " "
-                pathROOT &= valueType & ": " & getTranslationApp("166") & ControlChars.NewLine
+                additonalInfo &= getTranslationApp("166") & " "
+                specialInfoDES &= valueType & ": " & getTranslationApp("166") & ControlChars.NewLine
             Else
-                pathSEARCH &= valueNAME & " "
-                pathROOT &= valueType & ": " & valueNAME & ControlChars.NewLine
+                additonalInfo &= valueNAME & " "
+                specialInfoDES &= valueType & ": " & valueNAME & ControlChars.NewLine
             End If
         End If
 
-        pathSEARCH &= getTranslationApp("167") & " " & pathROOT_e & " "
+        additonalInfo &= getTranslationApp("167") & " " & lastFolderName & " "
 
         Dim counter As Integer = 0
-        For Each itemP3 As String In pathLocation
+        For Each eachPath As String In pathLocation
             counter += 1
-            pathROOT &= UCase(getTranslationApp("168")) & " " & counter & ": " & itemP3 & ControlChars.NewLine
+            specialInfoDES &= UCase(getTranslationApp("168")) & " " & counter & ": " & eachPath & ControlChars.NewLine
         Next
 
         If valueDATA.Contains("DIVE") Then
-            If actionS(0) = "REG" Then pathROOT &= getTranslationApp("169") & ControlChars.NewLine
-            If actionS(0) = "FS" Then pathROOT &= getTranslationApp("170") & ControlChars.NewLine
+            If actionS(0) = "REG" Then specialInfoDES &= getTranslationApp("169") & ControlChars.NewLine
+            If actionS(0) = "FS" Then specialInfoDES &= getTranslationApp("170") & ControlChars.NewLine
         End If
 
-        pathROOT &= extra
+        specialInfoDES &= extra
 
         ' Script actions replace both texts that were built above.
         If actionS(0) = "SPECIAL" Then
-            pathSEARCH = "Special script " & actionS(1)
-            pathROOT = "SCRIPT NAME: " & actionS(1) & ControlChars.NewLine
+            additonalInfo = "Special script " & actionS(1)
+            specialInfoDES = "SCRIPT NAME: " & actionS(1) & ControlChars.NewLine
         End If
 
         ' Returns (type label, short text, details). A given description replaces only the short
         ' text. The details are always generated.
-        If originalDescription.Length > 0 Then Return Tuple.Create(Of String, String, String)(data_JT, originalDescription, pathROOT)
+        If originalDescription.Length > 0 Then Return Tuple.Create(Of String, String, String)(data_JT, originalDescription, specialInfoDES)
 
-        Return Tuple.Create(Of String, String, String)(data_JT, pathSEARCH, pathROOT)
+        Return Tuple.Create(Of String, String, String)(data_JT, additonalInfo, specialInfoDES)
     End Function
     Private Function GI_statsTOTAL() As Long
 
@@ -485,12 +485,12 @@ Partial Public Class WIPEform
     End Function
     Private Function GI_statsTOTAL_forOneUID(ByVal appTitle As String, ByVal checkboxID As Integer) As Long
 
-        Dim prefUID As New Hashtable
+        Dim chkHashtbl As New Hashtable
 
-        ' The prefs must hold "title-checkboxID". Otherwise prefUID is Nothing and the next line
+        ' The prefs must hold "title-checkboxID". Otherwise chkHashtbl is Nothing and the next line
         ' fails.
-        prefUID = dbCheckboxPREFS(appTitle & "-" & checkboxID.ToString)
-        Dim actionMD5 As String = getMD5string(prefUID("ACTION"))
+        chkHashtbl = dbCheckboxPREFS(appTitle & "-" & checkboxID.ToString)
+        Dim actionMD5 As String = getMD5string(chkHashtbl("ACTION"))
 
         Dim result As Long = 0
 
@@ -508,10 +508,10 @@ Partial Public Class WIPEform
     End Function
     Private Function GI_statsDATE_forOneUID(ByVal appTitle As String, ByVal checkboxID As Integer) As Long
 
-        Dim prefUID As New Hashtable
+        Dim chkHashtbl As New Hashtable
 
-        prefUID = dbCheckboxPREFS(appTitle & "-" & checkboxID.ToString)
-        Dim actionMD5 As String = getMD5string(prefUID("ACTION"))
+        chkHashtbl = dbCheckboxPREFS(appTitle & "-" & checkboxID.ToString)
+        Dim actionMD5 As String = getMD5string(chkHashtbl("ACTION"))
 
         Dim KEY0 As String = appTitle & "-" & actionMD5
 

@@ -19,16 +19,16 @@ Partial Public Class WIPEform
         If PS_SAVESTATS = False Then Exit Sub
 
         If UF.CheckFile(perAppOnly.Path_AppData & "\StatsBytes.txt") Then
-            Dim fileReader As String() = File.ReadAllLines(perAppOnly.Path_AppData & "\StatsBytes.txt")
-            For Each data As String In fileReader
+            Dim lines As String() = File.ReadAllLines(perAppOnly.Path_AppData & "\StatsBytes.txt")
+            For Each data As String In lines
                 Dim parts As String() = data.Split("|")
                 If parts.Length > 1 Then dbCheckboxSTATSbytes.Add(parts(0), parts(1))
             Next
         End If
 
         If UF.CheckFile(perAppOnly.Path_AppData & "\StatsDates.txt") Then
-            Dim fileReader As String() = File.ReadAllLines(perAppOnly.Path_AppData & "\StatsDates.txt")
-            For Each data As String In fileReader
+            Dim lines As String() = File.ReadAllLines(perAppOnly.Path_AppData & "\StatsDates.txt")
+            For Each data As String In lines
                 Dim parts As String() = data.Split("|")
                 If parts.Length > 1 Then dbCheckboxSTATSdates.Add(parts(0), parts(1))
             Next
@@ -162,9 +162,9 @@ Partial Public Class WIPEform
     ''' </summary>
     Private Sub WIPE_cancelAllQueue()
         For i = 0 To theHeart_QUEUE.Length - 1
-            Dim processing() As String = theHeart_QUEUE(i).Split("|")
+            Dim splitted() As String = theHeart_QUEUE(i).Split("|")
             theHeart_QUEUE(i) = ""
-            dbCheckboxSTATUS(processing(0)) = CHKStatuses.Z_Canceled
+            dbCheckboxSTATUS(splitted(0)) = CHKStatuses.Z_Canceled
         Next
         theHeart_QUEUE = {} 'reset the QUEUE
         currentlyProcessingAPP = ""
@@ -256,11 +256,11 @@ Partial Public Class WIPEform
         Next
 
         Try
-            Dim ALERTC As PictureBox = WList.Controls(appTitle + ",nothsel")
+            Dim pictureNOTHselBOX As PictureBox = WList.Controls(appTitle + ",nothsel")
             If ANYTHINGChecked = True Then
-                ALERTC.Visible = False 'true means there is something SELECTED so DONT show NOTHSEL
+                pictureNOTHselBOX.Visible = False 'true means there is something SELECTED so DONT show NOTHSEL
             Else
-                ALERTC.Visible = True 'false means there is nothing SELECTED so show NOTHSEL
+                pictureNOTHselBOX.Visible = True 'false means there is nothing SELECTED so show NOTHSEL
             End If
         Catch ex As Exception
 
@@ -385,26 +385,26 @@ Partial Public Class WIPEform
                 Exit Sub
             End If
 
-            Dim lprefs_APP_LIST() As String = {} 'process the EXCLUDE paths into an array of paths
+            Dim excludeWordsList() As String = {} 'process the EXCLUDE paths into an array of paths
             If lprefs("EXCLUDE").length > 0 Then
                 ' EXCLUDE is a ";"-separated list of paths.
-                lprefs_APP_LIST = lprefs("EXCLUDE").Split(";")
+                excludeWordsList = lprefs("EXCLUDE").Split(";")
             End If
 
             Dim LOCALlogFAIL As String = ""
             Dim LOCALlogOK As String = ""
 
             'roll the ACTION IF ANY
-            Dim doOBSOLETE As Boolean()
+            Dim deletePasses As Boolean()
             ' A delete run does the action twice: first the counted pass (True), then a pass with
             ' False.
             If Not doDelete Then
-                doOBSOLETE = {False}
+                deletePasses = {False}
             Else
-                doOBSOLETE = {True, False}
+                deletePasses = {True, False}
             End If
 
-            For Each isOBSOLETE As Boolean In doOBSOLETE
+            For Each deleteThisPass As Boolean In deletePasses
                 ' Each pass starts with empty bytes and logs, so the second pass would overwrite
                 ' the first pass's results.
                 dbCheckboxBYTES(cuid) = 0
@@ -415,15 +415,15 @@ Partial Public Class WIPEform
 
                 ' The ACTION prefix picks the handler. SPECIAL gets no exclude list. An unknown
                 ' prefix runs nothing and still ends as DoneReady.
-                If lprefs("ACTION").startswith("CUTTEXT|") Then doCUTTEXT(isOBSOLETE, cuid, lprefs("ACTION"), lprefs_APP_LIST)
-                If lprefs("ACTION").startswith("JSON|") Then doJSON(isOBSOLETE, cuid, lprefs("ACTION"), lprefs_APP_LIST)
-                If lprefs("ACTION").startswith("SQL|") Then doSQL(isOBSOLETE, cuid, lprefs("ACTION"), lprefs_APP_LIST)
-                If lprefs("ACTION").startswith("SPECIAL|") Then doSPECIAL(isOBSOLETE, cuid, lprefs("ACTION"))
-                If lprefs("ACTION").startswith("REG|") Then doREGISTRY(isOBSOLETE, cuid, lprefs("ACTION"), lprefs_APP_LIST)
-                If lprefs("ACTION").startswith("FS|") Then doFILESYSTEM(isOBSOLETE, cuid, lprefs("ACTION"), lprefs_APP_LIST)
+                If lprefs("ACTION").startswith("CUTTEXT|") Then doCUTTEXT(deleteThisPass, cuid, lprefs("ACTION"), excludeWordsList)
+                If lprefs("ACTION").startswith("JSON|") Then doJSON(deleteThisPass, cuid, lprefs("ACTION"), excludeWordsList)
+                If lprefs("ACTION").startswith("SQL|") Then doSQL(deleteThisPass, cuid, lprefs("ACTION"), excludeWordsList)
+                If lprefs("ACTION").startswith("SPECIAL|") Then doSPECIAL(deleteThisPass, cuid, lprefs("ACTION"))
+                If lprefs("ACTION").startswith("REG|") Then doREGISTRY(deleteThisPass, cuid, lprefs("ACTION"), excludeWordsList)
+                If lprefs("ACTION").startswith("FS|") Then doFILESYSTEM(deleteThisPass, cuid, lprefs("ACTION"), excludeWordsList)
 
                 ' Only this pass adds to stats, and its logs are kept for the final status.
-                If isOBSOLETE Then 'only count BYTES SAVED when the action was defined as DELETE (not run only ONCE!)
+                If deleteThisPass Then 'only count BYTES SAVED when the action was defined as DELETE (not run only ONCE!)
                     'UPDATE APP STATS
                     GI_statsADD(appTitle, chkID, dbCheckboxBYTES(cuid)) 'update the latest BYTES cleaned to the REALTIME STATS collection
 
