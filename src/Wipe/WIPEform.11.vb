@@ -37,8 +37,8 @@ Partial Public Class WIPEform
 
         If PS_AUTOEXCLUDE Then
             If CheckFile(path2autoExcludeDB & "\" & uid & ".txt") Then
-                Dim expWords() As String = IO.File.ReadAllLines(path2autoExcludeDB & "\" & uid & ".txt")
-                For Each exw As String In expWords
+                Dim autoExcludedPaths() As String = IO.File.ReadAllLines(path2autoExcludeDB & "\" & uid & ".txt")
+                For Each exw As String In autoExcludedPaths
                     ' ReDim Preserve allocates a new array and rebinds only this ByVal parameter,
                     ' so the caller's exclusion array keeps its old length. Note that an empty
                     ' line in the file becomes an empty entry, and an empty entry matches every
@@ -116,17 +116,17 @@ Partial Public Class WIPEform
                     updateCheckboxData(uid, False, 0, "FOLDER: " & ro.path & vbCrLf, "")
                 End If
             End If
-            For Each it As String In subs
+            For Each subFolder As String In subs
                 Dim flagOKx As Boolean = True
                 For Each excludeWord As String In exludeWordsList
-                    If it.Contains(excludeWord) Then
+                    If subFolder.Contains(excludeWord) Then
                         flagOKx = False
                     End If
                 Next
                 If Not flagOKx Then Continue For
                 Dim FSobjX As FSobject = New FSobject
                 FSobjX.isFolder = True
-                FSobjX.path = it
+                FSobjX.path = subFolder
                 doFILESYSTEM_Scanner(doDelete, uid, FSobjX, fileTemplate, flags, exludeWordsList, dive2subdirs, False, deleteTopFolder, selected_ALL_ITEMS)
             Next
 
@@ -220,11 +220,11 @@ Partial Public Class WIPEform
                     ' through.
                     SetAttr(itemFIL, vbNormal)
                     If PS_SECURELYERASEFILES Then
-                        Dim res2 As String = deleteFileX(itemFIL)
+                        Dim eraseError As String = deleteFileX(itemFIL)
                         ' deleteFileX signals success with an empty string. Any other text is the
                         ' error message.
-                        If res2.Length > 0 Then
-                            updateCheckboxData(uid, False, fileSIZE * -1, "", "ERROR SECURE DELETING " & itemFIL & " - " & res2 & vbCrLf)
+                        If eraseError.Length > 0 Then
+                            updateCheckboxData(uid, False, fileSIZE * -1, "", "ERROR SECURE DELETING " & itemFIL & " - " & eraseError & vbCrLf)
                             ' The failed path is recorded under this uid so that later runs can
                             ' skip it.
                             autoExclude_ADD_FILE_OR_FOLDER(itemFIL, uid)
@@ -307,22 +307,22 @@ Partial Public Class WIPEform
         Try
             While sqRead.Read
                 Dim lsn As Integer = sqRead.FieldCount - 1
-                Dim tempSTR As String = ""
+                Dim strResult As String = ""
                 For q As Integer = 0 To lsn
                     Dim colName As String = sqRead.GetName(q)
-                    Dim valuasdasd = sqRead(q)
+                    Dim itemValue = sqRead(q)
                     ' BLOB columns come back as Byte[] and are shown as Base64. The counted size
                     ' is therefore the text length: a 3-byte blob counts as 4.
-                    If valuasdasd.GetType.Name.ToString = "Byte[]" Then
-                        Dim lista As Byte() = valuasdasd
-                        tempSTR &= colName & " " & Convert.ToBase64String(lista) & " "
+                    If itemValue.GetType.Name.ToString = "Byte[]" Then
+                        Dim bytes As Byte() = itemValue
+                        strResult &= colName & " " & Convert.ToBase64String(bytes) & " "
                     Else
-                        tempSTR &= colName & " " & valuasdasd.ToString & " "
+                        strResult &= colName & " " & itemValue.ToString & " "
                     End If
                 Next
                 ' The size is the length of the rendered row text. A row with id 5 gives "id 5 ",
                 ' which counts as 5.
-                updateCheckboxData(uid, False, tempSTR.Length, tempSTR & vbCrLf, "")
+                updateCheckboxData(uid, False, strResult.Length, strResult & vbCrLf, "")
             End While
         Catch ex As Exception
             updateCheckboxData(uid, False, 0, "", "READING SQL ERROR: " & ex.Message & vbCrLf)
@@ -332,8 +332,8 @@ Partial Public Class WIPEform
         If doDelete Then
             Try
                 ' This clears every row in the table, whether or not the listing above succeeded.
-                Using sqToken As New SQLiteCommand("DELETE FROM " & quotedTable & " WHERE 1", sqCon)
-                    sqToken.ExecuteNonQuery()
+                Using command_del As New SQLiteCommand("DELETE FROM " & quotedTable & " WHERE 1", sqCon)
+                    command_del.ExecuteNonQuery()
                 End Using
             Catch ex As Exception
                 updateCheckboxData(uid, False, 0, "", "DELETION SQL ERROR: " & ex.Message & vbCrLf)
@@ -423,8 +423,8 @@ Partial Public Class WIPEform
                             ' The children are copied with ToArray before removal, because Remove
                             ' would otherwise alter the collection being enumerated. The container
                             ' stays in place but becomes empty, such as {} or [].
-                            Dim gg() As JToken = exact.Children.ToArray
-                            For Each itemX As JToken In gg
+                            Dim children() As JToken = exact.Children.ToArray
+                            For Each itemX As JToken In children
                                 itemX.Remove()
                             Next
                             ' SerializeObject with default settings writes unindented JSON, so the
