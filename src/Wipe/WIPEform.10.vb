@@ -46,11 +46,11 @@ Partial Public Class WIPEform
             Dim totSIZEfromSubCheckboxes As Long = 0
             ' Unselected items are left out, so deselecting one drops its bytes from the app and
             ' grand totals on the next refresh.
-            For ixyz = 1 To countTot
-                If dbCheckboxSTATUS(appID & "-" & ixyz) <> CHKStatuses.A_NotSelected Then
-                    totSIZEfromSubCheckboxes += dbCheckboxBYTES(appID & "-" & ixyz)
-                    If dbCheckboxLOGFAIL(appID & "-" & ixyz).ToString.Length > 0 Then gotError = True
-                    If (dbCheckboxSTATUS(appID & "-" & ixyz) = CHKStatuses.Z_AppIsRunning) Then gotError = True ' ok NOW SHOW IT.....
+            For k = 1 To countTot
+                If dbCheckboxSTATUS(appID & "-" & k) <> CHKStatuses.A_NotSelected Then
+                    totSIZEfromSubCheckboxes += dbCheckboxBYTES(appID & "-" & k)
+                    If dbCheckboxLOGFAIL(appID & "-" & k).ToString.Length > 0 Then gotError = True
+                    If (dbCheckboxSTATUS(appID & "-" & k) = CHKStatuses.Z_AppIsRunning) Then gotError = True ' ok NOW SHOW IT.....
                 End If
             Next
             ' total SIZE for appID
@@ -77,18 +77,18 @@ Partial Public Class WIPEform
             Try
                 ' Controls are found by name; a missing one gives Nothing and the exception is
                 ' swallowed.
-                Dim sss As Windows.Forms.LinkLabel = WList.Controls(appID & ",gengar")
+                Dim gengarLink As Windows.Forms.LinkLabel = WList.Controls(appID & ",gengar")
                 If totSIZEfromSubCheckboxes > 0 Then
-                    sss.Text = giveCoolNumber(False, totSIZEfromSubCheckboxes)
+                    gengarLink.Text = giveCoolNumber(False, totSIZEfromSubCheckboxes)
                 Else
-                    sss.Text = ""
+                    gengarLink.Text = ""
                 End If
                 ' ==========================================
                 If PS_REDOVERZERO Then
                     If totSIZEfromSubCheckboxes > 0 Then
-                        sss.LinkColor = Color.Red : sss.BackColor = Color.MistyRose
+                        gengarLink.LinkColor = Color.Red : gengarLink.BackColor = Color.MistyRose
                     Else
-                        sss.LinkColor = Color.Black : sss.BackColor = Color.Transparent
+                        gengarLink.LinkColor = Color.Black : gengarLink.BackColor = Color.Transparent
                     End If
                 Else
                     ' gotta DO NOTHING HERE as colours change in "switvhIMGonWList".......
@@ -116,27 +116,27 @@ Partial Public Class WIPEform
             If appTitle_InAList = appID Then
                 ' CHECKBOXES.......
                 Try
-                    Dim ddd As Windows.Forms.LinkLabel = AList.Controls(uid & ",alist,garcounter")
-                    ddd.Text = checkboxCounterLinkText(uid)
+                    Dim garcounter As Windows.Forms.LinkLabel = AList.Controls(uid & ",alist,garcounter")
+                    garcounter.Text = checkboxCounterLinkText(uid)
                     If dbCheckboxSTATUS(uid) = CHKStatuses.A_Processing Then
-                        ddd.LinkColor = Color.Red
+                        garcounter.LinkColor = Color.Red
                     Else
-                        ddd.LinkColor = Color.Black
+                        garcounter.LinkColor = Color.Black
                     End If
                 Catch ex As Exception
                 End Try
                 Try
-                    Dim ddd As Windows.Forms.CheckBox = AList.Controls(uid & ",alist,chk")
+                    Dim rowCheckBox As Windows.Forms.CheckBox = AList.Controls(uid & ",alist,chk")
                     If dbCheckboxSTATUS(uid) = CHKStatuses.A_Processing Then
-                        ddd.Enabled = False
+                        rowCheckBox.Enabled = False
                     Else
-                        ddd.Enabled = True
+                        rowCheckBox.Enabled = True
                     End If
                 Catch ex As Exception
                 End Try
                 ' TRASH.......
                 Try
-                    Dim ddd As Windows.Forms.PictureBox = AList.Controls(uid & ",alist,trash")
+                    Dim rowTrash As Windows.Forms.PictureBox = AList.Controls(uid & ",alist,trash")
                     ' Trash is hidden while the item is unselected, waiting, processing or
                     ' blocked; it shows for done, canceled and issues.
                     If dbCheckboxSTATUS(uid) = CHKStatuses.A_Processing Or
@@ -146,16 +146,16 @@ Partial Public Class WIPEform
                     dbCheckboxSTATUS(uid) = CHKStatuses.Z_ClosingApp Or
                     dbCheckboxSTATUS(uid) = CHKStatuses.Z_NotAdmin Or
                     dbCheckboxSTATUS(uid) = CHKStatuses.Z_MustPRObutNotPRO Then
-                        ddd.Visible = False
+                        rowTrash.Visible = False
                     Else
-                        ddd.Visible = True
+                        rowTrash.Visible = True
                     End If
                 Catch ex As Exception
                 End Try
                 ' NOW UPDATE THE "TARGET SIZE LABEL..... GARGAE LABEL SIZE INFO BECOMES "TOTAL..."
                 Try
-                    Dim ddd As Windows.Forms.Label = AList.Controls(appID & ",alist,gentrackc")
-                    ddd.Text = giveCoolNumber(True, totSIZEfromSubCheckboxes)
+                    Dim appTotalLabel As Windows.Forms.Label = AList.Controls(appID & ",alist,gentrackc")
+                    appTotalLabel.Text = giveCoolNumber(True, totSIZEfromSubCheckboxes)
                 Catch ex As Exception
                 End Try
             End If
@@ -173,15 +173,15 @@ Partial Public Class WIPEform
     Private Function checkboxCounterLinkText(ByVal uid As String) As String
         If dbCheckboxSTATUS(uid) = CHKStatuses.A_NotSelected Then Return ""
         If dbCheckboxSTATUS(uid) = CHKStatuses.A_Processing Or dbCheckboxSTATUS(uid) = CHKStatuses.A_DoneReady Then Return giveCoolNumber(False, dbCheckboxBYTES(uid))
-        Dim ccc As String = "NA"
-        If dbCheckboxSTATUS(uid) = CHKStatuses.A_Waiting Then ccc = UF.getTranslationApp("188")
-        If dbCheckboxSTATUS(uid) = CHKStatuses.Z_AppIsRunning Then ccc = UF.getTranslationApp("189")
-        If dbCheckboxSTATUS(uid) = CHKStatuses.Z_Canceled Then ccc = UF.getTranslationApp("190")
-        If dbCheckboxSTATUS(uid) = CHKStatuses.Z_ClosingApp Then ccc = UF.getTranslationApp("191")
-        If dbCheckboxSTATUS(uid) = CHKStatuses.Z_Issues Then ccc = UF.getTranslationApp("192")
-        If dbCheckboxSTATUS(uid) = CHKStatuses.Z_NotAdmin Then ccc = UF.getTranslationApp("193")
-        If dbCheckboxSTATUS(uid) = CHKStatuses.Z_MustPRObutNotPRO Then ccc = UF.getTranslationApp("194")
-        Return ccc
+        Dim statusText As String = "NA"
+        If dbCheckboxSTATUS(uid) = CHKStatuses.A_Waiting Then statusText = UF.getTranslationApp("188")
+        If dbCheckboxSTATUS(uid) = CHKStatuses.Z_AppIsRunning Then statusText = UF.getTranslationApp("189")
+        If dbCheckboxSTATUS(uid) = CHKStatuses.Z_Canceled Then statusText = UF.getTranslationApp("190")
+        If dbCheckboxSTATUS(uid) = CHKStatuses.Z_ClosingApp Then statusText = UF.getTranslationApp("191")
+        If dbCheckboxSTATUS(uid) = CHKStatuses.Z_Issues Then statusText = UF.getTranslationApp("192")
+        If dbCheckboxSTATUS(uid) = CHKStatuses.Z_NotAdmin Then statusText = UF.getTranslationApp("193")
+        If dbCheckboxSTATUS(uid) = CHKStatuses.Z_MustPRObutNotPRO Then statusText = UF.getTranslationApp("194")
+        Return statusText
     End Function
 
     '#########################################################################################################################################################################
@@ -191,25 +191,25 @@ Partial Public Class WIPEform
         '          REGISTRY|HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft|*|DIVE ; or
         '          REGISTRY|HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft|Windows; or
         '          REGISTRY|HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft| ; or               DO JUST THE KEY ITSELF ....
-        Dim lvds As String() = createArray_fixMissingItems(action, "|", 4)
+        Dim infoPARTS As String() = createArray_fixMissingItems(action, "|", 4)
         ' A missing value list or "*" means every value of the key.
-        Dim tPATH As String = lvds(1)
-        If lvds(2) = "*" Then lvds(2) = ""
+        Dim tPATH As String = infoPARTS(1)
+        If infoPARTS(2) = "*" Then infoPARTS(2) = ""
         ' ====================================================
         Dim listOfKeys() As String = {}
         ' Value names are matched by substring, not exactly, against each ";"-separated part.
-        If lvds(2).Length > 0 Then listOfKeys = lvds(2).Split(";")
+        If infoPARTS(2).Length > 0 Then listOfKeys = infoPARTS(2).Split(";")
         ' ====================================================
-        Dim flags As String = lvds(3)
+        Dim flags As String = infoPARTS(3)
         ' ====================================================
         Dim HKAREA As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser
         ' Any path not starting with HKEY_LOCAL_MACHINE is read from CurrentUser.
         If tPATH.StartsWith("HKEY_LOCAL_MACHINE") Then HKAREA = Microsoft.Win32.Registry.LocalMachine
-        Dim rpxy() As String = tPATH.Split("\")
+        Dim allPathList() As String = tPATH.Split("\")
         ' Drops the hive and its backslash: "HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft" becomes
         ' "SOFTWARE\Microsoft". The path must hold a backslash after the hive name, or Substring
         ' throws.
-        Dim rpath As String = tPATH.Substring(Len(rpxy(0)) + 1)
+        Dim rpath As String = tPATH.Substring(Len(allPathList(0)) + 1)
         ' PATH PRONTA
         ' ====================================================
         Dim dive2subdirs As Boolean = False
@@ -226,15 +226,15 @@ Partial Public Class WIPEform
             Next
         End If
         ' *************************************************************
-        Dim rro As New REGobject With {
+        Dim regscannerSTARTOBJECT As New REGobject With {
             .HKAREA = HKAREA,
             .PATH = rpath
         }
         ' *************************************************************
-        Dim chkc As Boolean = False : If lvds(2) = "" Then chkc = True
-        ' chkc is true only when no value filter was given; it allows counting and deleting whole
+        Dim killAllFLAG As Boolean = False : If infoPARTS(2) = "" Then killAllFLAG = True
+        ' killAllFLAG is true only when no value filter was given; it allows counting and deleting whole
         ' keys.
-        doREGISTRY_RegScanner(doDelete, uid, rro, listOfKeys, flags, exludeWordsList, dive2subdirs, True, deleteTopFolder, chkc)
+        doREGISTRY_RegScanner(doDelete, uid, regscannerSTARTOBJECT, listOfKeys, flags, exludeWordsList, dive2subdirs, True, deleteTopFolder, killAllFLAG)
     End Sub
 
     ''' <summary>
@@ -256,15 +256,15 @@ Partial Public Class WIPEform
             ' Size of a key counted as the length of its full name, e.g. "HKEY_CURRENT_USER" (17)
             ' + 1 + "Software\X" (10) = 28.
             Dim totalNumberOfBytes As Long = ro.HKAREA.ToString.Length + 1 + ro.PATH.ToString.Length
-            Dim nnn As Microsoft.Win32.RegistryKey = Nothing
+            Dim regKey As Microsoft.Win32.RegistryKey = Nothing
             Try
                 ' Opened writable only when deleting; a key that cannot be opened ends this branch
                 ' with nothing logged.
-                nnn = ro.HKAREA.OpenSubKey(ro.PATH, doDelete)
+                regKey = ro.HKAREA.OpenSubKey(ro.PATH, doDelete)
             Catch ex As Exception
                 Return
             End Try
-            If nnn Is Nothing Then Return
+            If regKey Is Nothing Then Return
             ' =============================================
             ' TOP FOLDER AND JUST-COUNT-NUMBER-OF-LETTERS STUFF
             ' =============================================
@@ -277,7 +277,7 @@ Partial Public Class WIPEform
             End If
             ' =============================================
             Try
-                For Each k As String In nnn.GetSubKeyNames
+                For Each k As String In regKey.GetSubKeyNames
                     Dim okToInclude As Boolean = True
                     For Each jx As String In exludeWordsList
                         ' Exclusion on subkey names is also by substring; excluded subkeys are not
@@ -301,7 +301,7 @@ Partial Public Class WIPEform
                 If (Not isIt1stLevel) Or (isIt1stLevel And deleteTopFolder) Then
                     ' ==== TOP FOLDER   ==================================
                     ' ==== IF NO MORE VAULES OR SUBKEYS  =================
-                    If nnn.GetValueNames.Count = 0 And nnn.GetSubKeyNames.Count = 0 Then
+                    If regKey.GetValueNames.Count = 0 And regKey.GetSubKeyNames.Count = 0 Then
                         Try
                             ro.HKAREA.DeleteSubKey(ro.PATH)
                             updateCheckboxData(uid, False, 0, "DELETED OK: " & ro.HKAREA.ToString & "\" & ro.PATH & vbCrLf, "")
@@ -317,7 +317,7 @@ Partial Public Class WIPEform
                     End If
                 End If
             End If
-            nnn.Close()
+            regKey.Close()
         End If
     End Sub
 
@@ -343,11 +343,11 @@ Partial Public Class WIPEform
             If okToInclude = False Then Continue For
             ' ------ include JUST keys specified and continue only if we found one....
             If includeTheseKeys.Length > 0 Then
-                Dim jxC As Boolean = False
+                Dim matched As Boolean = False
                 For Each jx As String In includeTheseKeys
-                    If rValue.Contains(jx) Then jxC = True
+                    If rValue.Contains(jx) Then matched = True
                 Next
-                If jxC = False Then Continue For
+                If matched = False Then Continue For
             End If
             ' ------ get the VALUE for the key
             Dim totalNumberOfBytes As Long = 0
@@ -370,18 +370,18 @@ Partial Public Class WIPEform
                 End If
                 ' BINARY STUFF
                 If vK = Microsoft.Win32.RegistryValueKind.Binary Then
-                    Dim ssRg As Byte()
-                    ssRg = rK.GetValue(rValue)
+                    Dim binaryValue As Byte()
+                    binaryValue = rK.GetValue(rValue)
                     ' Binary values count two per byte, the length of their hex text: 10 bytes
                     ' give 20.
-                    totalNumberOfBytes += (ssRg.Length * 2)
-                    If Not ssRg Is Nothing Then
+                    totalNumberOfBytes += (binaryValue.Length * 2)
+                    If Not binaryValue Is Nothing Then
                         ' Values over 2000 bytes are not printed, to keep the log short.
-                        If ssRg.Count > 2000 Then
+                        If binaryValue.Count > 2000 Then
                             valueGOTFROMREGL = "[Too big value to print]"
                         Else
-                            For i As Integer = 0 To ssRg.Count - 1
-                                valueGOTFROMREGL &= Hex(ssRg(i)).PadLeft(2, "0"c) & " "
+                            For i As Integer = 0 To binaryValue.Count - 1
+                                valueGOTFROMREGL &= Hex(binaryValue(i)).PadLeft(2, "0"c) & " "
                             Next
                         End If
                     End If
@@ -392,7 +392,7 @@ Partial Public Class WIPEform
                 ' OK, WE FINISHED. JUST CONT THE SIZE AND BEFINE WHAT WE ARE GOING TO SHOW IN BREDASTINO......
                 ' IF VALUE IS UNDEFINED OR UKNOWN DO THE BETTER WE GET, A TOSTRING RESULT.....
                 If vK = Microsoft.Win32.RegistryValueKind.Unknown Or vK = Microsoft.Win32.RegistryValueKind.None Then
-                    Dim ssRg As String = rK.GetValue(rValue).ToString : totalNumberOfBytes += ssRg.Length : valueGOTFROMREGL = ssRg
+                    Dim rawValue As String = rK.GetValue(rValue).ToString : totalNumberOfBytes += rawValue.Length : valueGOTFROMREGL = rawValue
                 End If
                 ' The value name length is added for every kind: a DWord named "Flags" gives 4 + 5
                 ' = 9.
