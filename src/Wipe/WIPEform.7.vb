@@ -25,19 +25,19 @@ Partial Public Class WIPEform
         If UF.CheckFile(perAppOnly.Path_AppData & "\Settings\AutoDeselectedOn.ini") = True Then
             actionCount = 0
 
-            For Each YO As String In System.IO.File.ReadAllLines(perAppOnly.Path_AppData & "\Settings\AutoDeselectedOn.ini")
-                If YO.Contains("=") Then
-                    Dim blah() As String = YO.Split("=")
+            For Each line As String In System.IO.File.ReadAllLines(perAppOnly.Path_AppData & "\Settings\AutoDeselectedOn.ini")
+                If line.Contains("=") Then
+                    Dim keyValue() As String = line.Split("=")
                     ' An empty value marks an entry already restored.
-                    If blah(1).ToString.Length > 0 Then
+                    If keyValue(1).ToString.Length > 0 Then
                         ' Whole days since the stored Unix time, rounded down: 1,300,000 seconds
                         ' ago / 86400 = 15.04, which gives 15.
-                        Dim mDays As Integer = Int((UF.GetUnixTimeNOW - Int(blah(1))) / 86400)
-                        If mDays >= daysShouldPass Then
+                        Dim ageDays As Integer = Int((UF.GetUnixTimeNOW - Int(keyValue(1))) / 86400)
+                        If ageDays >= daysShouldPass Then
                             ' Blanking the timestamp makes the length check skip this entry on
                             ' later runs, so each entry is re-enabled only once.
-                            UF.prefsSave("AutoDeselectedOn", blah(0), "")
-                            UF.prefsSave("Checkboxes", blah(0), "1")
+                            UF.prefsSave("AutoDeselectedOn", keyValue(0), "")
+                            UF.prefsSave("Checkboxes", keyValue(0), "1")
                             actionCount += 1
                         End If
                     End If
@@ -131,12 +131,12 @@ Partial Public Class WIPEform
             inHash = dbCheckboxPREFS(drawnPair.Key.ToString)
             ' Only the text before the first "-" is shown as the application; the full key stays
             ' in Tag because button2 saves against the whole UID.
-            Dim X As New ListViewItem(drawnPair.Key.ToString.Split("-")(0))
-            X.SubItems.Add(inHash("DESCRIPTION-SHORT"))
-            X.SubItems.Add(drawnPair.Value)
-            X.Checked = True
-            X.Tag = drawnPair.Key.ToString
-            Control_List.Items.Add(X)
+            Dim item As New ListViewItem(drawnPair.Key.ToString.Split("-")(0))
+            item.SubItems.Add(inHash("DESCRIPTION-SHORT"))
+            item.SubItems.Add(drawnPair.Value)
+            item.Checked = True
+            item.Tag = drawnPair.Key.ToString
+            Control_List.Items.Add(item)
         Next
 
         Button1 = New System.Windows.Forms.Button
@@ -196,10 +196,10 @@ Partial Public Class WIPEform
         Try
             Dim f As Form = DirectCast(sender.parent, Form)
             ' This lookup relies on the Name given to the list view when the dialog was built.
-            Dim l As ListView = DirectCast(f.Controls.Item("area-listview"), ListView)
-            For Each a As ListViewItem In l.Items
-                If a.Checked = True Then
-                    Dim UID As String = a.Tag.ToString
+            Dim listV As ListView = DirectCast(f.Controls.Item("area-listview"), ListView)
+            For Each item As ListViewItem In listV.Items
+                If item.Checked = True Then
+                    Dim UID As String = item.Tag.ToString
                     UF.prefsSave("Checkboxes", UID, "0")
                     ' The timestamp lets WIPE_autoSelectCheckboxesBack turn this checkbox back on
                     ' once the configured days have passed.
@@ -207,7 +207,7 @@ Partial Public Class WIPEform
                 End If
             Next
             f.Close()
-        Catch xE As Exception
+        Catch ex As Exception
         End Try
     End Sub
     Private Sub autoDisableChk_button3_click(sender As Object, e As EventArgs)
@@ -215,10 +215,10 @@ Partial Public Class WIPEform
         ' Each use adds 14 days, for example 30 becomes 44. Nothing is disabled and the dialog
         ' just closes.
         Dim newDays As Integer = PS_AUTODESELECTCHECKBOXES_DAYS + 14
-        Dim RezultZBUTTON As MsgBoxResult
+        Dim answer As MsgBoxResult
 
-        RezultZBUTTON = MsgBox("This will extend check period from " & PS_AUTODESELECTCHECKBOXES_DAYS & " to " & newDays & " days. Are you sure?", MsgBoxStyle.YesNo Or MsgBoxStyle.Information, perAppOnly.SoftwareTitle)
-        If RezultZBUTTON = MsgBoxResult.No Then Exit Sub
+        answer = MsgBox("This will extend check period from " & PS_AUTODESELECTCHECKBOXES_DAYS & " to " & newDays & " days. Are you sure?", MsgBoxStyle.YesNo Or MsgBoxStyle.Information, perAppOnly.SoftwareTitle)
+        If answer = MsgBoxResult.No Then Exit Sub
         PS_AUTODESELECTCHECKBOXES_DAYS = newDays
         UF.prefsSave("Settings", "AutoDeselectCheckboxes-DAYS", newDays.ToString)
         f = DirectCast(sender.parent, Form)
@@ -343,15 +343,15 @@ Partial Public Class WIPEform
     Private Function closeAllInstancesOfApp(appTitle As String) As Boolean
         Dim processesList() As String = {}
         processesList = CStr(dbFilesH(appTitle).Split("|")(2)).Split(",")
-        Dim OKpotvrdil As MsgBoxResult
+        Dim answer As MsgBoxResult
         ' The user is asked only when auto-close is off; a title declined earlier returns False
         ' without asking again.
         If PS_AUTOCLOSERUNNINGAPPS = False Then
             For Each s As String In appsThatUserDontWant2Close
                 If s = appTitle Then Return False
             Next
-            OKpotvrdil = MsgBox(UF.getTranslationApp("150") & vbNewLine & vbNewLine & appTitle, MsgBoxStyle.YesNo Or MsgBoxStyle.Information, perAppOnly.SoftwareTitle)
-            If OKpotvrdil = MsgBoxResult.No Then
+            answer = MsgBox(UF.getTranslationApp("150") & vbNewLine & vbNewLine & appTitle, MsgBoxStyle.YesNo Or MsgBoxStyle.Information, perAppOnly.SoftwareTitle)
+            If answer = MsgBoxResult.No Then
                 ' Grows the array by one slot for the declined title, so this application is not
                 ' asked about again while the field lives. The array must not be Nothing here.
                 ReDim Preserve appsThatUserDontWant2Close(appsThatUserDontWant2Close.Length)
@@ -440,11 +440,11 @@ Partial Public Class WIPEform
         Return True
     End Function
     Private Function isCheckboxChecked(UID As String) As Boolean
-        Dim j As String
+        Dim strVal As String
         Try
-            j = UF.prefsGet_String("Checkboxes", UID, "")
+            strVal = UF.prefsGet_String("Checkboxes", UID, "")
 
-            If j.Length = 0 Then ' if this checkbox does not exist it is not stored where prefsGet_String is looking for.
+            If strVal.Length = 0 Then ' if this checkbox does not exist it is not stored where prefsGet_String is looking for.
                 ' With nothing stored, the default applies: "N" means off and any other value
                 ' means on.
                 If dbCheckboxPREFS(UID)("BY-DEFAULT") = "N" Then
@@ -454,7 +454,7 @@ Partial Public Class WIPEform
                 End If
             Else
                 ' A stored "0" means off; any other non-empty value means on.
-                If j = "0" Then
+                If strVal = "0" Then
                     Return False
                 Else
                     Return True

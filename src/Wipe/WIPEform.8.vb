@@ -281,8 +281,8 @@ Partial Public Class WIPEform
         Try
             ' Controls are named "title,imgName". The stored state is updated only after the
             ' control was found, so a failed lookup is tried again on the next call.
-            Dim aa As PictureBox = DirectCast(WList.Controls.Item(appTitle & "," & imgName), PictureBox)
-            aa.Visible = newStatus
+            Dim picture As PictureBox = DirectCast(WList.Controls.Item(appTitle & "," & imgName), PictureBox)
+            picture.Visible = newStatus
 
             If imgName = "trash" Then
                 dbFilesIMG_STATUS_TRASH(appTitle) = newStatus
@@ -350,16 +350,16 @@ Partial Public Class WIPEform
         ' bitmap, so no colour stays under the gray.
         Dim original As New Bitmap(img)
         Dim bm As New Bitmap(original.Width, original.Height)
-        Dim aaa As New Imaging.ImageAttributes
-        aaa.SetColorMatrix(ColorMatrix1)
+        Dim ia As New Imaging.ImageAttributes
+        ia.SetColorMatrix(ColorMatrix1)
 
         Dim g As Graphics = Graphics.FromImage(bm)
 
         Using g
             g.DrawImage(original, New Rectangle(0, 0, bm.Width, bm.Height), _
-                    0, 0, bm.Width, bm.Height, GraphicsUnit.Pixel, aaa)
+                    0, 0, bm.Width, bm.Height, GraphicsUnit.Pixel, ia)
         End Using
-        original.Dispose() : aaa.Dispose()
+        original.Dispose() : ia.Dispose()
 
         Return bm
     End Function
