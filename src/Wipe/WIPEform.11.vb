@@ -313,7 +313,7 @@ Partial Public Class WIPEform
                     Dim itemValue = sqRead(q)
                     ' BLOB columns come back as Byte[] and are shown as Base64. The counted size
                     ' is therefore the text length: a 3-byte blob counts as 4.
-                    If itemValue.GetType.Name.ToString = "Byte[]" Then
+                    If itemValue.GetType.Name = "Byte[]" Then
                         Dim bytes As Byte() = itemValue
                         strResult &= colName & " " & Convert.ToBase64String(bytes) & " "
                     Else

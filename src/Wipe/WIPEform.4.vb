@@ -76,7 +76,7 @@ Partial Public Class WIPEform
             ' The top is the logo's top + 54, so this 16 px icon's bottom lines up with the 70 px
             ' logo's bottom.
             pic4.Left = Int(xplace + buttonWidth / 2 - logoSize / 2 - 16) - 1
-            pic4.Top = Int(yplace + logoSize - 16)
+            pic4.Top = yplace + logoSize - 16
             pic4.Width = 16
             pic4.Height = 16
             pic4.Cursor = Cursors.Hand
@@ -119,7 +119,7 @@ Partial Public Class WIPEform
                 Dim pic6 As PictureBox = New PictureBox()
                 pic6.Name = appTitle & ",trash"
                 pic6.Left = Int(xplace + buttonWidth / 2 + logoSize / 2) + 1
-                pic6.Top = Int(yplace + logoSize - 16)
+                pic6.Top = yplace + logoSize - 16
                 pic6.Width = 16
                 pic6.Height = 16
                 pic6.Cursor = Cursors.Hand

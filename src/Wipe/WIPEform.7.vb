@@ -29,7 +29,7 @@ Partial Public Class WIPEform
                 If line.Contains("=") Then
                     Dim keyValue() As String = line.Split("=")
                     ' An empty value marks an entry already restored.
-                    If keyValue(1).ToString.Length > 0 Then
+                    If keyValue(1).Length > 0 Then
                         ' Whole days since the stored Unix time, rounded down: 1,300,000 seconds
                         ' ago / 86400 = 15.04, which gives 15.
                         Dim ageDays As Integer = Int((UF.GetUnixTimeNOW - Int(keyValue(1))) / 86400)

@@ -485,11 +485,9 @@ Partial Public Class WIPEform
     End Function
     Private Function GI_statsTOTAL_forOneUID(ByVal appTitle As String, ByVal checkboxID As Integer) As Long
 
-        Dim chkHashtbl As New Hashtable
-
         ' The prefs must hold "title-checkboxID". Otherwise chkHashtbl is Nothing and the next line
         ' fails.
-        chkHashtbl = dbCheckboxPREFS(appTitle & "-" & checkboxID.ToString)
+        Dim chkHashtbl As Hashtable = dbCheckboxPREFS(appTitle & "-" & checkboxID.ToString)
         Dim actionMD5 As String = getMD5string(chkHashtbl("ACTION"))
 
         Dim result As Long = 0
@@ -508,9 +506,7 @@ Partial Public Class WIPEform
     End Function
     Private Function GI_statsDATE_forOneUID(ByVal appTitle As String, ByVal checkboxID As Integer) As Long
 
-        Dim chkHashtbl As New Hashtable
-
-        chkHashtbl = dbCheckboxPREFS(appTitle & "-" & checkboxID.ToString)
+        Dim chkHashtbl As Hashtable = dbCheckboxPREFS(appTitle & "-" & checkboxID.ToString)
         Dim actionMD5 As String = getMD5string(chkHashtbl("ACTION"))
 
         Dim KEY0 As String = appTitle & "-" & actionMD5
