@@ -622,18 +622,18 @@ SuchZeile:
             IsBusy = False
         End If
 
-        Dim FilesToDistribute As Integer = 0
+        Dim failedCount As Integer = 0
 
         ' Counts the entries in EntryTags whose value is non-empty. Any such entry switches the
         ' link text and shows the second link.
         For Each Entry As DictionaryEntry In EntryTags
 
-            If Entry.Value.ToString.Length > 0 Then FilesToDistribute = FilesToDistribute + 1
+            If Entry.Value.ToString.Length > 0 Then failedCount = failedCount + 1
 
         Next
 
-        If FilesToDistribute > 0 Then
-            Me.HomepageLink.Text = AppHelpers.Translate(StringTable.CachedText785) & StringTable.CachedString460 & FilesToDistribute & StringTable.CachedString460 & AppHelpers.Translate(StringTable.CachedText786)
+        If failedCount > 0 Then
+            Me.HomepageLink.Text = AppHelpers.Translate(StringTable.CachedText785) & StringTable.CachedString460 & failedCount & StringTable.CachedString460 & AppHelpers.Translate(StringTable.CachedText786)
             Me.ForumLink.Visible = True
         Else
             Me.HomepageLink.Text = AppHelpers.Translate(StringTable.CachedText787)

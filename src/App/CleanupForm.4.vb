@@ -16,7 +16,7 @@ Partial Public Class CleanupForm
     Dim _isBusy As Boolean
     Dim _isLoaded As Boolean
     Dim _refreshInterval As Integer
-    Dim _currentDrive2 As String
+    Dim _userAccount As String
 
     <DllImport("uxtheme.dll", EntryPoint:="SetWindowTheme", ExactSpelling:=True, CharSet:=CharSet.Unicode)>
     Private Shared Function SetWindowTheme(ByVal hWnd As IntPtr, ByVal textSubAppName As String, ByVal textSubIdList As String) As Integer
@@ -129,9 +129,9 @@ Partial Public Class CleanupForm
             If ACLAccessRule.IdentityReference.ToString.Contains(StringTable.CachedText910()) And ACLAccessRule.AccessControlType = AccessControlType.Allow AndAlso (ACLAccessRule.FileSystemRights.HasFlag(FileSystemRights.FullControl) Or ACLAccessRule.FileSystemRights.HasFlag(FileSystemRights.DeleteSubdirectoriesAndFiles) Or ACLAccessRule.FileSystemRights.HasFlag(FileSystemRights.Delete)) Then
                 Return True
             End If
-            ' Compares the whole identity name with _currentDrive2, ignoring case, not a substring
+            ' Compares the whole identity name with _userAccount, ignoring case, not a substring
             ' as the two checks above do.
-            If UCase(ACLAccessRule.IdentityReference.ToString) = UCase(_currentDrive2) And ACLAccessRule.AccessControlType = AccessControlType.Allow AndAlso (ACLAccessRule.FileSystemRights.HasFlag(FileSystemRights.FullControl) Or ACLAccessRule.FileSystemRights.HasFlag(FileSystemRights.DeleteSubdirectoriesAndFiles) Or ACLAccessRule.FileSystemRights.HasFlag(FileSystemRights.Delete)) Then
+            If UCase(ACLAccessRule.IdentityReference.ToString) = UCase(_userAccount) And ACLAccessRule.AccessControlType = AccessControlType.Allow AndAlso (ACLAccessRule.FileSystemRights.HasFlag(FileSystemRights.FullControl) Or ACLAccessRule.FileSystemRights.HasFlag(FileSystemRights.DeleteSubdirectoriesAndFiles) Or ACLAccessRule.FileSystemRights.HasFlag(FileSystemRights.Delete)) Then
                 Return True
             End If
         Next
@@ -141,7 +141,7 @@ Partial Public Class CleanupForm
 
 
     ''' <summary>
-    ''' Applies a security object holding one Allow FullControl rule for _currentDrive2. On
+    ''' Applies a security object holding one Allow FullControl rule for _userAccount. On
     ''' directories the rule is inherited by files and subfolders. A missing entry returns without
     ''' change, and any failure falls back to DirectCleanup.
     ''' </summary>
@@ -151,13 +151,13 @@ Partial Public Class CleanupForm
                 If AppHelpers.DirExists(Entry) = False Then Return
                 Dim dirInfo As New DirectoryInfo(Entry)
                 Dim dirAC As New DirectorySecurity
-                dirAC.AddAccessRule(New FileSystemAccessRule(_currentDrive2, FileSystemRights.FullControl, InheritanceFlags.ObjectInherit Or InheritanceFlags.ContainerInherit, PropagationFlags.None, AccessControlType.Allow))
+                dirAC.AddAccessRule(New FileSystemAccessRule(_userAccount, FileSystemRights.FullControl, InheritanceFlags.ObjectInherit Or InheritanceFlags.ContainerInherit, PropagationFlags.None, AccessControlType.Allow))
                 dirInfo.SetAccessControl(dirAC)
             Else
                 If AppHelpers.FileExists(Entry) = False Then Return
                 Dim fileInfo As New FileInfo(Entry)
                 Dim fileAC As New FileSecurity
-                fileAC.AddAccessRule(New FileSystemAccessRule(_currentDrive2, FileSystemRights.FullControl, AccessControlType.Allow))
+                fileAC.AddAccessRule(New FileSystemAccessRule(_userAccount, FileSystemRights.FullControl, AccessControlType.Allow))
                 fileInfo.SetAccessControl(fileAC)
             End If
         Catch ex As Exception

@@ -85,7 +85,7 @@ Namespace App
                     ' For a group with no matching label, Controls returns Nothing. The resulting
                     ' exception is swallowed and the label is not updated.
                     Try
-                        Dim groupLabel As Label = ContextTypes.Controls(SelectedGroup + StringTable.GetString650())
+                        Dim groupLabel As Label = ItemContainer.Controls(SelectedGroup + StringTable.GetString650())
                         groupLabel.Text = Helpers.Translate(StringTable.GetString986()) + StringTable.GetString632() + FormatSize(True, groupSize) + StringTable.GetString980() + Helpers.Translate(StringTable.GetString981()) + StringTable.GetString458() + groupDays.ToString + StringTable.GetString458() + Helpers.Translate(StringTable.GetString456()) + StringTable.GetString982()
                     Catch ex As Exception
                     End Try
@@ -108,7 +108,7 @@ Namespace App
             Dim itemKey As String = groupName & StringTable.GetString629() & itemIndex
 
             PendingWork = itemKey
-            _selectedPath = groupName
+            _processingGroup = groupName
 
             Dim itemInfo As New Hashtable
             itemInfo = ItemFlags.Item(itemKey)
@@ -382,7 +382,7 @@ Namespace App
 
                 Try
 
-                    Dim groupLink As LinkLabel = ActFolders.Controls(groupName & StringTable.GetString620())
+                    Dim groupLink As LinkLabel = NavigationPanel.Controls(groupName & StringTable.GetString620())
 
                     If groupTotal > 0 Then
                         groupLink.Text = FormatSize(False, groupTotal)
@@ -433,7 +433,7 @@ Namespace App
 
                     Try
 
-                        Dim itemLink As LinkLabel = ContextTypes.Controls(itemKey & StringTable.GetString647())
+                        Dim itemLink As LinkLabel = ItemContainer.Controls(itemKey & StringTable.GetString647())
                         itemLink.Text = StatusTextFor(itemKey)
 
                         If ItemStates.Item(itemKey) = CheckState.Counted Then
@@ -449,7 +449,7 @@ Namespace App
 
                     Try
 
-                        Dim itemCheck As CheckBox = CType(Me.ContextTypes.Controls(itemKey & StringTable.GetString637()), CheckBox)
+                        Dim itemCheck As CheckBox = CType(Me.ItemContainer.Controls(itemKey & StringTable.GetString637()), CheckBox)
 
                         If ItemStates.Item(itemKey) = CheckState.Counted Then
                             itemCheck.Enabled = False
@@ -465,7 +465,7 @@ Namespace App
 
                     Try
 
-                        Dim frameImage As PictureBox = CType(Me.ContextTypes.Controls(itemKey & StringTable.GetString649()), PictureBox)
+                        Dim frameImage As PictureBox = CType(Me.ItemContainer.Controls(itemKey & StringTable.GetString649()), PictureBox)
 
                         ' The frame image is shown only for states not listed here, such as
                         ' Finished, Failed and Aborted.
@@ -489,7 +489,7 @@ Namespace App
                     Try
 
                         Dim groupSizeLabel As Label
-                        groupSizeLabel = CType(Me.ContextTypes.Controls(groupName & StringTable.GetString628()), Label)
+                        groupSizeLabel = CType(Me.ItemContainer.Controls(groupName & StringTable.GetString628()), Label)
 
                         groupSizeLabel.Text = FormatSize(True, groupTotal)
 

@@ -9,7 +9,7 @@ Partial Public Class CleanupForm
     Private _highlightLinks As Boolean
     Private _hideImages As Boolean
     Private _extraFolders() As String
-    Private _currentDrive As String
+    Private _currentGroup As String
     Private FilterName As String
     Private _refreshTimer2 As Stopwatch
     Private _cleanWatch As Stopwatch
@@ -81,11 +81,11 @@ Partial Public Class CleanupForm
     ''' path sets a final EntryStatus, forces a refresh and clears PendingJob. A new exit must do the
     ''' same, or PendingJob keeps naming a finished item.
     ''' </summary>
-    Private Sub UpdateDriveEntry(ByVal performDelete As Boolean, ByVal groupName As String, ByVal itemIndex As Integer)
+    Private Sub ProcessItem(ByVal performDelete As Boolean, ByVal groupName As String, ByVal itemIndex As Integer)
         Dim ch As String = groupName & Resources.StringTable.CachedString630 & itemIndex
 
         Me.PendingJob = ch
-        Me._currentDrive = groupName
+        Me._currentGroup = groupName
 
         Dim ce As New Hashtable
         ce = Me.EntryFields.Item(ch)

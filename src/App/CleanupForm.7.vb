@@ -102,7 +102,7 @@ Partial Public Class CleanupForm
     Dim _isSorted As Boolean = False
     Dim _columnCount As Integer = 5
     Dim PendingWork As String = Text.StringTable.A()
-    Dim _selectedPath As String = Text.StringTable.A()
+    Dim _processingGroup As String = Text.StringTable.A()
     Dim SelectedGroup As String = Text.StringTable.A()
     Dim IsBusy As Boolean = False
     Dim IgnoredNames() As String = {}
