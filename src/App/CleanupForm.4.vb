@@ -375,7 +375,7 @@ Partial Public Class CleanupForm
     ''' </summary>
     Private Function ExpandSearchPaths(StringToExpand As String) As String()
         Dim WildcardResult(), Sub1() As String
-        Dim Remaining, item2, PathDivider, RemainingPath, FoundDir, ExpandedDir As String
+        Dim Remaining, item2, PathPrefix, RemainingPath, FoundDir, ExpandedDir As String
         Dim WildcardDirs() As String
 
 
@@ -406,16 +406,16 @@ Partial Public Class CleanupForm
         ' separator.
         Do While Remaining.Length > 1
             Sub1 = Remaining.Split("|"c)
-            PathDivider = StringTable.Literal0()
+            PathPrefix = StringTable.Literal0()
             For Each item2 In Sub1(0).Split("\"c)
                 If item2.Contains(StringTable.CachedText923()) = True Then
                     ' The rest of the path after the wildcard segment, leading separator included.
                     ' Each found directory gets this appended.
-                    RemainingPath = Sub1(0).Substring(PathDivider.Length + item2.Length + 1)
+                    RemainingPath = Sub1(0).Substring(PathPrefix.Length + item2.Length + 1)
                     WildcardDirs = {}
-                    If AppHelpers.DirExists(PathDivider) = True Then
+                    If AppHelpers.DirExists(PathPrefix) = True Then
                         Try
-                            For Each FoundDir In AppFileSystemHost.FileSystem.GetDirectories(PathDivider, FileIO.SearchOption.SearchTopLevelOnly, item2)
+                            For Each FoundDir In AppFileSystemHost.FileSystem.GetDirectories(PathPrefix, FileIO.SearchOption.SearchTopLevelOnly, item2)
                                 Array.Resize(WildcardDirs, WildcardDirs.Length + 1)
                                 WildcardDirs(WildcardDirs.Length - 1) = FoundDir
                             Next
@@ -432,10 +432,10 @@ Partial Public Class CleanupForm
                     Exit For
                 End If
                 If item2.Contains(StringTable.CachedText923()) = False Then
-                    If PathDivider.Length = 0 Then
-                        PathDivider = item2
+                    If PathPrefix.Length = 0 Then
+                        PathPrefix = item2
                     Else
-                        PathDivider = PathDivider + StringTable.CachedText848() + item2
+                        PathPrefix = PathPrefix + StringTable.CachedText848() + item2
                     End If
                 End If
             Next
@@ -460,16 +460,16 @@ Partial Public Class CleanupForm
     ''' unchanged.
     ''' </summary>
     Private Function ResolveSpecialPaths(value As String) As String
-        Dim Drive, Result As String
+        Dim Variants, Result As String
 
-        Drive = StringTable.Literal0()
+        Variants = StringTable.Literal0()
         Result = StringTable.Literal0()
 
         If value.Contains(StringTable.CachedText925()) = True Then
             Result = value.Replace(StringTable.CachedText925(), System.Environment.ExpandEnvironmentVariables(StringTable.CachedText926()))
             If Result.Contains(StringTable.CachedText925()) = True Or Result.Contains(StringTable.CachedString557()) = True Then
             Else
-                Drive = Result + StringTable.CachedString589()
+                Variants = Result + StringTable.CachedString589()
             End If
         End If
 
@@ -477,7 +477,7 @@ Partial Public Class CleanupForm
             Result = value.Replace(StringTable.CachedText927(), System.Environment.ExpandEnvironmentVariables(StringTable.CachedText928()))
             If Result.Contains(StringTable.CachedText927()) = True Or Result.Contains(StringTable.CachedString558()) = True Then
             Else
-                Drive = Drive + Result + StringTable.CachedString589()
+                Variants = Variants + Result + StringTable.CachedString589()
             End If
         End If
 
@@ -491,13 +491,13 @@ Partial Public Class CleanupForm
             If sdg.Contains(StringTable.Literal217()) = True Then sdg = StringTable.Literal0()
             If sdtu.Length > 0 And sdg.Length > 0 And sdtu = sdg Then sdg = StringTable.Literal0()
 
-            If sdtu.Length > 0 Then Drive = Drive + value.Replace(StringTable.CachedText929(), sdtu) + StringTable.CachedString589()
-            If sdg.Length > 0 Then Drive = Drive + value.Replace(StringTable.CachedText929(), sdg) + StringTable.CachedString589()
+            If sdtu.Length > 0 Then Variants = Variants + value.Replace(StringTable.CachedText929(), sdtu) + StringTable.CachedString589()
+            If sdg.Length > 0 Then Variants = Variants + value.Replace(StringTable.CachedText929(), sdg) + StringTable.CachedString589()
         End If
 
-        If Drive.Length > 0 Then
+        If Variants.Length > 0 Then
             ' Drops the trailing separator added after the last variant.
-            Return Drive.Remove(Drive.Length - 1)
+            Return Variants.Remove(Variants.Length - 1)
         End If
         Return value
     End Function
@@ -520,23 +520,23 @@ Partial Public Class CleanupForm
     End Function
 
     Private Function FormatNumber(Value As Long) As String
-        Dim StringArray As String
+        Dim Formatted As String
 
         ' Zero and negative values skip the formatting and use plain ToString.
         If Value > 0 Then
             Try
-                StringArray = String.Format(StringTable.CachedText932(), Value)
+                Formatted = String.Format(StringTable.CachedText932(), Value)
 
                 ' Strips up to three leading spaces, then any leading CachedString460 characters.
-                If Asc(StringArray.Substring(0, 1)) = 32 Then StringArray = StringArray.Substring(1)
-                If Asc(StringArray.Substring(0, 1)) = 32 Then StringArray = StringArray.Substring(1)
-                If Asc(StringArray.Substring(0, 1)) = 32 Then StringArray = StringArray.Substring(1)
+                If Asc(Formatted.Substring(0, 1)) = 32 Then Formatted = Formatted.Substring(1)
+                If Asc(Formatted.Substring(0, 1)) = 32 Then Formatted = Formatted.Substring(1)
+                If Asc(Formatted.Substring(0, 1)) = 32 Then Formatted = Formatted.Substring(1)
 
-                Do While StringArray.StartsWith(StringTable.CachedString460())
-                    StringArray = StringArray.Substring(1, Len(StringArray) - 1)
+                Do While Formatted.StartsWith(StringTable.CachedString460())
+                    Formatted = Formatted.Substring(1, Len(Formatted) - 1)
                 Loop
 
-                Return StringArray
+                Return Formatted
             Catch ex As Exception
                 AppHelpers.HandleError(StringTable.CachedText933(), ex.Message)
                 Return Value.ToString
@@ -547,13 +547,13 @@ Partial Public Class CleanupForm
     End Function
 
     Private Function FormatByteSize(Value As Long) As String
-        Dim StringArray, PrefixString As String
-        Dim gBTB As Boolean
+        Dim Formatted, PrefixString As String
+        Dim UseThousands As Boolean
 
         PrefixString = StringTable.CachedText934()
-        gBTB = False
+        UseThousands = False
 
-        If gBTB = True Then
+        If UseThousands = True Then
             If Value = 0 Or Value = 1 Then PrefixString = StringTable.CachedText935()
             If Value >= 2 And Value < 1000 Then PrefixString = StringTable.CachedText935()
             If Value >= 1000 And Value < 1000000 Then PrefixString = StringTable.CachedText936()
@@ -584,17 +584,17 @@ Partial Public Class CleanupForm
 
         If Value > 0 Then
             Try
-                StringArray = String.Format(StringTable.CachedText932(), Value)
+                Formatted = String.Format(StringTable.CachedText932(), Value)
 
-                If Asc(StringArray.Substring(0, 1)) = 32 Then StringArray = StringArray.Substring(1)
-                If Asc(StringArray.Substring(0, 1)) = 32 Then StringArray = StringArray.Substring(1)
-                If Asc(StringArray.Substring(0, 1)) = 32 Then StringArray = StringArray.Substring(1)
+                If Asc(Formatted.Substring(0, 1)) = 32 Then Formatted = Formatted.Substring(1)
+                If Asc(Formatted.Substring(0, 1)) = 32 Then Formatted = Formatted.Substring(1)
+                If Asc(Formatted.Substring(0, 1)) = 32 Then Formatted = Formatted.Substring(1)
 
-                Do While StringArray.StartsWith(StringTable.CachedString460())
-                    StringArray = StringArray.Substring(1, Len(StringArray) - 1)
+                Do While Formatted.StartsWith(StringTable.CachedString460())
+                    Formatted = Formatted.Substring(1, Len(Formatted) - 1)
                 Loop
 
-                Return StringArray + StringTable.CachedString460() + PrefixString
+                Return Formatted + StringTable.CachedString460() + PrefixString
             Catch ex As Exception
                 AppHelpers.HandleError(StringTable.CachedText940(), ex.Message)
                 Return CStr(Value) + StringTable.CachedString460() + PrefixString
