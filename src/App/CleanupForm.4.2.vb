@@ -427,7 +427,7 @@ Partial Public Class CleanupForm
                 End If
             Next
             ' Only entries without a wildcard reach the result, so it holds only expanded paths.
-            If Not cf(0).ToString().Contains(StringTable.GetString922()) Then
+            If Not cf(0).Contains(StringTable.GetString922()) Then
                 ReDim Preserve cc(cc.Length)
                 cc(cc.Length - 1) = cf(0)
             End If

@@ -440,7 +440,7 @@ Partial Public Class CleanupForm
                 End If
             Next
 
-            If Sub1(0).ToString.Contains(StringTable.CachedText923()) = False Then
+            If Sub1(0).Contains(StringTable.CachedText923()) = False Then
                 Array.Resize(WildcardResult, WildcardResult.Length + 1)
                 WildcardResult(WildcardResult.Length - 1) = Sub1(0)
             End If

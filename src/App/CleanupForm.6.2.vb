@@ -462,7 +462,7 @@ Partial Public Class CleanupForm
                     fieldValue = reader(fieldIndex)
                     ' A field whose runtime type name equals this table string is cast to a byte
                     ' array and shown as Base64. For example, 3 bytes become 4 characters.
-                    If fieldValue.GetType.Name.ToString = StringTable.GetString1022 Then
+                    If fieldValue.GetType.Name = StringTable.GetString1022 Then
                         bytes = CType(fieldValue, Byte())
                         rowText = rowText + fieldName + StringTable.GetSeparator + Convert.ToBase64String(bytes) + StringTable.GetSeparator
                     Else

@@ -294,7 +294,7 @@ Partial Public Class CleanupForm
             End Try
             If ((isRoot = False Or (isRoot And includeRoot)) And removeEmpty) And excludeFilters.Count = 0 Then
                 If _keepSelection Then
-                    RecordSizeAndRefresh(setName, False, CLng(target.FolderPath.Length), StringTable.CachedText1011() & target.FolderPath & StringTable.CachedString604(), StringTable.Literal0())
+                    RecordSizeAndRefresh(setName, False, target.FolderPath.Length, StringTable.CachedText1011() & target.FolderPath & StringTable.CachedString604(), StringTable.Literal0())
                 Else
                     RecordSizeAndRefresh(setName, False, 0, StringTable.CachedText1011() & target.FolderPath & StringTable.CachedString604(), StringTable.Literal0())
                 End If
@@ -486,7 +486,7 @@ Partial Public Class CleanupForm
                     Dim value = reader(i)
                     ' Values whose runtime type name equals this string table entry are handled as
                     ' byte arrays and written as Base64. Raw bytes would not be readable text.
-                    If value.GetType().Name.ToString = StringTable.CachedText1023() Then
+                    If value.GetType().Name = StringTable.CachedText1023() Then
                         Dim bytes() As Byte = value
                         row &= columnName & StringTable.CachedString460() & Convert.ToBase64String(bytes) & StringTable.CachedString460()
                     Else
