@@ -123,7 +123,6 @@ Partial Public Class CleanupForm
 
             If chk.Checked Then
                 'Zusatzprüfungen nach Aktivierung des Kontrollkästchens
-                ht = New Hashtable
                 ht = ItemFlags(cg)
 
                 ' Optional per-item warning whose text comes from the item's flags. Answering No
@@ -426,7 +425,6 @@ Partial Public Class CleanupForm
         '--- Dateien
         Dim Dir_Watermark As String
         Dim File As String
-        Dim B_size As Long
 
         Dir_Watermark = StringTable.EmptyText()
         Try
@@ -434,8 +432,7 @@ Partial Public Class CleanupForm
             ' a stable fingerprint.
             For Each File In Directory.GetFiles(ScanDirectory)
                 Dir_Watermark &= File
-                B_size = (New FileInfo(File)).Length
-                Dir_Watermark &= B_size.ToString
+                Dir_Watermark &= (New FileInfo(File)).Length.ToString
             Next
 
         Catch ex As Exception

@@ -379,8 +379,7 @@ Partial Public Class CleanupForm
         ' removes it. The loop ends when fewer than 2 characters remain.
         Dim cd As String = ca
         While cd.Length > 1
-            Dim ce As String = cd
-            Dim cf() As String = ce.Split(CChar("|"))
+            Dim cf() As String = cd.Split(CChar("|"))
             Dim cg As String = StringTable.EmptyText()
             ' The folder prefix before the first wildcard segment is built up in cg. Only that
             ' first wildcard is expanded in this round. Later wildcards are expanded when the

@@ -71,7 +71,6 @@ Partial Public Class CleanupForm
             Exit Sub
         End If
         Dim keep As Boolean
-        Dim entry As KeyLocation
         Dim size As Long
         Dim valueName As String
         Dim valueText As String
@@ -157,9 +156,6 @@ Partial Public Class CleanupForm
                 ' error.
                 Call AccumulateTotals(category, False, 0, StringTable.GetBlankText, StringTable.GetString1006 & location.Root.ToString & StringTable.GetString847 & location.SubKeyPath & StringTable.GetString847 & valueName & StringTable.GetString1004 & ex.Message & StringTable.GetLineEnd)
             End Try
-            entry.Root = location.Root
-            entry.SubKeyPath = location.SubKeyPath
-            entry.Name = valueName
             Call AccumulateTotals(category, False, size, location.Root.ToString & StringTable.GetString847 & location.SubKeyPath & StringTable.GetString847 & valueName & StringTable.GetString1007 & valueText & StringTable.GetLineEnd, StringTable.GetBlankText)
             If deleteItems = True Then
                 Try
@@ -341,10 +337,6 @@ Partial Public Class CleanupForm
             If keep = False Then
                 Continue For
             End If
-            Dim entry As CleanupTarget
-            entry = New CleanupTarget
-            entry.Flag = False
-            entry.Path = target.Path
             Dim size As Long = 0
             Try
                 Dim info As New IO.FileInfo(filePath)

@@ -187,10 +187,6 @@ Partial Public Class CleanupForm
                     ' whatever size was gathered. In delete mode it is still deleted.
                     RecordSizeAndRefresh(setName, False, 0, StringTable.Literal0(), StringTable.CachedText1007() & location.Root.ToString & StringTable.CachedText848() & location.SubKey & StringTable.CachedText848() & valueName & StringTable.CachedText1005() & ex.Message & StringTable.CachedString604())
                 End Try
-                Dim entry As New RegistryLocation
-                entry.Root = location.Root
-                entry.SubKey = location.SubKey
-                entry.ValueName = valueName
                 RecordSizeAndRefresh(setName, False, size, location.Root.ToString & StringTable.CachedText848() & location.SubKey & StringTable.CachedText848() & valueName & StringTable.CachedText1008() & valueText & StringTable.CachedString604(), StringTable.Literal0())
                 If deleteMode Then
                     Try
@@ -365,9 +361,6 @@ Partial Public Class CleanupForm
                 End If
             Next
             If included Then
-                Dim entry As New PathTarget
-                entry.IsFolder = False
-                entry.FolderPath = target.FolderPath
                 Dim size As Long = 0
                 Try
                     Dim info As New IO.FileInfo(file)
