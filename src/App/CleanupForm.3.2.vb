@@ -535,30 +535,30 @@ Partial Public Class CleanupForm
     ''' Fills IndexedFiles and IndexedFileNames, keyed by group name, either from the cached list of
     ''' definition files or from a new scan of ScanDirectory.
     ''' </summary>
-    Private Sub RebuildIndex(ByVal ca As Label)
+    Private Sub RebuildIndex(ByVal messageLabel As Label)
 
         'Achtung keine Prüfung implemtiert - Aufruf nur beim Start ohne Manip.
-        Dim inBoot As Boolean
+        Dim rescan As Boolean
 
         IndexedFiles.Clear()
         IndexedFileNames.Clear()
 
         Dim fileList() As String
-        Dim reg_inv, CB_value, lvString, join_value As String
-        Dim dome As Integer
+        Dim previousGroups, excludedGroups, foundGroups, newGroupNames As String
+        Dim newGroupCount As Integer
 
         ' Detection runs even when ForceRescan is set, so the stored hash is refreshed on every
         ' start.
-        inBoot = DetectEnvironmentChange()
+        rescan = DetectEnvironmentChange()
 
-        If ForceRescan Then inBoot = True
+        If ForceRescan Then rescan = True
 
-        ' inBoot = False: Die Liste der Dateien wird aus der gespeicherten Liste der letzten Ausführung geladen
-        ' inBoot = True: Windows wurde geändert oder ein erneuter Scan wurde angefordert, also Ordner neu einlesen
+        ' rescan = False: Die Liste der Dateien wird aus der gespeicherten Liste der letzten Ausführung geladen
+        ' rescan = True: Windows wurde geändert oder ein erneuter Scan wurde angefordert, also Ordner neu einlesen
 
         fileList = New String() {}
 
-        If Not inBoot And Helpers.FileExists(AppInfo.DataFolder & StringTable.GetString813()) Then
+        If Not rescan And Helpers.FileExists(AppInfo.DataFolder & StringTable.GetString813()) Then
 
             Try
                 ' If the cached list cannot be read, fileList stays empty, nothing gets indexed,
@@ -570,7 +570,7 @@ Partial Public Class CleanupForm
                 Helpers.LogError(StringTable.GetString814(), ex.Message)
             End Try
 
-            If Not ca Is Nothing Then ca.Text = Helpers.GetMessage(StringTable.GetString815())
+            If Not messageLabel Is Nothing Then messageLabel.Text = Helpers.GetMessage(StringTable.GetString815())
             System.Windows.Forms.Application.DoEvents()
 
         Else
@@ -594,32 +594,32 @@ Partial Public Class CleanupForm
 
         End If
 
-        lvString = StringTable.EmptyText()
+        foundGroups = StringTable.EmptyText()
 
 
-        reg_inv = Helpers.ReadSetting(StringTable.AppSection(), StringTable.GetString819(), StringTable.EmptyText())
+        previousGroups = Helpers.ReadSetting(StringTable.AppSection(), StringTable.GetString819(), StringTable.EmptyText())
 
-        join_value = StringTable.EmptyText()
-        dome = 0
-        CB_value = Helpers.ReadSetting(StringTable.AppSection(), StringTable.ExcludedGroupsKey(), StringTable.EmptyText())
-        Dim delarry() As String = New String() {}
+        newGroupNames = StringTable.EmptyText()
+        newGroupCount = 0
+        excludedGroups = Helpers.ReadSetting(StringTable.AppSection(), StringTable.ExcludedGroupsKey(), StringTable.EmptyText())
+        Dim indexedPaths() As String = New String() {}
         For Each ent In fileList
             'ent ist die inidividuelle group path
-            Dim elementarray() As String = New String() {}
+            Dim definitionLines() As String = New String() {}
             If ent.EndsWith(StringTable.GetString820()) Then
                 ' Packed definitions are unpacked to one shared temp file, which is read and
                 ' deleted before the next entry. A non-empty return is an error text: it is shown
                 ' and the program ends here.
-                Dim chost As String = Helpers.UnpackFile(AppInfo.Title, ent, Helpers.TempFolder & StringTable.GetString821(), False, Nothing)
+                Dim unpackError As String = Helpers.UnpackFile(AppInfo.Title, ent, Helpers.TempFolder & StringTable.GetString821(), False, Nothing)
 
-                If chost.Length > 0 Then
-                    MsgBox(chost, MsgBoxStyle.Critical, AppInfo.Title)
+                If unpackError.Length > 0 Then
+                    MsgBox(unpackError, MsgBoxStyle.Critical, AppInfo.Title)
                     CleanupBeforeExit()
                     Helpers.Shutdown()
                     End
                 End If
                 Try
-                    elementarray = File.ReadAllLines(Helpers.TempFolder & StringTable.GetString821())
+                    definitionLines = File.ReadAllLines(Helpers.TempFolder & StringTable.GetString821())
                 Catch ex As Exception
                     Helpers.LogError(StringTable.GetString822(), ex.Message)
                 End Try
@@ -627,7 +627,7 @@ Partial Public Class CleanupForm
                 Helpers.DeleteFile(Helpers.TempFolder & StringTable.GetString821())
             Else
                 Try
-                    elementarray = File.ReadAllLines(ent)
+                    definitionLines = File.ReadAllLines(ent)
                 Catch ex As Exception
                     Helpers.LogError(StringTable.GetString823(), ex.Message)
                 End Try
@@ -635,36 +635,36 @@ Partial Public Class CleanupForm
             End If
 
 
-            If elementarray.Length = 0 Then Continue For
+            If definitionLines.Length = 0 Then Continue For
             ' The first line of each definition is its group name and the key for every table.
-            Dim Itemname As String = elementarray(0)
+            Dim groupName As String = definitionLines(0)
             'group name
-            If CB_value.Contains(StringTable.GroupDelimiter() & Itemname & StringTable.GroupDelimiter()) Then Continue For
+            If excludedGroups.Contains(StringTable.GroupDelimiter() & groupName & StringTable.GroupDelimiter()) Then Continue For
 
-            If Not ca Is Nothing Then ca.Text = Helpers.GetMessage(StringTable.GetString824()) & StringTable.Spacer() & Itemname
+            If Not messageLabel Is Nothing Then messageLabel.Text = Helpers.GetMessage(StringTable.GetString824()) & StringTable.Spacer() & groupName
             System.Windows.Forms.Application.DoEvents()
 
-            If IsValidEntry(elementarray) Then
+            If IsValidEntry(definitionLines) Then
 
-                Array.Resize(delarry, delarry.Length + 1)
-                delarry(delarry.Length - 1) = ent
-                IndexedFiles(Itemname) = elementarray
-                IndexedFileNames(Itemname) = System.IO.Path.GetFileName(ent)
+                Array.Resize(indexedPaths, indexedPaths.Length + 1)
+                indexedPaths(indexedPaths.Length - 1) = ent
+                IndexedFiles(groupName) = definitionLines
+                IndexedFileNames(groupName) = System.IO.Path.GetFileName(ent)
 
 
-                lvString = lvString & StringTable.EntryPrefix() & Itemname & StringTable.GetString825()
+                foundGroups = foundGroups & StringTable.EntryPrefix() & groupName & StringTable.GetString825()
                 ' Groups missing from last run's saved list are counted and collected as new.
-                If Not reg_inv.Contains(StringTable.EntryPrefix() & Itemname & StringTable.GetString825()) Then
-                    join_value = join_value & Itemname & StringTable.ListSeparator()
-                    dome += 1
+                If Not previousGroups.Contains(StringTable.EntryPrefix() & groupName & StringTable.GetString825()) Then
+                    newGroupNames = newGroupNames & groupName & StringTable.ListSeparator()
+                    newGroupCount += 1
                 End If
                 ' A group's first setting records when it was first seen. On the very first run,
                 ' with no saved list yet, every group gets the default value instead.
-                If Helpers.ReadSetting(StringTable.GroupSection(), Itemname, StringTable.EmptyText()).Length = 0 Then
-                    If reg_inv.Length > 0 Then
-                        Helpers.WriteSetting(StringTable.GroupSection(), Itemname, CStr(Helpers.GetTimestamp()))
+                If Helpers.ReadSetting(StringTable.GroupSection(), groupName, StringTable.EmptyText()).Length = 0 Then
+                    If previousGroups.Length > 0 Then
+                        Helpers.WriteSetting(StringTable.GroupSection(), groupName, CStr(Helpers.GetTimestamp()))
                     Else
-                        Helpers.WriteSetting(StringTable.GroupSection(), Itemname, StringTable.DefaultValue())
+                        Helpers.WriteSetting(StringTable.GroupSection(), groupName, StringTable.DefaultValue())
                     End If
                 End If
 
@@ -672,27 +672,27 @@ Partial Public Class CleanupForm
 
         Next
 
-        If Not ca Is Nothing Then ca.Text = StringTable.EmptyText()
+        If Not messageLabel Is Nothing Then messageLabel.Text = StringTable.EmptyText()
         System.Windows.Forms.Application.DoEvents()
 
         ' New groups are announced only when a previous list existed. Names are listed for up to
         ' 14 groups; from 15 on, only the count is shown.
-        If reg_inv.Length > 0 AndAlso dome > 0 Then
-            If dome < 15 Then
-                MsgBox(dome & StringTable.Spacer() & Helpers.GetMessage(StringTable.GetString826()) & StringTable.LineBreak() & join_value, MsgBoxStyle.Information, AppInfo.Title)
+        If previousGroups.Length > 0 AndAlso newGroupCount > 0 Then
+            If newGroupCount < 15 Then
+                MsgBox(newGroupCount & StringTable.Spacer() & Helpers.GetMessage(StringTable.GetString826()) & StringTable.LineBreak() & newGroupNames, MsgBoxStyle.Information, AppInfo.Title)
             Else
-                MsgBox(dome & StringTable.Spacer() & Helpers.GetMessage(StringTable.GetString826()), MsgBoxStyle.Information, AppInfo.Title)
+                MsgBox(newGroupCount & StringTable.Spacer() & Helpers.GetMessage(StringTable.GetString826()), MsgBoxStyle.Information, AppInfo.Title)
             End If
 
         End If
         ' The saved list is replaced with this run's groups, so each new group is announced only
         ' once.
-        Helpers.WriteSetting(StringTable.AppSection(), StringTable.GetString819(), lvString)
+        Helpers.WriteSetting(StringTable.AppSection(), StringTable.GetString819(), foundGroups)
 
         Try
             ' Only groups that passed validation and were not excluded are cached, so a later
             ' start from the cache does not see the others until a rescan.
-            File.WriteAllLines(AppInfo.DataFolder & StringTable.GetString813(), delarry)
+            File.WriteAllLines(AppInfo.DataFolder & StringTable.GetString813(), indexedPaths)
         Catch ex As Exception
             Helpers.LogError(StringTable.GetString827(), ex.Message)
         End Try
