@@ -359,85 +359,85 @@ Partial Public Class CleanupForm
     ''' Turns one pattern into concrete paths. Each wildcard folder segment is replaced by the
     ''' folders that exist at that point.
     ''' </summary>
-    Private Function ExpandPathPatterns(ByVal ca As String) As String()
+    Private Function ExpandPathPatterns(ByVal pattern As String) As String()
 
-        Dim cc() As String = {}
+        Dim result() As String = {}
         ' Environment variables are expanded first, so the marker checks below see the expanded
         ' text. Replacement errors are ignored.
-        ca = Environment.ExpandEnvironmentVariables(ca)
+        pattern = Environment.ExpandEnvironmentVariables(pattern)
         Try
-            If ca.Contains(StringTable.GetString920()) Then ca = ca.Replace(StringTable.GetString920(), My.Computer.FileSystem.SpecialDirectories.MyDocuments)
-            If ca.Contains(StringTable.GetString921()) Then ca = ca.Replace(StringTable.GetString921(), My.Computer.FileSystem.SpecialDirectories.Desktop)
-        Catch eB As Exception
+            If pattern.Contains(StringTable.GetString920()) Then pattern = pattern.Replace(StringTable.GetString920(), My.Computer.FileSystem.SpecialDirectories.MyDocuments)
+            If pattern.Contains(StringTable.GetString921()) Then pattern = pattern.Replace(StringTable.GetString921(), My.Computer.FileSystem.SpecialDirectories.Desktop)
+        Catch ex As Exception
         End Try
 
-        If ca.Contains(StringTable.VariableMarker()) Then
-            ca = ResolveUserFolders(ca)
+        If pattern.Contains(StringTable.VariableMarker()) Then
+            pattern = ResolveUserFolders(pattern)
         End If
 
-        ' cd works as a queue of entries split on "|". Each round takes the first entry and
+        ' queue holds the entries, separated by "|". Each round takes the first entry and
         ' removes it. The loop ends when fewer than 2 characters remain.
-        Dim cd As String = ca
-        While cd.Length > 1
-            Dim cf() As String = cd.Split(CChar("|"))
-            Dim cg As String = StringTable.EmptyText()
-            ' The folder prefix before the first wildcard segment is built up in cg. Only that
+        Dim queue As String = pattern
+        While queue.Length > 1
+            Dim entries() As String = queue.Split(CChar("|"))
+            Dim prefix As String = StringTable.EmptyText()
+            ' The folder prefix before the first wildcard segment is built up in prefix. Only that
             ' first wildcard is expanded in this round. Later wildcards are expanded when the
             ' appended entries come round.
-            For Each ch As String In cf(0).Split(CChar("\"))
-                If ch.Contains(StringTable.GetString922()) Then 'wildcard was used
-                    Dim cj As String = cf(0).Substring(cg.Length + ch.Length + 1)
+            For Each segment As String In entries(0).Split(CChar("\"))
+                If segment.Contains(StringTable.GetString922()) Then 'wildcard was used
+                    Dim rest As String = entries(0).Substring(prefix.Length + segment.Length + 1)
                     'in "C:\Users\MyUser\AppData\Local\*\MyPath1\CacheStorage" wildcard is replaced with the parts from the user
-                    'w are left with cj = "Mypath1\CacheStorage"
+                    'w are left with rest = "Mypath1\CacheStorage"
                     '
                     ' so next we get any folders that match the part between the \ in this case "Mypath1"
-                    Dim ck() As String = {}
+                    Dim folders() As String = {}
                     ' If the prefix folder doesn't exist or can't be listed, the entry yields no
                     ' paths and is dropped.
-                    If Helpers.FolderExists(cg) Then
+                    If Helpers.FolderExists(prefix) Then
                         Try
-                            For Each cl In My.Computer.FileSystem.GetDirectories(cg, FileIO.SearchOption.SearchTopLevelOnly, ch)
-                                ReDim Preserve ck(ck.Length)
-                                ck(ck.Length - 1) = cl
+                            For Each folder In My.Computer.FileSystem.GetDirectories(prefix, FileIO.SearchOption.SearchTopLevelOnly, segment)
+                                ReDim Preserve folders(folders.Length)
+                                folders(folders.Length - 1) = folder
                             Next
-                        Catch eB As Exception
-                            Helpers.LogError(StringTable.GetString923(), eB.Message)
+                        Catch ex As Exception
+                            Helpers.LogError(StringTable.GetString923(), ex.Message)
                         End Try
                     End If
 
-                    For Each cm As String In ck
+                    For Each expanded As String In folders
 
-                        cm = cm & cj
-                        'cm is now the path that we want to add to the pre-wildcard part of our file path
+                        expanded = expanded & rest
+                        'expanded is now the path that we want to add to the pre-wildcard part of our file path
                         ' So we take Pre-path + c in this case -> "C:\users\MyUser\AppData\Local\Mypath1\CacheStorage
                         'and add it to be processed in the while loop "CacheStorage" etc
-                        cd = cd & StringTable.ListSeparator() & cm
+                        queue = queue & StringTable.ListSeparator() & expanded
 
                     Next
                     Exit For
-                ElseIf Not ch.Contains(StringTable.GetString922()) Then
+                ElseIf Not segment.Contains(StringTable.GetString922()) Then
 
-                    If cg.Length = 0 Then
-                        cg = ch
+                    If prefix.Length = 0 Then
+                        prefix = segment
                     Else
-                        cg = cg & StringTable.GetString847() & ch
+                        prefix = prefix & StringTable.GetString847() & segment
                     End If
 
                 End If
             Next
             ' Only entries without a wildcard reach the result, so it holds only expanded paths.
-            If Not cf(0).Contains(StringTable.GetString922()) Then
-                ReDim Preserve cc(cc.Length)
-                cc(cc.Length - 1) = cf(0)
+            If Not entries(0).Contains(StringTable.GetString922()) Then
+                ReDim Preserve result(result.Length)
+                result(result.Length - 1) = entries(0)
             End If
 
 
-            cd = cd.Remove(0, cf(0).Length)
+            queue = queue.Remove(0, entries(0).Length)
 
-            If cd.StartsWith(StringTable.ListSeparator()) Then cd = cd.Remove(0, 1)
+            If queue.StartsWith(StringTable.ListSeparator()) Then queue = queue.Remove(0, 1)
         End While
 
-        Return cc
+        Return result
 
 
     End Function
