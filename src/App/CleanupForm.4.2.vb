@@ -387,10 +387,6 @@ Partial Public Class CleanupForm
             For Each segment As String In entries(0).Split(CChar("\"))
                 If segment.Contains(StringTable.GetString922()) Then 'wildcard was used
                     Dim rest As String = entries(0).Substring(prefix.Length + segment.Length + 1)
-                    'in "C:\Users\MyUser\AppData\Local\*\MyPath1\CacheStorage" wildcard is replaced with the parts from the user
-                    'w are left with rest = "Mypath1\CacheStorage"
-                    '
-                    ' so next we get any folders that match the part between the \ in this case "Mypath1"
                     Dim folders() As String = {}
                     ' If the prefix folder doesn't exist or can't be listed, the entry yields no
                     ' paths and is dropped.
@@ -408,9 +404,6 @@ Partial Public Class CleanupForm
                     For Each expanded As String In folders
 
                         expanded = expanded & rest
-                        'expanded is now the path that we want to add to the pre-wildcard part of our file path
-                        ' So we take Pre-path + c in this case -> "C:\users\MyUser\AppData\Local\Mypath1\CacheStorage
-                        'and add it to be processed in the while loop "CacheStorage" etc
                         queue = queue & StringTable.ListSeparator() & expanded
 
                     Next
