@@ -440,47 +440,47 @@ Partial Public Class CleanupForm
     ''' Each marker found produces variants joined by ListSeparator, with the trailing separator
     ''' removed. If none are produced, the input comes back unchanged.
     ''' </summary>
-    Private Function ResolveUserFolders(ByVal ca As String) As String
-        Dim cc As String = StringTable.EmptyText()
-        Dim cd As String = StringTable.EmptyText()
-        If ca.Contains(StringTable.GetString924()) Then
-            cd = ca.Replace(StringTable.GetString924(), System.Environment.ExpandEnvironmentVariables(StringTable.GetString925()))
+    Private Function ResolveUserFolders(ByVal value As String) As String
+        Dim variants As String = StringTable.EmptyText()
+        Dim candidate As String = StringTable.EmptyText()
+        If value.Contains(StringTable.GetString924()) Then
+            candidate = value.Replace(StringTable.GetString924(), System.Environment.ExpandEnvironmentVariables(StringTable.GetString925()))
             ' A variant is dropped if it still holds the marker or an unexpanded variable.
-            If cd.Contains(StringTable.GetString924()) Or cd.Contains(StringTable.UnexpandedMarker()) Then
+            If candidate.Contains(StringTable.GetString924()) Or candidate.Contains(StringTable.UnexpandedMarker()) Then
 
             Else
-                cc = cd & StringTable.ListSeparator()
+                variants = candidate & StringTable.ListSeparator()
             End If
         End If
 
 
-        If ca.Contains(StringTable.GetString926()) Then
-            cd = ca.Replace(StringTable.GetString926(), System.Environment.ExpandEnvironmentVariables(StringTable.GetString927()))
-            If cd.Contains(StringTable.GetString926()) Or cd.Contains(StringTable.UnexpandedMarkerAlt()) Then
+        If value.Contains(StringTable.GetString926()) Then
+            candidate = value.Replace(StringTable.GetString926(), System.Environment.ExpandEnvironmentVariables(StringTable.GetString927()))
+            If candidate.Contains(StringTable.GetString926()) Or candidate.Contains(StringTable.UnexpandedMarkerAlt()) Then
 
             Else
-                cc = cc & cd & StringTable.ListSeparator()
+                variants = variants & candidate & StringTable.ListSeparator()
             End If
         End If
 
-        If ca.Contains(StringTable.GetString928()) Then
-            Dim cf As String = System.Environment.ExpandEnvironmentVariables(StringTable.GetString929())
-            Dim cg As String = System.Environment.ExpandEnvironmentVariables(StringTable.GetString930())
+        If value.Contains(StringTable.GetString928()) Then
+            Dim firstFolder As String = System.Environment.ExpandEnvironmentVariables(StringTable.GetString929())
+            Dim secondFolder As String = System.Environment.ExpandEnvironmentVariables(StringTable.GetString930())
             ' A value that didn't expand is discarded. If both values are equal, only one variant
             ' is produced.
-            If cf.Contains(StringTable.VariableMarker()) Then cf = StringTable.EmptyText()
-            If cg.Contains(StringTable.VariableMarker()) Then cg = StringTable.EmptyText()
-            If cf.Length > 0 And cg.Length > 0 And cf = cg Then cg = StringTable.EmptyText()
-            If cf.Length > 0 Then cc = cc & ca.Replace(StringTable.GetString928(), cf) & StringTable.ListSeparator()
-            If cg.Length > 0 Then cc = cc & ca.Replace(StringTable.GetString928(), cg) & StringTable.ListSeparator()
+            If firstFolder.Contains(StringTable.VariableMarker()) Then firstFolder = StringTable.EmptyText()
+            If secondFolder.Contains(StringTable.VariableMarker()) Then secondFolder = StringTable.EmptyText()
+            If firstFolder.Length > 0 And secondFolder.Length > 0 And firstFolder = secondFolder Then secondFolder = StringTable.EmptyText()
+            If firstFolder.Length > 0 Then variants = variants & value.Replace(StringTable.GetString928(), firstFolder) & StringTable.ListSeparator()
+            If secondFolder.Length > 0 Then variants = variants & value.Replace(StringTable.GetString928(), secondFolder) & StringTable.ListSeparator()
         End If
 
 
-        If cc.Length > 0 Then
+        If variants.Length > 0 Then
 
-            Return cc.Remove(cc.Length - 1)
+            Return variants.Remove(variants.Length - 1)
         Else
-            Return ca
+            Return value
         End If
     End Function
 
