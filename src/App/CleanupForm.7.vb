@@ -142,23 +142,13 @@ Partial Public Class CleanupForm
     Dim _selectedIndex As Integer = -1
     Dim _defaultFolder As String = Text.StringTable.A()
 
-    ''' <summary>
-    ''' Field initializers above have already run by the time InitializeComponent is called.
-    ''' </summary>
     Public Sub New()
         InitializeComponent()
     End Sub
 
-    ''' <summary>
-    ''' The debugger steps over this method rather than into it.
-    ''' </summary>
     <System.Diagnostics.DebuggerNonUserCode()>
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
-        ' The Finally makes the base class release its resources even if disposing the components
-        ' throws.
         Try
-            ' Components are disposed only on an explicit Dispose, not from the finalizer, where
-            ' they may already be finalized.
             If disposing AndAlso _components IsNot Nothing Then
                 _components.Dispose()
             End If

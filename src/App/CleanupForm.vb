@@ -2,26 +2,12 @@ Namespace App
 Partial Public Class CleanupForm
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' Every field here is WithEvents, so any method with a Handles clause on one of these names is
-    ''' attached to the control the field currently holds. Assigning a new control moves those
-    ''' handlers to it, and setting the field to Nothing detaches them.
-    ''' </summary>
     Friend WithEvents GoBackButton As System.Windows.Forms.Button
-    ''' <summary>
-    ''' Short type names such as TextBox compile only through an import of System.Windows.Forms.
-    ''' Removing that import breaks these declarations, while the fully qualified ones still
-    ''' compile.
-    ''' </summary>
     Friend WithEvents NameTextBox As TextBox
     Friend WithEvents EnableNameCheck As System.Windows.Forms.CheckBox
     Friend WithEvents NameLabel As Label
     Friend WithEvents EnableAdvancedCheck As CheckBox
     Friend WithEvents EnableLoggingCheck As CheckBox
-    ''' <summary>
-    ''' Friend makes these controls reachable from any code in the assembly, so renaming one can
-    ''' break callers outside this form.
-    ''' </summary>
     Friend WithEvents GeneralTab As TabPage
     Friend WithEvents ItemsList As ListBox
     Friend WithEvents SaveButton As Button
