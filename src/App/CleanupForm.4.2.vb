@@ -337,21 +337,21 @@ Partial Public Class CleanupForm
     End Function
 
     ''' <summary>
-    ''' Pads with empty strings so indexes up to cc - 1 exist. Longer results are not trimmed.
+    ''' Pads with empty strings so indexes up to count - 1 exist. Longer results are not trimmed.
     ''' Example: "a,b" split on "," padded to 4 gives {"a","b","",""}. Only the first character of
-    ''' cb is used as the separator.
+    ''' separator is used.
     ''' </summary>
-    Private Function SplitAndPad(ByVal ca As String, ByVal cb As String, ByVal cc As Integer) As String()
-        Dim cd() As String = ca.Split(CChar(cb))
+    Private Function SplitAndPad(ByVal value As String, ByVal separator As String, ByVal count As Integer) As String()
+        Dim parts() As String = value.Split(CChar(separator))
         Try
-            While cd.Length < cc
-                ReDim Preserve cd(cd.Length)
-                cd(cd.Length - 1) = StringTable.EmptyText()
+            While parts.Length < count
+                ReDim Preserve parts(parts.Length)
+                parts(parts.Length - 1) = StringTable.EmptyText()
             End While
-        Catch eB As Exception
-            Helpers.LogError(StringTable.GetString919(), eB.Message)
+        Catch ex As Exception
+            Helpers.LogError(StringTable.GetString919(), ex.Message)
         End Try
-        Return cd
+        Return parts
     End Function
 
 
