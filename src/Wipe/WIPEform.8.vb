@@ -31,27 +31,27 @@ Partial Public Class WIPEform
         ' one character or less ends the loop.
         Do While reCombinePath.Length > 1
 
-            Dim arraySPLIT() As String = reCombinePath.Split("|")
-            Dim reCombinePath0 As String = ""
+            Dim queueItems() As String = reCombinePath.Split("|")
+            Dim prefixPath As String = ""
 
-            Dim pathVars3() As String = arraySPLIT(0).Split("\")
-            Dim currStep3 As Integer = 0
+            Dim subpath() As String = queueItems(0).Split("\")
+            Dim segmentIndex As Integer = 0
 
-            Do While currStep3 < pathVars3.Length
+            Do While segmentIndex < subpath.Length
 
-                Dim pathVar2 As String = pathVars3(currStep3)
+                Dim pth As String = subpath(segmentIndex)
 
 
-                If pathVar2.Contains("*") Then
+                If pth.Contains("*") Then
                     ' The +1 skips the backslash before the wildcard segment. For "C:\foo\*\bar",
                     ' the prefix "C:\foo" is 6 long and "*" is 1 long, so Substring(8) gives
                     ' "\bar".
-                    Dim CurrentFolderREST As String = arraySPLIT(0).Substring(reCombinePath0.Length + pathVar2.Length + 1)
+                    Dim restOfPath As String = queueItems(0).Substring(prefixPath.Length + pth.Length + 1)
                     Dim folder4insert() As String = {}
 
-                    If CheckFolder(reCombinePath0) Then
+                    If CheckFolder(prefixPath) Then
                         Try
-                            For Each item In My.Computer.FileSystem.GetDirectories(reCombinePath0, FileIO.SearchOption.SearchTopLevelOnly, pathVar2)
+                            For Each item In My.Computer.FileSystem.GetDirectories(prefixPath, FileIO.SearchOption.SearchTopLevelOnly, pth)
                                 ReDim Preserve folder4insert(folder4insert.Length)
                                 folder4insert(folder4insert.Length - 1) = item
                             Next
@@ -62,50 +62,50 @@ Partial Public Class WIPEform
 
 
                     For Each itemx As String In folder4insert
-                        itemx = itemx & CurrentFolderREST
+                        itemx = itemx & restOfPath
                         reCombinePath &= "|" & itemx
                     Next
 
-                    currStep3 = pathVars3.Length
+                    segmentIndex = subpath.Length
 
                 Else
-                    If Not pathVar2.Contains("*") Then
-                        If reCombinePath0.Length = 0 Then
-                            reCombinePath0 = pathVar2
+                    If Not pth.Contains("*") Then
+                        If prefixPath.Length = 0 Then
+                            prefixPath = pth
                         Else
-                            reCombinePath0 &= "\" & pathVar2
+                            prefixPath &= "\" & pth
                         End If
 
                     End If
 
                 End If
 
-                currStep3 += 1
+                segmentIndex += 1
             Loop
 
             ' Only fully resolved entries are returned. Entries that still contain "*" are
             ' dropped, including ones whose folder listing failed or matched nothing.
-            If Not arraySPLIT(0).ToString.Contains("*") Then
+            If Not queueItems(0).ToString.Contains("*") Then
                 ReDim Preserve retVal(retVal.Length)
-                retVal(retVal.Length - 1) = arraySPLIT(0)
+                retVal(retVal.Length - 1) = queueItems(0)
             End If
 
-            reCombinePath = reCombinePath.Remove(0, arraySPLIT(0).Length)
+            reCombinePath = reCombinePath.Remove(0, queueItems(0).Length)
             If reCombinePath.StartsWith("|") Then reCombinePath = reCombinePath.Remove(0, 1)
         Loop
 
 
         Return retVal
     End Function
-    Private Function convertSpecialVariables(ByVal aaa As String) As String
+    Private Function convertSpecialVariables(ByVal encodedPath As String) As String
         Dim result As String = ""
 
         Dim nextStep As String = ""
         Dim tempS1 As String
         Dim tempS2 As String
 
-        If aaa.Contains("%locallow%") Then
-            nextStep = aaa.Replace("%locallow%", Environment.ExpandEnvironmentVariables("%appdata%\..\LocalLow"))
+        If encodedPath.Contains("%locallow%") Then
+            nextStep = encodedPath.Replace("%locallow%", Environment.ExpandEnvironmentVariables("%appdata%\..\LocalLow"))
 
             ' The result is used only if nothing is left unexpanded. Otherwise the input string is
             ' returned as it is.
@@ -115,8 +115,8 @@ Partial Public Class WIPEform
             End If
         End If
 
-        If aaa.Contains("%packages%") Then
-            nextStep = aaa.Replace("%packages%", Environment.ExpandEnvironmentVariables("%localappdata%\Packages"))
+        If encodedPath.Contains("%packages%") Then
+            nextStep = encodedPath.Replace("%packages%", Environment.ExpandEnvironmentVariables("%localappdata%\Packages"))
 
             If nextStep.Contains("%packages%") Or nextStep.Contains("%localappdata%") Then
             Else
@@ -124,7 +124,7 @@ Partial Public Class WIPEform
             End If
         End If
 
-        If aaa.Contains("%pf2%") Then
+        If encodedPath.Contains("%pf2%") Then
             tempS1 = Environment.ExpandEnvironmentVariables("%programfiles%")
             tempS2 = Environment.ExpandEnvironmentVariables("%programfiles(x86)%")
 
@@ -136,8 +136,8 @@ Partial Public Class WIPEform
             ' If both variables expand to the same folder, it is kept only once.
             If tempS1.Length > 0 And tempS2.Length > 0 And tempS1 = tempS2 Then tempS2 = ""
 
-            If tempS1.Length > 0 Then result &= aaa.Replace("%pf2%", tempS1) & "|"
-            If tempS2.Length > 0 Then result &= aaa.Replace("%pf2%", tempS2) & "|"
+            If tempS1.Length > 0 Then result &= encodedPath.Replace("%pf2%", tempS1) & "|"
+            If tempS2.Length > 0 Then result &= encodedPath.Replace("%pf2%", tempS2) & "|"
         End If
 
 
@@ -146,7 +146,7 @@ Partial Public Class WIPEform
         If result.Length > 0 Then
             Return result.Remove(result.Length - 1)
         Else
-            Return aaa
+            Return encodedPath
         End If
     End Function
     Private Function giveCoolNumber(ByVal isGeneralCounter As Boolean, ByVal someNumber As Long) As String
