@@ -373,13 +373,13 @@ Partial Public Class WIPEform
         ' The action has the form "TYPE|path|name|data". Missing fields are padded with empty
         ' strings below, so indexes 1 to 3 are always valid.
         Dim actionS() As String = action.Split("|")
-        Dim data_JT As String = ""
-        If actionS(0) = "REG" Then data_JT = getTranslationApp("152")
-        If actionS(0) = "FS" Then data_JT = getTranslationApp("153")
-        If actionS(0) = "CUTTEXT" Then data_JT = getTranslationApp("154")
-        If actionS(0) = "SPECIAL" Then data_JT = getTranslationApp("155")
-        If actionS(0) = "JSON" Then data_JT = getTranslationApp("156")
-        If actionS(0) = "SQL" Then data_JT = getTranslationApp("157")
+        Dim actionTypeLabel As String = ""
+        If actionS(0) = "REG" Then actionTypeLabel = getTranslationApp("152")
+        If actionS(0) = "FS" Then actionTypeLabel = getTranslationApp("153")
+        If actionS(0) = "CUTTEXT" Then actionTypeLabel = getTranslationApp("154")
+        If actionS(0) = "SPECIAL" Then actionTypeLabel = getTranslationApp("155")
+        If actionS(0) = "JSON" Then actionTypeLabel = getTranslationApp("156")
+        If actionS(0) = "SQL" Then actionTypeLabel = getTranslationApp("157")
 
 
         'дополняем до 4 элементов если нет
@@ -469,9 +469,9 @@ Partial Public Class WIPEform
 
         ' Returns (type label, short text, details). A given description replaces only the short
         ' text. The details are always generated.
-        If originalDescription.Length > 0 Then Return Tuple.Create(Of String, String, String)(data_JT, originalDescription, specialInfoDES)
+        If originalDescription.Length > 0 Then Return Tuple.Create(Of String, String, String)(actionTypeLabel, originalDescription, specialInfoDES)
 
-        Return Tuple.Create(Of String, String, String)(data_JT, additonalInfo, specialInfoDES)
+        Return Tuple.Create(Of String, String, String)(actionTypeLabel, additonalInfo, specialInfoDES)
     End Function
     Private Function GI_statsTOTAL() As Long
 
@@ -494,12 +494,12 @@ Partial Public Class WIPEform
 
         ' Stats are keyed by the hash of the action text, not by checkbox ID, so editing an
         ' action's text starts a new count.
-        Dim KEY0 As String = appTitle & "-" & actionMD5
+        Dim statsKey As String = appTitle & "-" & actionMD5
 
         For Each pair As DictionaryEntry In dbCheckboxSTATSbytes
             ' Hashtable keys are unique, so at most one entry matches. The total is 0 when there
             ' is none.
-            If pair.Key.ToString = KEY0 Then result += pair.Value
+            If pair.Key.ToString = statsKey Then result += pair.Value
         Next
 
         Return result
@@ -509,10 +509,10 @@ Partial Public Class WIPEform
         Dim chkHashtbl As Hashtable = dbCheckboxPREFS(appTitle & "-" & checkboxID.ToString)
         Dim actionMD5 As String = getMD5string(chkHashtbl("ACTION"))
 
-        Dim KEY0 As String = appTitle & "-" & actionMD5
+        Dim statsKey As String = appTitle & "-" & actionMD5
 
-        If dbCheckboxSTATSdates.ContainsKey(KEY0) Then
-            Return dbCheckboxSTATSdates(KEY0)
+        If dbCheckboxSTATSdates.ContainsKey(statsKey) Then
+            Return dbCheckboxSTATSdates(statsKey)
         End If
 
         ' 0 means no date has been recorded.

@@ -42,20 +42,20 @@ Partial Public Class WIPEform
         ' Hashing ACTION means an edited action gets a new key, so its stats start again from
         ' zero. Entries under the old hash stay in the table.
         Dim action_MD5 = UF.getMD5string(lightPrefs("ACTION")) 'must create UNIQUE ID for every CHECKBOX by hashing latest ACTION that was run (so if user updates the checkbox, the stats are reset --hence ACTION is included to calc)
-        Dim cuid2 As String = appTitle & "-" & action_MD5 'create a unique ID to be used as a key
+        Dim statsKey As String = appTitle & "-" & action_MD5 'create a unique ID to be used as a key
 
-        If dbCheckboxSTATSbytes.ContainsKey(cuid2) Then
-            dbCheckboxSTATSbytes(cuid2) += bytes2add 'updates the BYTES (meaning MORE than 0 apps were found and deleted!)
+        If dbCheckboxSTATSbytes.ContainsKey(statsKey) Then
+            dbCheckboxSTATSbytes(statsKey) += bytes2add 'updates the BYTES (meaning MORE than 0 apps were found and deleted!)
         Else
-            dbCheckboxSTATSbytes.Add(cuid2, bytes2add) 'updates the BYTES (meaning MORE than 0 apps were found and deleted!)
+            dbCheckboxSTATSbytes.Add(statsKey, bytes2add) 'updates the BYTES (meaning MORE than 0 apps were found and deleted!)
         End If
         ' The date records the last real clean, so a run that freed 0 bytes leaves the date
         ' unchanged.
         If bytes2add > 0 Then 'only updates the stat date WHEN actually SOMETHING WAS CLEANED!
-            If dbCheckboxSTATSdates.ContainsKey(cuid2) Then
-                dbCheckboxSTATSdates(cuid2) = UF.GetUnixTimeNOW()
+            If dbCheckboxSTATSdates.ContainsKey(statsKey) Then
+                dbCheckboxSTATSdates(statsKey) = UF.GetUnixTimeNOW()
             Else
-                dbCheckboxSTATSdates.Add(cuid2, UF.GetUnixTimeNOW())
+                dbCheckboxSTATSdates.Add(statsKey, UF.GetUnixTimeNOW())
             End If
         End If
     End Sub
