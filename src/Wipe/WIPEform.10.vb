@@ -193,7 +193,7 @@ Partial Public Class WIPEform
         '          REGISTRY|HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft| ; or               DO JUST THE KEY ITSELF ....
         Dim infoPARTS As String() = createArray_fixMissingItems(action, "|", 4)
         ' A missing value list or "*" means every value of the key.
-        Dim tPATH As String = infoPARTS(1)
+        Dim k_regkey As String = infoPARTS(1)
         If infoPARTS(2) = "*" Then infoPARTS(2) = ""
         ' ====================================================
         Dim listOfKeys() As String = {}
@@ -204,12 +204,12 @@ Partial Public Class WIPEform
         ' ====================================================
         Dim HKAREA As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser
         ' Any path not starting with HKEY_LOCAL_MACHINE is read from CurrentUser.
-        If tPATH.StartsWith("HKEY_LOCAL_MACHINE") Then HKAREA = Microsoft.Win32.Registry.LocalMachine
-        Dim allPathList() As String = tPATH.Split("\")
+        If k_regkey.StartsWith("HKEY_LOCAL_MACHINE") Then HKAREA = Microsoft.Win32.Registry.LocalMachine
+        Dim allPathList() As String = k_regkey.Split("\")
         ' Drops the hive and its backslash: "HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft" becomes
         ' "SOFTWARE\Microsoft". The path must hold a backslash after the hive name, or Substring
         ' throws.
-        Dim rpath As String = tPATH.Substring(Len(allPathList(0)) + 1)
+        Dim rpath As String = k_regkey.Substring(Len(allPathList(0)) + 1)
         ' PATH PRONTA
         ' ====================================================
         Dim dive2subdirs As Boolean = False

@@ -57,7 +57,7 @@ Partial Public Class WIPEform
     Private Sub autoDisableChk_DIALOG(checkboxes2disable As Hashtable)
         Dim dialog As Form
         Dim Control_List As ListView
-        Dim inHash As Hashtable
+        Dim checkboxPrefs As Hashtable
         Dim INFOS As Label
         Dim INFOS_2 As Label
         Dim Button1 As Button
@@ -126,13 +126,13 @@ Partial Public Class WIPEform
 
         ' Hashtable enumeration order is unspecified, so row order can vary between runs.
         For Each drawnPair As DictionaryEntry In checkboxes2disable
-            inHash = New Hashtable
+            checkboxPrefs = New Hashtable
             ' Every key must have an entry in dbCheckboxPREFS carrying DESCRIPTION-SHORT.
-            inHash = dbCheckboxPREFS(drawnPair.Key.ToString)
+            checkboxPrefs = dbCheckboxPREFS(drawnPair.Key.ToString)
             ' Only the text before the first "-" is shown as the application; the full key stays
             ' in Tag because button2 saves against the whole UID.
             Dim item As New ListViewItem(drawnPair.Key.ToString.Split("-")(0))
-            item.SubItems.Add(inHash("DESCRIPTION-SHORT"))
+            item.SubItems.Add(checkboxPrefs("DESCRIPTION-SHORT"))
             item.SubItems.Add(drawnPair.Value)
             item.Checked = True
             item.Tag = drawnPair.Key.ToString
@@ -470,12 +470,12 @@ Partial Public Class WIPEform
     ''' {"a","b","",""}.
     ''' </summary>
     Private Function createArray_fixMissingItems(stri As String, splitter As String, shouldBeLength As Integer) As String()
-        Dim bufArr() As String = stri.Split(splitter)
-        Do Until bufArr.Length >= shouldBeLength
-            ReDim Preserve bufArr(bufArr.Length)
-            bufArr(bufArr.Length - 1) = String.Empty
+        Dim parts() As String = stri.Split(splitter)
+        Do Until parts.Length >= shouldBeLength
+            ReDim Preserve parts(parts.Length)
+            parts(parts.Length - 1) = String.Empty
         Loop
-        Return bufArr
+        Return parts
     End Function
 End Class
 End Namespace

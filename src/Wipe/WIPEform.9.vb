@@ -318,8 +318,8 @@ Partial Public Class WIPEform
                 Dim daysSinceFirstSeen_forThisApp As Long = Int((UF.GetUnixTimeNOW - dbCheckboxSTATSdates(appTitle_InAList & "-firstSeen")) / 86400)
 
                 Try
-                    Dim WORK As Label = AList.Controls(appTitle_InAList + ",alist,forallthetime")
-                    WORK.Text = UF.getTranslationApp("187") & ": " & giveCoolNumber(True, bytesForThisApp) & " (" & UF.getTranslationApp("185") & " " & daysSinceFirstSeen_forThisApp & " " & UF.getTranslationApp("39") & ")"
+                    Dim forAllTheTimeLabel As Label = AList.Controls(appTitle_InAList + ",alist,forallthetime")
+                    forAllTheTimeLabel.Text = UF.getTranslationApp("187") & ": " & giveCoolNumber(True, bytesForThisApp) & " (" & UF.getTranslationApp("185") & " " & daysSinceFirstSeen_forThisApp & " " & UF.getTranslationApp("39") & ")"
                 Catch ex As Exception
 
                 End Try
