@@ -500,17 +500,17 @@ Partial Module WIPE
     Private Function giveCoolNumberHUMANFRIENDLY(someNumber As Long) As String
         'convert bytes count to short format (bytes, Kb, Mb, Gb, Tb) with 123 123 grouping
         Dim strVal As String
-        Dim coolType As String = "b"
+        Dim suffix As String = "b"
         'with switching between decimal and binary modes (true = decimal)
         Dim useDecimalUnits As Boolean = False
         ' useDecimalUnits is False here, so the 1024-based branch is the one taken.
         If useDecimalUnits Then
-            If someNumber = 0 Or someNumber = 1 Then coolType = "bytes"
-            If someNumber >= 2 And someNumber < 1000 Then coolType = "bytes"
-            If someNumber >= 1000 And someNumber < 1000000 Then coolType = "Kb"
-            If someNumber >= 1000000 And someNumber < 1000000000 Then coolType = "Mb"
-            If someNumber >= 1000000000 And someNumber < 1000000000000 Then coolType = "Gb"
-            If someNumber >= 1000000000000 Then coolType = "Tb"
+            If someNumber = 0 Or someNumber = 1 Then suffix = "bytes"
+            If someNumber >= 2 And someNumber < 1000 Then suffix = "bytes"
+            If someNumber >= 1000 And someNumber < 1000000 Then suffix = "Kb"
+            If someNumber >= 1000000 And someNumber < 1000000000 Then suffix = "Mb"
+            If someNumber >= 1000000000 And someNumber < 1000000000000 Then suffix = "Gb"
+            If someNumber >= 1000000000000 Then suffix = "Tb"
 
 
             If someNumber >= 1000 And someNumber < 1000000 Then someNumber = CLng(Int(someNumber / 1000))
@@ -518,14 +518,14 @@ Partial Module WIPE
             If someNumber >= 1000000000 And someNumber < 1000000000000 Then someNumber = CLng(Int(someNumber / 1000000000))
             If someNumber >= 1000000000000 Then someNumber = CLng(Int(someNumber / 1000000000000))
         Else
-            If someNumber = 0 Or someNumber = 1 Then coolType = "bytes"
-            If someNumber >= 2 And someNumber < 1024 Then coolType = "bytes"
-            If someNumber >= 1024 And someNumber < 1024 * 1024 Then coolType = "Kb"
-            If someNumber >= 1024 * 1024 And someNumber < 1024 * 1024 * 1024 Then coolType = "Mb"
+            If someNumber = 0 Or someNumber = 1 Then suffix = "bytes"
+            If someNumber >= 2 And someNumber < 1024 Then suffix = "bytes"
+            If someNumber >= 1024 And someNumber < 1024 * 1024 Then suffix = "Kb"
+            If someNumber >= 1024 * 1024 And someNumber < 1024 * 1024 * 1024 Then suffix = "Mb"
             ' 1024*1024*1024 still fits in Integer (1 073 741 824), but 2^40 does not, so it is
             ' computed as Double and converted to Long.
-            If someNumber >= 1024 * 1024 * 1024 And someNumber < CLng(2 ^ 40) Then coolType = "Gb"
-            If someNumber >= CLng(2 ^ 40) Then coolType = "Tb"
+            If someNumber >= 1024 * 1024 * 1024 And someNumber < CLng(2 ^ 40) Then suffix = "Gb"
+            If someNumber >= CLng(2 ^ 40) Then suffix = "Tb"
 
 
             ' These lines run in ascending order and each division leaves a value below 1024, so
@@ -557,13 +557,13 @@ Partial Module WIPE
                 While strVal.StartsWith(" ")
                     strVal = strVal.Substring(1, Len(strVal) - 1)
                 End While
-                Return strVal + " " + coolType
+                Return strVal + " " + suffix
             Catch ex As Exception
-                Return CStr(someNumber) + " " + coolType
+                Return CStr(someNumber) + " " + suffix
             End Try
         Else
 
-            Return CStr(someNumber) + " " + coolType
+            Return CStr(someNumber) + " " + suffix
         End If
     End Function
     ''' <summary>
