@@ -616,8 +616,7 @@ Partial Module WIPE
 
         If PS_USEIMAGECACHING = False Then
 
-            Dim img As Image = Nothing
-            img = GetImageFromFile_WithoutLocking(originalLocationPath + "\" + fileName)
+            Dim img As Image = GetImageFromFile_WithoutLocking(originalLocationPath + "\" + fileName)
             img = reSizeImage(img, sizeX, sizeY)
             If PS_GRAYSCALEICONS Then img = convert2grayscale(img)
             Return img
@@ -626,13 +625,11 @@ Partial Module WIPE
             If CheckFile(path2cachedImages + "\" + cachedImageName) = True Then
 
                 ' A cache hit is returned as stored, with no resize and no gray conversion.
-                Dim sho_img_cached As Image = GetImageFromFile_WithoutLocking(path2cachedImages + "\" + cachedImageName)
-                Return sho_img_cached
+                Return GetImageFromFile_WithoutLocking(path2cachedImages + "\" + cachedImageName)
             End If
             'image found but size != requested size (cache miss). rebuild requested size image anyway
 
-            Dim img As Image = Nothing
-            img = GetImageFromFile_WithoutLocking(originalLocationPath + "\" + fileName)
+            Dim img As Image = GetImageFromFile_WithoutLocking(originalLocationPath + "\" + fileName)
             img = reSizeImage(img, sizeX, sizeY)
             If PS_GRAYSCALEICONS Then img = convert2grayscale(img)
             ' The cache folder must already exist, because Save does not create it; any error here

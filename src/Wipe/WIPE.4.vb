@@ -81,8 +81,7 @@ Partial Module WIPE
     End Function
 
     Private Function autoDescription(ByVal originalDescription As String, ByVal action As String, ByVal selectedByDefault As String, ByVal xAdmin As String, ByVal excluding As String, ByVal proOnly As String) As Tuple(Of String, String, String)
-        Dim tmpDes As String = action
-        Dim splitted() As String = tmpDes.Split(New Char() {"|"c})
+        Dim splitted() As String = action.Split(New Char() {"|"c})
         Dim actionTypeLabel As String = ""
 
         Select Case splitted(0) : Case "REG" : actionTypeLabel = getTranslationApp("152") : Case "FS" : actionTypeLabel = getTranslationApp("153") : Case "CUTTEXT" : actionTypeLabel = getTranslationApp("154") : Case "SPECIAL" : actionTypeLabel = getTranslationApp("155") : Case "JSON" : actionTypeLabel = getTranslationApp("156") : Case "SQL" : actionTypeLabel = getTranslationApp("157") : End Select
@@ -170,7 +169,7 @@ Partial Module WIPE
     End Function
 
     Function GI_statsTOTAL_forOneUID(ByVal appTitle As String, ByVal checkboxID As Integer) As Long
-        Dim chkHashtbl As New Hashtable : chkHashtbl = dbCheckboxPREFS(appTitle & "-" & checkboxID.ToString)
+        Dim chkHashtbl As Hashtable = dbCheckboxPREFS(appTitle & "-" & checkboxID.ToString)
         Dim chkMD5stringID As String = GetMD5string(chkHashtbl("ACTION"))
 
         Dim TOTALBYTES As Long = 0
@@ -182,7 +181,7 @@ Partial Module WIPE
     End Function
 
     Function GI_statsDATE_forOneUID(ByVal appTitle As String, ByVal checkboxID As Integer) As Long
-        Dim chkHashtbl As New Hashtable : chkHashtbl = dbCheckboxPREFS(appTitle & "-" & checkboxID.ToString)
+        Dim chkHashtbl As Hashtable = dbCheckboxPREFS(appTitle & "-" & checkboxID.ToString)
         Dim chkMD5stringID As String = GetMD5string(chkHashtbl("ACTION"))
 
         Dim statsKey As String = appTitle & "-" & chkMD5stringID
@@ -243,7 +242,7 @@ Partial Module WIPE
     End Sub
 
     Sub GI_statsADD(ByVal appTitle As String, ByVal checkboxID As Integer, ByVal bytes2add As Long)
-        Dim chkHashtbl As New Hashtable : chkHashtbl = dbCheckboxPREFS(appTitle & "-" & checkboxID.ToString)
+        Dim chkHashtbl As Hashtable = dbCheckboxPREFS(appTitle & "-" & checkboxID.ToString)
         Dim chkMD5stringID As String = GetMD5string(chkHashtbl("ACTION"))
 
         Dim statsKey As String = appTitle & "-" & chkMD5stringID
@@ -366,7 +365,7 @@ Partial Module WIPE
 
                 If i = appChecksN And resetWListIcondsAndData = True Then
                     Dim gengarBox As LinkLabel = WIPEform.WList.Controls(appTitle & ",gengar")
-                    CType(gengarBox, LinkLabel).Text = "" : CType(gengarBox, LinkLabel).LinkColor = Color.Black : CType(gengarBox, LinkLabel).BackColor = Color.Transparent
+                    gengarBox.Text = "" : gengarBox.LinkColor = Color.Black : gengarBox.BackColor = Color.Transparent
                     Dim pictureAlert As PictureBox = WIPEform.WList.Controls(appTitle & ",alert")
                     pictureAlert.Visible = False
                     Dim pictureTrash As PictureBox = WIPEform.WList.Controls(appTitle & ",trash")

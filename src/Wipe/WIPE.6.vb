@@ -37,16 +37,14 @@ Partial Module WIPE
 
         Try
             Do While reader.Read
-                ' FieldCount - 1 because the For bounds are inclusive.
-                Dim getFieldCount As Integer = reader.FieldCount - 1
 
                 Dim strResult As String = ""
 
-                For i As Integer = 0 To getFieldCount
+                For i As Integer = 0 To reader.FieldCount - 1
                     Dim itemName As String = reader.GetName(i)
                     Dim itemValue As Object = reader(i)
 
-                    Dim nameType As String = itemValue.GetType.Name.ToString()
+                    Dim nameType As String = itemValue.GetType.Name
 
                     ' Blob columns are Base64-encoded so that binary rows become printable text.
                     ' The reported size is the text length, not the byte count.

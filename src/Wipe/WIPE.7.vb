@@ -41,16 +41,14 @@ Partial Module WIPE
                 connection.Open()
                 Using objReader = dbcmd.ExecuteReader()
                     Do While objReader.Read()
-                        Dim cNUM = objReader.FieldCount - 1
                         Dim ROW_TEXT As String = ""
-                        For colNM = 0 To cNUM
+                        For colNM = 0 To objReader.FieldCount - 1
                             Dim cName = objReader.GetName(colNM)
                             Dim cValue = objReader(colNM)
                             ' Blob columns are Base64-encoded so the row text stays printable.
                             If cValue.GetType().Name = "Byte[]" Then
                                 Dim bytes As Byte() = cValue
-                                Dim base64_ENC As String = System.Convert.ToBase64String(bytes)
-                                ROW_TEXT &= cName & " " & base64_ENC & " "
+                                ROW_TEXT &= cName & " " & System.Convert.ToBase64String(bytes) & " "
                             Else
                                 ROW_TEXT &= cName & " " & cValue.ToString & " "
                             End If
