@@ -326,7 +326,7 @@ Partial Module WIPE
 
         If mode = "X_BIN" Then
             Dim binSize As Long = BIN_Calculate()
-            ' binSize may be -1 on failure or capped at &H7FFFFFFF.
+            ' binSize may be -1 on failure or capped at Integer.MaxValue.
             updateCheckboxData(uid, False, binSize, "", "")
             If doDelete = True Then BIN_Empty()
         End If
@@ -444,12 +444,12 @@ Partial Module WIPE
                 ' structure is chosen to match the process bitness.
                 BinInfo64.cbSize = Len(BinInfo64)
                 SHQueryRecycleBin64("", BinInfo64)
-                ' Sizes that do not fit a signed 32-bit value are capped at &H7FFFFFFF. For
+                ' Sizes that do not fit a signed 32-bit value are capped at Integer.MaxValue. For
                 ' example, 3 GB gives HighPart 0 and LowPart &HC0000000; the top bit is set, so
                 ' 2147483647 is returned. A failed query returns -1.
                 If (BinInfo64.i64Size.LowPart And &H80000000) = &H80000000 Or BinInfo64.i64Size.HighPart > 0 Then
                     ' The cap keeps the result in the signed 32-bit range.
-                    BinSize = &H7FFFFFFF
+                    BinSize = Integer.MaxValue
                 Else
                     BinSize = BinInfo64.i64Size.LowPart
                 End If
@@ -457,7 +457,7 @@ Partial Module WIPE
                 BinInfo32.cbSize = Len(BinInfo32)
                 SHQueryRecycleBin32("", BinInfo32)
                 If (BinInfo32.i64Size.LowPart And &H80000000) = &H80000000 Or BinInfo32.i64Size.HighPart > 0 Then
-                    BinSize = &H7FFFFFFF
+                    BinSize = Integer.MaxValue
                 Else
                     BinSize = BinInfo32.i64Size.LowPart
                 End If
