@@ -255,7 +255,7 @@ Partial Public Class WIPEform
         If dive2subdirs Then
             ' Size of a key counted as the length of its full name, e.g. "HKEY_CURRENT_USER" (17)
             ' + 1 + "Software\X" (10) = 28.
-            Dim totalNumberOfBytes As Long = ro.HKAREA.ToString.Length + 1 + ro.PATH.ToString.Length
+            Dim totalNumberOfBytes As Long = ro.HKAREA.ToString.Length + 1 + ro.PATH.Length
             Dim regKey As Microsoft.Win32.RegistryKey = Nothing
             Try
                 ' Opened writable only when deleting; a key that cannot be opened ends this branch
@@ -270,9 +270,9 @@ Partial Public Class WIPEform
             ' =============================================
             If ((Not isIt1stLevel) Or (isIt1stLevel And deleteTopFolder)) And selected_ALL_ITEMS And exludeWordsList.Count = 0 And includeTheseKeys.Count = 0 Then
                 If PS_COUNTNAMES Then
-                    updateCheckboxData(uid, False, totalNumberOfBytes, ro.HKAREA.ToString & "\" & ro.PATH.ToString & vbCrLf, "")
+                    updateCheckboxData(uid, False, totalNumberOfBytes, ro.HKAREA.ToString & "\" & ro.PATH & vbCrLf, "")
                 Else
-                    updateCheckboxData(uid, False, 0, ro.HKAREA.ToString & "\" & ro.PATH.ToString & vbCrLf, "")
+                    updateCheckboxData(uid, False, 0, ro.HKAREA.ToString & "\" & ro.PATH & vbCrLf, "")
                 End If
             End If
             ' =============================================

@@ -63,7 +63,7 @@ Partial Public Class WIPEform
             Dim pic7 As PictureBox = New PictureBox()
             pic7.Name = appTitle & ",processing"
             pic7.Left = Int(xplace + buttonWidth / 2 - logoSize / 2 - 20) - 1
-            pic7.Top = Int(yplace + 16 + 9)
+            pic7.Top = yplace + 16 + 9
             pic7.Width = 16
             pic7.Height = 16
             pic7.Image = CACHED_IMAGE_processing
@@ -106,7 +106,7 @@ Partial Public Class WIPEform
             Dim pic2 As PictureBox = New PictureBox()
             pic2.Name = appTitle & ",alert"
             pic2.Left = Int(xplace + buttonWidth / 2 + logoSize / 2) + 1
-            pic2.Top = Int(yplace + 16 + 9)
+            pic2.Top = yplace + 16 + 9
             pic2.Width = 16
             pic2.Height = 16
             pic2.Visible = False
@@ -369,7 +369,7 @@ Partial Public Class WIPEform
 
         If separatorHash.ContainsKey(0) = True And PS_SHOWSEPARATORS = True Then
             drawSeparator(appTitle, pic1.Left, Ychecky2, getSecondColumn, separatorHash(0))
-            Ychecky2 = Ychecky2 + Int(gapy * 2)
+            Ychecky2 = Ychecky2 + gapy * 2
         End If
 
         ' Checkbox keys are title + "-" + i, with i counting from 1. A count of 0 draws no rows.
@@ -543,10 +543,10 @@ Partial Public Class WIPEform
                 If NEXTdidntYetDrawSPACEForSeparator = True Then
                     Ychecky2 = Ychecky2 + gapy
                 Else
-                    Ychecky2 = Ychecky2 + Int(gapy * 2)
+                    Ychecky2 = Ychecky2 + gapy * 2
                 End If
                 drawSeparator(appTitle, pic1.Left, Ychecky2, getSecondColumn, separatorHash(i))
-                Ychecky2 = Ychecky2 + Int(gapy * 2)
+                Ychecky2 = Ychecky2 + gapy * 2
                 ' A heading always ends the row, so the next checkbox starts in the first column.
                 buttonCount = 0
             End If
