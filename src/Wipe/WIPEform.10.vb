@@ -402,9 +402,6 @@ Partial Public Class WIPEform
                 ' counted before the error.
                 updateCheckboxData(uid, False, 0, "", "ERROR GETTING INFO: " & ro.HKAREA.ToString & "\" & ro.PATH & "\" & rValue & " - " & ex.Message & vbCrLf)
             End Try
-            Dim KeyToPass As New REGobject With {
-              .HKAREA = ro.HKAREA, .PATH = ro.PATH, .KEY = rValue
-            }
             updateCheckboxData(uid, False, totalNumberOfBytes, ro.HKAREA.ToString & "\" & ro.PATH & "\" & rValue & " : " & valueGOTFROMREGL & vbCrLf, "")
 
             If doDelete Then

@@ -193,8 +193,6 @@ Partial Public Class WIPEform
             Next
             If Not flagOK Then Continue For
             'File is OK to check
-            Dim FSobj As FSobject = New FSobject
-            FSobj.isFolder = False : FSobj.path = ro.path
             Dim fileSIZE As Long = 0
             Try
                 fileSIZE = New IO.FileInfo(itemFIL).Length
@@ -306,9 +304,8 @@ Partial Public Class WIPEform
         End Try
         Try
             While sqRead.Read
-                Dim lsn As Integer = sqRead.FieldCount - 1
                 Dim strResult As String = ""
-                For q As Integer = 0 To lsn
+                For q As Integer = 0 To sqRead.FieldCount - 1
                     Dim colName As String = sqRead.GetName(q)
                     Dim itemValue = sqRead(q)
                     ' BLOB columns come back as Byte[] and are shown as Base64. The counted size
@@ -429,8 +426,7 @@ Partial Public Class WIPEform
                             Next
                             ' SerializeObject with default settings writes unindented JSON, so the
                             ' whole file is rewritten on one line.
-                            Dim convertToString As String = JsonConvert.SerializeObject(foundItem)
-                            IO.File.WriteAllText(path2, convertToString)
+                            IO.File.WriteAllText(path2, JsonConvert.SerializeObject(foundItem))
                         End If
                     End If
                 End If

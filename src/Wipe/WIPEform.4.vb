@@ -355,10 +355,9 @@ Partial Public Class WIPEform
         End If
 
         'separators get
-        Dim separatorHash As New Hashtable
         ' Keys are checkbox indexes. Key 0 puts a heading before the first checkbox, and key i
         ' puts one after checkbox i.
-        separatorHash = dbFilesSEPARATORS.Item(appTitle)
+        Dim separatorHash As Hashtable = dbFilesSEPARATORS.Item(appTitle)
 
         Dim buttonCount = 0
 

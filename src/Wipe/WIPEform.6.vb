@@ -317,10 +317,9 @@ Partial Public Class WIPEform
         ' -1 means nothing is selected.
         If ListBox1.SelectedIndex = -1 Then Exit Sub
 
-        Dim selitem = ListBox1.SelectedIndex
         ' Only the on-screen list changes here. HiddenAppsByUser is written when save_app_settings
         ' runs.
-        ListBox1.Items.RemoveAt(selitem)
+        ListBox1.Items.RemoveAt(ListBox1.SelectedIndex)
         'control fingerprint
         prefsSave("Settings", "APPS-FINGERPRINT", "")
 
@@ -592,8 +591,7 @@ Partial Public Class WIPEform
         ' This index comes from ListView1 but is removed from ListBox3. That works only because
         ' loadCustomItems2editor fills both lists from the same file lines in the same order, so
         ' row N in one is row N in the other.
-        Dim el As Integer = ListView1.SelectedIndices(0)
-        ListBox3.Items.RemoveAt(el)
+        ListBox3.Items.RemoveAt(ListView1.SelectedIndices(0))
 
         ' If the last item was removed, the file is deleted and not recreated, and
         ' loadCustomItems2editor then leaves both lists empty.

@@ -126,7 +126,6 @@ Partial Public Class WIPEform
 
         ' Hashtable enumeration order is unspecified, so row order can vary between runs.
         For Each drawnPair As DictionaryEntry In checkboxes2disable
-            checkboxPrefs = New Hashtable
             ' Every key must have an entry in dbCheckboxPREFS carrying DESCRIPTION-SHORT.
             checkboxPrefs = dbCheckboxPREFS(drawnPair.Key.ToString)
             ' Only the text before the first "-" is shown as the application; the full key stays
@@ -298,11 +297,9 @@ Partial Public Class WIPEform
     ''' </summary>
     Private Sub setSuperPermissions4Object(isFolder As Boolean, uid As String, path2 As String)
         Dim dInfos As DirectoryInfo
-        Dim buff As Boolean
         Try
             If isFolder = True Then
-                buff = UF.CheckFolder(path2)
-                If buff = False Then Exit Sub
+                If Not UF.CheckFolder(path2) Then Exit Sub
                 dInfos = New System.IO.DirectoryInfo(path2)
                 Dim dSecur As DirectorySecurity = dInfos.GetAccessControl()
                 dSecur.AddAccessRule(New FileSystemAccessRule(ENV_DOMAIN_PATH_USER, FileSystemRights.FullControl, InheritanceFlags.ObjectInherit Or InheritanceFlags.ContainerInherit, PropagationFlags.None, AccessControlType.Allow))
@@ -310,8 +307,7 @@ Partial Public Class WIPEform
 
 
             Else
-                buff = UF.CheckFile(path2)
-                If buff = False Then Exit Sub
+                If Not UF.CheckFile(path2) Then Exit Sub
                 Dim finfo As System.IO.FileInfo
                 finfo = New FileInfo(path2)
                 Dim fs As FileSecurity = finfo.GetAccessControl()
@@ -327,11 +323,9 @@ Partial Public Class WIPEform
         End Try
     End Sub
     Private Function countAllInstancesOfApp(appTitle As String) As Integer
-        Dim processesList() As String = {}
-
         ' The third "|"-separated field of the app record is a comma-separated list of process
         ' names, matched as GetProcessesByName expects.
-        processesList = CStr(dbFilesH(appTitle).Split("|")(2)).Split(",")
+        Dim processesList() As String = CStr(dbFilesH(appTitle).Split("|")(2)).Split(",")
         Dim counter As Integer = 0
         For Each appEXEnoPath As String In processesList
             For Each ap As Process In Process.GetProcessesByName(appEXEnoPath)
@@ -341,8 +335,7 @@ Partial Public Class WIPEform
         Return counter
     End Function
     Private Function closeAllInstancesOfApp(appTitle As String) As Boolean
-        Dim processesList() As String = {}
-        processesList = CStr(dbFilesH(appTitle).Split("|")(2)).Split(",")
+        Dim processesList() As String = CStr(dbFilesH(appTitle).Split("|")(2)).Split(",")
         Dim answer As MsgBoxResult
         ' The user is asked only when auto-close is off; a title declined earlier returns False
         ' without asking again.

@@ -306,22 +306,16 @@ Partial Public Class WIPEform
         Dim cachedImageName As String = Int(PS_GRAYSCALEICONS) & "x" & sizeX & "x" & sizeY & "-" & fileName
 
         If Not PS_USEIMAGECACHING Then
-            Dim result As Image = Nothing
-
-            result = GetImageFromFile_WithoutLocking(originalLocationPath & "\" & fileName)
+            Dim result As Image = GetImageFromFile_WithoutLocking(originalLocationPath & "\" & fileName)
             result = reSizeImage(result, sizeX, sizeY)
             If PS_GRAYSCALEICONS Then result = convert2grayscale(result)
 
             Return result
         Else
             If CheckFile(path2cachedImages & "\" & cachedImageName) Then
-                Dim result As Image
-                result = GetImageFromFile_WithoutLocking(path2cachedImages & "\" & cachedImageName)
-
-                Return result
+                Return GetImageFromFile_WithoutLocking(path2cachedImages & "\" & cachedImageName)
             Else
-                Dim result As Image = Nothing
-                result = GetImageFromFile_WithoutLocking(originalLocationPath & "\" & fileName)
+                Dim result As Image = GetImageFromFile_WithoutLocking(originalLocationPath & "\" & fileName)
                 result = reSizeImage(result, sizeX, sizeY)
                 If PS_GRAYSCALEICONS Then result = convert2grayscale(result)
                 ' Saved after resizing and graying, so a cache hit needs no further processing.

@@ -37,8 +37,7 @@ Partial Public Class WIPEform
 
     Private Sub GI_statsADD(ByVal appTitle As String, ByVal checkboxID As Integer, ByVal bytes2add As Long)
         Dim cuid As String = appTitle & "-" & checkboxID.ToString 'create a unique ID to be used as a key
-        Dim lightPrefs As New Hashtable
-        lightPrefs = dbCheckboxPREFS(cuid)
+        Dim lightPrefs As Hashtable = dbCheckboxPREFS(cuid)
         ' Hashing ACTION means an edited action gets a new key, so its stats start again from
         ' zero. Entries under the old hash stay in the table.
         Dim action_MD5 = UF.getMD5string(lightPrefs("ACTION")) 'must create UNIQUE ID for every CHECKBOX by hashing latest ACTION that was run (so if user updates the checkbox, the stats are reset --hence ACTION is included to calc)
