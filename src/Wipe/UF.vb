@@ -106,7 +106,7 @@ Public Module UF
         Return prefsGet_String("Settings", "WebAddress", "http://localhost/help/") & page
     End Function
 
-    ''' <summary>Opens the address in the web browser; on Linux and macOS Mono hands it to xdg-open.</summary>
+    ''' <summary>Opens the address in the web browser; on Unix it goes to xdg-open.</summary>
     Public Sub openURL(url As String)
         If Environment.OSVersion.Platform = PlatformID.Unix Then Process.Start("xdg-open", """" & url & """") Else Process.Start(url)
     End Sub

@@ -23,15 +23,13 @@ Partial Public Class WIPEform
     ''' <summary>
     ''' The initial 0 matches neither value, meaning no cleanup has been entered yet.
     ''' </summary>
-    Dim fromWhichPanel_went2cleanup As Integer = 0 '1 = menu, 2 = Summary
+    Dim fromWhichPanel_went2cleanup As Integer = 0 '2 = advanced screen, 6 = simple screen
     Dim passedWaiting As New Stopwatch
 
 
 
     ''' <summary>
-    ''' InitializeComponent has to run before any control is touched. The field initializers above
-    ''' have already run by this point, so the plugin, cache and exclude paths are built on every
-    ''' construction.
+    ''' InitializeComponent has to run before any control is touched.
     ''' </summary>
     Public Sub New()
         InitializeComponent()

@@ -680,7 +680,7 @@ Partial Public Class WIPEform
         ' Each run starts with an empty list of applications the user chose not to close.
         appsThatUserDontWant2Close = {}
 
-        fromWhichPanel_went2cleanup = 2 ' simple - best place  
+        fromWhichPanel_went2cleanup = 2 ' advanced screen
 
         StartDeletionProcess_AndTimer()
     End Sub
