@@ -135,10 +135,9 @@ Partial Public Class WIPEform
 
 
         ListBox1.Items.Clear()
-        Dim tmpStr As String = prefsGet_String("Settings", "HiddenAppsByUser", "")
         ' Names are stored as one string joined by "|". Empty pieces are skipped, so "|A||B|"
         ' gives the two entries A and B.
-        For Each prop As String In tmpStr.Split("|")
+        For Each prop As String In prefsGet_String("Settings", "HiddenAppsByUser", "").Split("|")
             If prop.Length > 0 Then
                 ListBox1.Items.Add(prop)
             End If
@@ -243,12 +242,10 @@ Partial Public Class WIPEform
         Dim totalF As Integer = 0
         If CheckFolder(path2autoExcludeDB) Then
             Dim txtDir As New DirectoryInfo(path2autoExcludeDB)
-            Dim tmpLines() As String
             Dim files() As IO.FileInfo = txtDir.GetFiles("*.txt", SearchOption.TopDirectoryOnly)
             For Each file As FileInfo In files
                 totalF = totalF + 1
-                tmpLines = IO.File.ReadAllLines(file.FullName)
-                totalA = totalA + tmpLines.Length
+                totalA = totalA + IO.File.ReadAllLines(file.FullName).Length
             Next
         End If
         If totalF > 0 Then
