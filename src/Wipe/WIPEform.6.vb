@@ -348,8 +348,7 @@ Partial Public Class WIPEform
 
     Private Sub LinkLabel2_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles LinkLabel2.LinkClicked
 
-        Dim ans = MsgBox(getTranslationApp("108"), MsgBoxStyle.YesNo Or MsgBoxStyle.Question Or MsgBoxStyle.Critical, SoftwareTitle)
-        If ans = MsgBoxResult.No Then Exit Sub
+        If MsgBox(getTranslationApp("108"), MsgBoxStyle.YesNo Or MsgBoxStyle.Question Or MsgBoxStyle.Critical, SoftwareTitle) = MsgBoxResult.No Then Exit Sub
 
         ' Statistics are emptied and then saved, so the relaunched instance starts from zero.
         dbCheckboxSTATSbytes.Clear()
@@ -394,10 +393,7 @@ Partial Public Class WIPEform
 
     Private Sub LinkLabel3_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles LinkLabel3.LinkClicked
 
-        Dim ans As MsgBoxResult
-
-        ans = MsgBox(getTranslationApp("108"), MsgBoxStyle.YesNo Or MsgBoxStyle.Information, SoftwareTitle)
-        If ans = vbNo Then Exit Sub
+        If MsgBox(getTranslationApp("108"), MsgBoxStyle.YesNo Or MsgBoxStyle.Information, SoftwareTitle) = vbNo Then Exit Sub
 
         ' Removes the stored checkbox states and auto-deselect dates. Missing files are not an
         ' error.
@@ -412,10 +408,7 @@ Partial Public Class WIPEform
     'clearing checkboxes !
     Private Sub LinkLabel14_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles LinkLabel14.LinkClicked
 
-        Dim ans As MsgBoxResult
-
-        ans = MsgBox(getTranslationApp("108"), MsgBoxStyle.YesNo Or MsgBoxStyle.Information, SoftwareTitle)
-        If ans = vbNo Then Exit Sub
+        If MsgBox(getTranslationApp("108"), MsgBoxStyle.YesNo Or MsgBoxStyle.Information, SoftwareTitle) = vbNo Then Exit Sub
 
         Me.Cursor = Cursors.WaitCursor
         Application.DoEvents()
@@ -433,10 +426,7 @@ Partial Public Class WIPEform
 
     Private Sub LinkLabel4_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles LinkLabel4.LinkClicked
 
-        Dim ans As MsgBoxResult
-
-        ans = MsgBox(getTranslationApp("108"), MsgBoxStyle.YesNo Or MsgBoxStyle.Information, SoftwareTitle)
-        If ans = vbNo Then Exit Sub
+        If MsgBox(getTranslationApp("108"), MsgBoxStyle.YesNo Or MsgBoxStyle.Information, SoftwareTitle) = vbNo Then Exit Sub
 
         ' Removes all user settings, then restarts.
         KillFileIfExists(path_AppData & "\Settings\Settings.ini")
